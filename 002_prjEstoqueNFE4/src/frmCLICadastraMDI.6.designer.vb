@@ -1,0 +1,55 @@
+Partial Class frmCLICadastraMDI
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtEndBai As ixdeZa.LansavanCombo30
+    Friend WithEvents lblBairro As System.Windows.Forms.Label
+    Friend WithEvents txtCodCgcCpf As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtEndNum As System.Windows.Forms.TextBox
+    Friend WithEvents lblCGCCPF As System.Windows.Forms.Label
+    Friend WithEvents txtCodReg As System.Windows.Forms.TextBox
+    Friend WithEvents lblEMail As System.Windows.Forms.Label
+    Friend WithEvents lblInscEst As System.Windows.Forms.Label
+    Friend WithEvents txtRazSoc As System.Windows.Forms.TextBox
+    Friend WithEvents lblGenerico_21 As System.Windows.Forms.Label
+    Friend WithEvents txtEndUF As ixdeZa.LansavanCombo30
+    Friend WithEvents cboRegTrib As System.Windows.Forms.ComboBox
+    Friend WithEvents lblUF As System.Windows.Forms.Label
+    Friend WithEvents txtEndCEP As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtNumTel As System.Windows.Forms.TextBox
+    Friend WithEvents lblCep As System.Windows.Forms.Label
+    Friend WithEvents lblTelefone As System.Windows.Forms.Label
+    Friend WithEvents lblCompl As System.Windows.Forms.Label
+    Friend WithEvents lblFax As System.Windows.Forms.Label
+    Friend WithEvents txtEndNom As ixdeZa.LansavanCombo30
+    Friend WithEvents txtNumFax As System.Windows.Forms.TextBox
+    Friend WithEvents txtEndLog As System.Windows.Forms.TextBox
+    Friend WithEvents lblEndereco As System.Windows.Forms.Label
+    Friend WithEvents txtCodPai As System.Windows.Forms.TextBox
+    Friend WithEvents txtEndPai As ixdeZa.LansavanCombo30
+    Friend WithEvents txtSuframa As System.Windows.Forms.TextBox
+    Friend WithEvents Tab_end_ent As System.Windows.Forms.TabPage
+    Friend WithEvents txtCodCgcCpf_ent As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtEMail_ent As System.Windows.Forms.TextBox
+    Friend WithEvents lblRazSoc_ent As System.Windows.Forms.Label
+    Friend WithEvents lblCidade_ent As System.Windows.Forms.Label
+    Friend WithEvents txtEndCid_ent As ixdeZa.LansavanCombo30
+    Friend WithEvents txtEndBai_ent As ixdeZa.LansavanCombo30
+    Friend WithEvents lblBairro_ent As System.Windows.Forms.Label
+    Friend WithEvents txtEndNum_ent As System.Windows.Forms.TextBox
+    Friend WithEvents lblCGCCPF_ent As System.Windows.Forms.Label
+    Friend WithEvents txtCodReg_ent As System.Windows.Forms.TextBox
+    Friend WithEvents lblEMail_ent As System.Windows.Forms.Label
+    Friend WithEvents lblInscEst_ent As System.Windows.Forms.Label
+    Friend WithEvents txtRazSoc_ent As System.Windows.Forms.TextBox
+    Friend WithEvents txtEndUF_ent As ixdeZa.LansavanCombo30
+    Friend WithEvents lblUF_ent As System.Windows.Forms.Label
+    Friend WithEvents txtEndCEP_ent As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtNumTel_ent As System.Windows.Forms.TextBox
+    Friend WithEvents lblCep_ent As System.Windows.Forms.Label
+    Friend WithEvents lblTelefone_ent As System.Windows.Forms.Label
+    Friend WithEvents lblCompl_ent As System.Windows.Forms.Label
+    Friend WithEvents lblFax_ent As System.Windows.Forms.Label
+    Friend WithEvents txtEndNom_ent As ixdeZa.LansavanCombo30
+    Friend WithEvents txtNumFax_ent As System.Windows.Forms.TextBox
+    Friend WithEvents txtEndLog_ent As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,4 @@
+Partial Class frmMATCadPedVenda
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,51 @@
+Partial Class frmMatCadNotaVenda
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtColQtd As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtColUN As System.Windows.Forms.TextBox
+    Friend WithEvents txtColCFO As ixdeZa.LansavanCombo30
+    Friend WithEvents txtColST As System.Windows.Forms.TextBox
+    Friend WithEvents txtColClasFis As System.Windows.Forms.TextBox
+    Friend WithEvents txtColDescGen As ixdeZa.LansavanCombo30
+    Friend WithEvents txtColDesc As System.Windows.Forms.TextBox
+    Friend WithEvents txtColCodigo As System.Windows.Forms.TextBox
+    Friend WithEvents chkFlaImpFam As System.Windows.Forms.CheckBox
+    Friend WithEvents sprItens As System.Windows.Forms.DataGridView
+    Friend WithEvents pnlEmpNome As System.Windows.Forms.Panel
+    Friend WithEvents lblgen_15 As System.Windows.Forms.Label
+    Friend WithEvents pnlHeaderExt As System.Windows.Forms.Panel
+    Friend WithEvents tabExtNFe As System.Windows.Forms.TabControl
+    Friend WithEvents tab_ext_pagto As System.Windows.Forms.TabPage
+    Friend WithEvents lblPagto As System.Windows.Forms.Label
+    Friend WithEvents txtQtdParc As System.Windows.Forms.NumericUpDown
+    Friend WithEvents cboDesFin As System.Windows.Forms.ComboBox
+    Friend WithEvents txtPerDesFin As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtVlrDesFin As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblVlrAPagar As System.Windows.Forms.Label
+    Friend WithEvents lblValorpago As System.Windows.Forms.Label
+    Friend WithEvents txtVlrCobrado As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtTotalFat As System.Windows.Forms.NumericUpDown
+    Friend WithEvents sayPerc_0 As System.Windows.Forms.Label
+    Friend WithEvents pnlMeio_0 As System.Windows.Forms.Panel
+    Friend WithEvents pnlLinhaFat As System.Windows.Forms.Panel
+    Friend WithEvents txtIni As System.Windows.Forms.TextBox
+    Friend WithEvents txtColFimFat As System.Windows.Forms.TextBox
+    Friend WithEvents txtColIniFat As System.Windows.Forms.TextBox
+    Friend WithEvents cboTipFat As System.Windows.Forms.ComboBox
+    Friend WithEvents txtVlrChq As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtDtaChq As System.Windows.Forms.DateTimePicker
+    Friend WithEvents txtQtdDia As System.Windows.Forms.NumericUpDown
+    Friend WithEvents sprFatura As System.Windows.Forms.DataGridView
+    Friend WithEvents tab_ext_nferef As System.Windows.Forms.TabPage
+    Friend WithEvents lblImp_9 As System.Windows.Forms.Label
+    Friend WithEvents lblImp_10 As System.Windows.Forms.Label
+    Friend WithEvents lblImp_11 As System.Windows.Forms.Label
+    Friend WithEvents lblImp_12 As System.Windows.Forms.Label
+    Friend WithEvents lblImp_13 As System.Windows.Forms.Label
+    Friend WithEvents lblImp_14 As System.Windows.Forms.Label
+    Friend WithEvents lblImp_15 As System.Windows.Forms.Label
+    Friend WithEvents lblImp_16 As System.Windows.Forms.Label
+    Friend WithEvents txtNFRef_0 As System.Windows.Forms.TextBox
+    Friend WithEvents txtNFRef_1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtNFRef_2 As System.Windows.Forms.TextBox
+End Class

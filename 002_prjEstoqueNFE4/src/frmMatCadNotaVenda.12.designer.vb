@@ -1,0 +1,55 @@
+Partial Class frmMatCadNotaVenda
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents sayImposto_3 As System.Windows.Forms.Label
+    Friend WithEvents sayVlrDesconto As System.Windows.Forms.Label
+    Friend WithEvents lblVlrISS As System.Windows.Forms.Label
+    Friend WithEvents lblgen_12 As System.Windows.Forms.Label
+    Friend WithEvents pnt_total09 As System.Windows.Forms.Panel
+    Friend WithEvents pnt_total08 As System.Windows.Forms.Panel
+    Friend WithEvents pnt_total07 As System.Windows.Forms.Panel
+    Friend WithEvents pnt_total06 As System.Windows.Forms.Panel
+    Friend WithEvents pnt_total05 As System.Windows.Forms.Panel
+    Friend WithEvents pnt_total04 As System.Windows.Forms.Panel
+    Friend WithEvents pnt_total03 As System.Windows.Forms.Panel
+    Friend WithEvents pnt_total02 As System.Windows.Forms.Panel
+    Friend WithEvents pnt_total01 As System.Windows.Forms.Panel
+    Friend WithEvents pnt_total10 As System.Windows.Forms.Panel
+    Friend WithEvents pnt_total12 As System.Windows.Forms.Panel
+    Friend WithEvents pnt_total11 As System.Windows.Forms.Panel
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents txtCodCgcCpf_ent As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtEMail_ent As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents txtEndCid_ent As ixdeZa.LansavanCombo30
+    Friend WithEvents txtEndBai_ent As ixdeZa.LansavanCombo30
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents txtEndNum_ent As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents txtCodReg_ent As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents txtRazSoc_ent As System.Windows.Forms.TextBox
+    Friend WithEvents txtEndUF_ent As ixdeZa.LansavanCombo30
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents txtEndCEP_ent As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtNumTel_ent As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents txtEndNom_ent As ixdeZa.LansavanCombo30
+    Friend WithEvents txtNumFax_ent As System.Windows.Forms.TextBox
+    Friend WithEvents txtEndLog_ent As System.Windows.Forms.TextBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents txtCodCgcCpf_cob As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtEMail_cob As System.Windows.Forms.TextBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents txtEndCid_cob As ixdeZa.LansavanCombo30
+    Friend WithEvents txtEndBai_cob As ixdeZa.LansavanCombo30
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents txtEndNum_cob As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,55 @@
+Partial Class frmMatCadNotaVenda
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtCodReg_cob As System.Windows.Forms.TextBox
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents txtRazSoc_cob As System.Windows.Forms.TextBox
+    Friend WithEvents txtEndUF_cob As ixdeZa.LansavanCombo30
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents txtEndCEP_cob As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtNumTel_cob As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents txtEndNom_cob As ixdeZa.LansavanCombo30
+    Friend WithEvents txtNumFax_cob As System.Windows.Forms.TextBox
+    Friend WithEvents txtEndLog_cob As System.Windows.Forms.TextBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents ToolTip_alert As System.Windows.Forms.ToolTip
+    Friend WithEvents cmd_edit_saytotal As System.Windows.Forms.Button
+    Friend WithEvents cmd_delete_item As System.Windows.Forms.Button
+    Friend WithEvents txtColSeq As System.Windows.Forms.Label
+    Friend WithEvents txttra_Fim As System.Windows.Forms.TextBox
+    Friend WithEvents txttra2_Fim As System.Windows.Forms.TextBox
+    Friend WithEvents pnlLinhaScroll As System.Windows.Forms.Panel
+    Friend WithEvents txtColBASIcms As System.Windows.Forms.NumericUpDown
+    Friend WithEvents pnlLinhaFixo As System.Windows.Forms.Panel
+    Friend WithEvents txtColSeqPed As System.Windows.Forms.TextBox
+    Friend WithEvents txtColCodPed As System.Windows.Forms.TextBox
+    Friend WithEvents txtColIVA As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtColFlaBasAlt As System.Windows.Forms.CheckBox
+    Friend WithEvents txtColBtnCST As System.Windows.Forms.Button
+    Friend WithEvents txtColBtnClaFis As System.Windows.Forms.Button
+    Friend WithEvents tabHidden As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents cmdCloseObsCorp As System.Windows.Forms.Button
+    Friend WithEvents cmdCloseDadosAdic As System.Windows.Forms.Button
+    Friend WithEvents cmdCloseFrete As System.Windows.Forms.Button
+    Friend WithEvents lblTipDesc As System.Windows.Forms.Label
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
+    Friend WithEvents txtColICMSOut As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtColICMSEst As System.Windows.Forms.NumericUpDown
+    Friend WithEvents cmdOpenFolder As System.Windows.Forms.Button
+    Friend WithEvents txtvICMSUFOrig As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents CmdScroolLeft As System.Windows.Forms.Button
+    Friend WithEvents CmdScroolRight As System.Windows.Forms.Button
+    Friend WithEvents SayCancelado As System.Windows.Forms.PictureBox
+    Friend WithEvents txtFCPUFDest As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents cmdOpenFolderPDF As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,63 @@
+Partial Class frmMatCadNotaVenda
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents pnlPrincipal As System.Windows.Forms.Panel
+    Friend WithEvents pnlHeaderMain As System.Windows.Forms.Panel
+    Friend WithEvents pnlCodNota As System.Windows.Forms.Panel
+    Friend WithEvents txtCodNotPes As System.Windows.Forms.TextBox
+    Friend WithEvents lblCodigo As System.Windows.Forms.Label
+    Friend WithEvents tabCliente As System.Windows.Forms.TabControl
+    Friend WithEvents Tab_end_fat As System.Windows.Forms.TabPage
+    Friend WithEvents Tab_end_ent As System.Windows.Forms.TabPage
+    Friend WithEvents Tab_end_cob As System.Windows.Forms.TabPage
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents pnlCombo As System.Windows.Forms.Panel
+    Friend WithEvents cboFatura As System.Windows.Forms.ListBox
+    Friend WithEvents pnlSpread_main As System.Windows.Forms.Panel
+    Friend WithEvents pnlTransporte_0 As System.Windows.Forms.Panel
+    Friend WithEvents pnlImposto As System.Windows.Forms.Panel
+    Friend WithEvents pnlNFe As System.Windows.Forms.Panel
+    Friend WithEvents lblgen_2 As System.Windows.Forms.Label
+    Friend WithEvents lblgen_0 As System.Windows.Forms.Label
+    Friend WithEvents lblgen_1 As System.Windows.Forms.Label
+    Friend WithEvents lblgen_3 As System.Windows.Forms.Label
+    Friend WithEvents lblgen_4 As System.Windows.Forms.Label
+    Friend WithEvents lblgen_5 As System.Windows.Forms.Label
+    Friend WithEvents lblgen_14 As System.Windows.Forms.Label
+    Friend WithEvents sayChaveAcesso As System.Windows.Forms.Label
+    Friend WithEvents sayProt As System.Windows.Forms.Label
+    Friend WithEvents saydhRecbto As System.Windows.Forms.Label
+    Friend WithEvents cmdCopyChaveAcesso As System.Windows.Forms.Button
+    Friend WithEvents SayDigValue As System.Windows.Forms.Label
+    Friend WithEvents SayVersaoXML As System.Windows.Forms.Label
+    Friend WithEvents cbotpEmis As System.Windows.Forms.ComboBox
+    Friend WithEvents SayStatus As System.Windows.Forms.Label
+    Friend WithEvents pnlComando As System.Windows.Forms.Panel
+    Friend WithEvents cmdSair As System.Windows.Forms.Button
+    Friend WithEvents cmdAltera As System.Windows.Forms.Button
+    Friend WithEvents cmdAdiciona As System.Windows.Forms.Button
+    Friend WithEvents cmdExcluir As System.Windows.Forms.Button
+    Friend WithEvents cmdTransmite As System.Windows.Forms.Button
+    Friend WithEvents cmdStatusNFe As System.Windows.Forms.Button
+    Friend WithEvents cmdEntEst As System.Windows.Forms.Button
+    Friend WithEvents cmdCCe As System.Windows.Forms.Button
+    Friend WithEvents cmdConsulta As System.Windows.Forms.Button
+    Friend WithEvents cmdCancela As System.Windows.Forms.Button
+    Friend WithEvents cmdOk As System.Windows.Forms.Button
+    Friend WithEvents cmdRecalc As System.Windows.Forms.Button
+    Friend WithEvents pnlObsCorpoNota As System.Windows.Forms.Panel
+    Friend WithEvents txtObsNatCorp As System.Windows.Forms.TextBox
+    Friend WithEvents lblgen_8 As System.Windows.Forms.Label
+    Friend WithEvents txtObsCorpNota As System.Windows.Forms.TextBox
+    Friend WithEvents sayDadosAdic_3 As System.Windows.Forms.Label
+    Friend WithEvents pnlDadosAdic As System.Windows.Forms.Panel
+    Friend WithEvents txtObsNota As System.Windows.Forms.TextBox
+    Friend WithEvents sayDadosAdic_2 As System.Windows.Forms.Label
+    Friend WithEvents txtObsNatOpe As System.Windows.Forms.TextBox
+    Friend WithEvents sayDadosAdic_11 As System.Windows.Forms.Label
+    Friend WithEvents pnlDetalhe As System.Windows.Forms.Panel
+    Friend WithEvents pnlTitulo As System.Windows.Forms.Panel
+    Friend WithEvents lblTitulo As System.Windows.Forms.Label
+    Friend WithEvents cmdEditDet As System.Windows.Forms.Button
+
+End Class

@@ -1,0 +1,55 @@
+Partial Class frmMatCadNotaVenda
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtVlrICMS As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblImp_21 As System.Windows.Forms.Label
+    Friend WithEvents lblgen_9 As System.Windows.Forms.Label
+    Friend WithEvents sayImposto_8 As System.Windows.Forms.Label
+    Friend WithEvents sayImposto_7 As System.Windows.Forms.Label
+    Friend WithEvents sayImposto_29 As System.Windows.Forms.Label
+    Friend WithEvents sayImposto_6 As System.Windows.Forms.Label
+    Friend WithEvents sayImposto_0 As System.Windows.Forms.Label
+    Friend WithEvents sayImposto_2 As System.Windows.Forms.Label
+    Friend WithEvents txtVlrBaseICMSSub As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtVlrICMSSub As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtvICMSUFDest As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtQtdTotal As System.Windows.Forms.NumericUpDown
+    Friend WithEvents sayVlrServico As System.Windows.Forms.NumericUpDown
+    Friend WithEvents sayVlrBruto As System.Windows.Forms.NumericUpDown
+    Friend WithEvents cmdFormICMS As System.Windows.Forms.Button
+    Friend WithEvents cmdFormICMSST As System.Windows.Forms.Button
+    Friend WithEvents txtTotTrib As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtVlrII As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtVlrFrete As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtVlrSeguro As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtVlrOutros As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtVlrDesc As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtVlrIPI As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtVlrISS As System.Windows.Forms.NumericUpDown
+    Friend WithEvents sayVlrTotal As System.Windows.Forms.NumericUpDown
+    Friend WithEvents pnlTransporte_1 As System.Windows.Forms.Panel
+    Friend WithEvents txtFreNom As ixdeZa.LansavanCombo30
+    Friend WithEvents txtCodFre As System.Windows.Forms.TextBox
+    Friend WithEvents sayImposto_10 As System.Windows.Forms.Label
+    Friend WithEvents sayImposto_9 As System.Windows.Forms.Label
+    Friend WithEvents lblDadosAdic As System.Windows.Forms.TextBox
+    Friend WithEvents sayDadosAdic_0 As System.Windows.Forms.Label
+    Friend WithEvents lblObsCorp As System.Windows.Forms.TextBox
+    Friend WithEvents lblgen_11 As System.Windows.Forms.Label
+    Friend WithEvents lblPais As System.Windows.Forms.Label
+    Friend WithEvents pnlSombraMain As System.Windows.Forms.PictureBox
+    Friend WithEvents pnlSombra As System.Windows.Forms.PictureBox
+    Friend WithEvents txtCodCgcCpf As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtNomVend As ixdeZa.LansavanCombo30
+    Friend WithEvents cboTabPreco As System.Windows.Forms.ComboBox
+    Friend WithEvents txtCodVend As System.Windows.Forms.TextBox
+    Friend WithEvents pnlSpread As System.Windows.Forms.Panel
+    Friend WithEvents pnlLinha As System.Windows.Forms.Panel
+    Friend WithEvents txtColFim As System.Windows.Forms.TextBox
+    Friend WithEvents txtColIni As System.Windows.Forms.TextBox
+    Friend WithEvents txtColPerIPI As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtColPerICMS As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtColVlrLiq As System.Windows.Forms.TextBox
+    Friend WithEvents txtColPerDesc As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtColVlrUnitario As System.Windows.Forms.NumericUpDown
+End Class
