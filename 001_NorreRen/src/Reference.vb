@@ -110,7 +110,7 @@ Public Class NFeInutilizacao4
         ' is dropped, and so is any error or cancellation.
         If (Not (Me.nfeInutilizacaoNF4CompletedEvent) Is Nothing) Then
             Dim invokeArgs As System.Web.Services.Protocols.InvokeCompletedEventArgs = CType(arg,System.Web.Services.Protocols.InvokeCompletedEventArgs)
-            RaiseEvent nfeInutilizacaoNF4Completed(Me, New nfeInutilizacaoNFCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState))
+            RaiseEvent nfeInutilizacaoNF4Completed(Me, New nfeInutilizacaoNF4CompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState))
         End If
     End Sub
     

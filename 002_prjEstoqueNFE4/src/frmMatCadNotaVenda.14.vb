@@ -2,8 +2,6 @@ Imports VB = Microsoft.VisualBasic
 Partial Public Class frmMatCadNotaVenda
     Inherits System.Windows.Forms.Form
 
-    Private Const mColBAS As Integer = 12
-
     Private Sub sprItens_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles sprItens.CellClick
 
         If e.RowIndex < 0 Then Exit Sub

@@ -4,12 +4,6 @@ Partial Public Class frmMatCadNotaVenda
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Column indices into sprItens. They must match the grid layout, because only these cells are
-    ''' rewritten per item.
-    ''' </summary>
-    Private Const mColBAS = 12, mColVlrICMS = 13, mColIDS = 14, mColBasST = 18, mColICMST = 19
-
-    ''' <summary>
     ''' Without vFlaInv, spreads the header amounts on the form over the items in proportion to
     ''' their original values and refreshes the grid's tax columns. With vFlaInv, it does the
     ''' reverse and sets the header amounts to the summed original item values.
