@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Runtime.InteropServices
 
 Partial Friend Class ImpFiscal
 

@@ -8,7 +8,7 @@ Imports System.IO
 ''' Option Compare Text makes string =, &lt;&gt; and &gt; in this file ignore case. The parameter
 ''' lookup and the SA and MDF checks rely on it.
 ''' </summary>
-Module modDB
+Public Module modDB
     Public gDbSys As SqlConnection            'Ponteiro para a database SYS   
     Public gDbNFe As SqlConnection            'Ponteiro para a database CmNFe
     ''' <summary>
@@ -317,7 +317,7 @@ Module modDB
         Next
 
     End Sub
-    Public Function gFunMostra(ByVal vQuery As SqlDataReader, ByVal vCampo As Object, ByVal vDefault As Object) As Object
+    Public Function gFunMostra(ByVal vQuery As SqlDataReader, ByVal vCampo As Object, Optional ByVal vDefault As Object = "") As Object
 
         ' NULL yields vDefault. GetOrdinal fails if the column is not in the result.
         If vQuery.IsDBNull(vQuery.GetOrdinal(vCampo)) Then

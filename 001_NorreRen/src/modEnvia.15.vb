@@ -5,6 +5,7 @@ Imports System.Xml.XPath
 Imports System.Security.Cryptography
 Imports System.Security.Cryptography.X509Certificates
 Imports System.Data.SqlClient
+Imports NorreRen.ImpFiscal
 
 Imports Ionic.Zip
 Imports Gma.QrCodeNet.Encoding
@@ -423,7 +424,7 @@ Partial Public Class modEnvia
 
     End Function
 
-    Function gFunFormataCampoImp(ByVal Valor As String, ByVal Comp As Integer, ByVal Tipo As Integer) As String
+    Shared Function gFunFormataCampoImp(ByVal Valor As String, ByVal Comp As Integer, ByVal Tipo As Integer) As String
 
         gFunFormataCampoImp = IIf(VarType(Valor) = vbNull, "", Valor)
         If Len(gFunFormataCampoImp) > Comp Then

@@ -17,7 +17,7 @@ Partial Public Class modEnvia
 #Region "NFe - Receita - Versão 0.1 NT2013"
 
     Sub gFunTransmiteNFE_impostoDevol(ByVal vTipNFe As String, _
-                                        ByRef xmlNFe As Xml.XmlWriter, _
+                                        ByRef xmlNFe As System.Xml.XmlWriter, _
                                         ByRef rsQuery As SqlDataReader)
 
         ' The group is written only when the row has an IPI rate or an IPI value. With neither, no
@@ -49,7 +49,7 @@ Partial Public Class modEnvia
 
     End Sub
 
-    Sub gFunTransmiteNFE_nItem_II(ByRef xmlNFe As Xml.XmlWriter, _
+    Sub gFunTransmiteNFE_nItem_II(ByRef xmlNFe As System.Xml.XmlWriter, _
                                   ByRef rsQuery As SqlDataReader)
 
         xmlNFe.WriteStartElement("II")
@@ -79,7 +79,7 @@ Partial Public Class modEnvia
                                    ByRef vfinNFe As String, _
                                    ByRef vFlaSimples As Boolean, _
                                    ByRef vFlaPisCofins As Boolean, _
-                                   ByRef xmlNFe As Xml.XmlWriter, _
+                                   ByRef xmlNFe As System.Xml.XmlWriter, _
                                    ByRef rsQuery As SqlDataReader)
 
         Dim vVlrTotalPIS As Decimal
@@ -218,7 +218,7 @@ Partial Public Class modEnvia
                                       ByRef vfinNFe As String, _
                                       ByRef vFlaSimples As Boolean, _
                                       ByRef vFlaPisCofins As Boolean, _
-                                      ByRef xmlNFe As Xml.XmlWriter, _
+                                      ByRef xmlNFe As System.Xml.XmlWriter, _
                                       ByRef rsQuery As SqlDataReader)
         Dim vVlrTotalCOFINS As Decimal
 
@@ -350,7 +350,7 @@ Partial Public Class modEnvia
 
     End Sub
 
-    Sub gFunTransmiteNFE_UFDEST(ByRef xmlNFe As Xml.XmlWriter, _
+    Sub gFunTransmiteNFE_UFDEST(ByRef xmlNFe As System.Xml.XmlWriter, _
                                   ByRef rsQuery As SqlDataReader)
 
         ' Every value comes straight from the row. The elements are written in a fixed sequence,

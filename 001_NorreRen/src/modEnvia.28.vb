@@ -28,6 +28,7 @@ Partial Public Class modEnvia
 
         Dim vRect As XRect
 
+        FontesPDF.gSubIniciaFontesPDF()
         vDocumento.Info.Title = "Created with PDFsharp"
 
         Dim vPage As PdfPage = vDocumento.AddPage()
@@ -2167,7 +2168,7 @@ Partial Public Class modEnvia
 
                             ' Semi-transparent black (alpha 96 of 255), 0.5 wide, used for the row
                             ' grid.
-                            vPen = New XPen(System.Drawing.Color.FromArgb(96, 0, 0, 0), 0.5)
+                            vPen = New XPen(XColor.FromArgb(96, 0, 0, 0), 0.5)
                             ' Vertical grid lines run from 0.1 cm above the row to 0.3 cm below
                             ' its bottom, one at each column start from the description on.
                             meLinTopo = meLinY - 0.1 * gCen2Pix_PDF
@@ -2332,7 +2333,7 @@ Partial Public Class modEnvia
                                 meLinY = meLinY + 0.3 * gCen2Pix_PDF
                                 mePrtX1 = mePrtEsq + 0.25 * gCen2Pix_PDF
                                 mePrtX2 = mePrtEsq + 20.1 * gCen2Pix_PDF
-                                Dim vPenSep As New XPen(System.Drawing.Color.FromArgb(96, 0, 0, 0), 0.5)
+                                Dim vPenSep As New XPen(XColor.FromArgb(96, 0, 0, 0), 0.5)
                                 vGraph.DrawLine(vPenSep, mePrtX1, meLinY, mePrtX2, meLinY)
                                 meLinY = meLinY + 0.1 * gCen2Pix_PDF
                             Else
@@ -2466,7 +2467,7 @@ Partial Public Class modEnvia
                                     gfunPrintTexto_PDF(msTexto, vRect, 0, vFonte, XBrushes.Black, "R", vGraph, False)
                                 End If
 
-                                Dim vPenCmp As New XPen(System.Drawing.Color.FromArgb(96, 0, 0, 0), 0.5)
+                                Dim vPenCmp As New XPen(XColor.FromArgb(96, 0, 0, 0), 0.5)
                                 meLinY = meFimY + 0.3 * gCen2Pix_PDF
                                 mePrtX1 = mePrtEsq + 0.25 * gCen2Pix_PDF
                                 mePrtX2 = mePrtEsq + 20.1 * gCen2Pix_PDF

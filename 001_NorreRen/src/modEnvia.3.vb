@@ -369,7 +369,7 @@ Partial Public Class modEnvia
                             If Not xNode_NFe Is Nothing Then
 
                                 If TipoNumero = 4 Then
-                                    chNFe = gFunRetAtribute(xNode_NFe, "Id")
+                                    chNFe = mFunRetAtribute(xNode_NFe, "Id")
                                     ' The infNFe Id is "NFe" followed by the access key, so
                                     ' reading from position 4 keeps only the key.
                                     chNFe = Mid(chNFe, 4)

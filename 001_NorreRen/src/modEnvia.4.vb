@@ -201,7 +201,7 @@ Partial Public Class modEnvia
                     If (Not vNodeXML Is Nothing) Then
 
                         Dim vNomeArq As String
-                        vNomeArq = gFunRetAtribute(vNodeXML, "Id")
+                        vNomeArq = mFunRetAtribute(vNodeXML, "Id")
                         ' This drops the first three characters of Id, e.g. "NFe123" becomes
                         ' "123".
                         vNomeArq = Mid(vNomeArq, 4)

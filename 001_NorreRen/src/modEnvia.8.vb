@@ -111,7 +111,7 @@ Partial Public Class modEnvia
 
         ' The caller's vcUF is ignored, and cOrgao is always written as 91.
         vcUF = "91"
-        Dim xmlw As System.Xml.XmlWriter = Xml.XmlWriter.Create(vPath & "\Temporario\" & vXML, xmlSettings)
+        Dim xmlw As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(vPath & "\Temporario\" & vXML, xmlSettings)
         xmlw.WriteStartElement("evento", "http://www.portalfiscal.inf.br/nfe")
         xmlw.WriteAttributeString("versao", "1.00")
 

@@ -4,6 +4,7 @@ Imports System.Data.SqlClient
 Imports NorreRen.modPrint
 Imports PdfSharp
 Imports PdfSharp.Drawing
+Imports Brushes = PdfSharp.Drawing.XBrushes
 
 Module modPrint_PDF
 
@@ -450,7 +451,7 @@ Module modPrint_PDF
 
         '-----------------------------------------------------------------------------------------
         ' PREPARA CORES
-        vCor = New XPen(Color.FromArgb(255, 0, 0, 0), 0.5)
+        vCor = New XPen(XColor.FromArgb(255, 0, 0, 0), 0.5)
         '-----------------------------------------------------------------------------------------
 
 
@@ -797,14 +798,14 @@ Module modPrint_PDF
             '--------------------------------------------------------------------------
             ' Corte
 
-            Dim cAux3 As Pen
+            Dim cAux3 As XPen
 
-            cAux3 = New Pen(Color.FromArgb(255, 0, 0, 0), 0.5)
-            cAux3.DashStyle = System.Drawing.Drawing2D.DashStyle.Custom
+            cAux3 = New XPen(XColor.FromArgb(255, 0, 0, 0), 0.5)
+            cAux3.DashStyle = XDashStyle.Custom
 
             ' DashPattern values are multiples of the pen width. With a 0.5 pen this gives
             ' 1.5-unit dashes with 2-unit gaps.
-            cAux3.DashPattern = New Single() {3, 4}
+            cAux3.DashPattern = New Double() {3, 4}
 
             ' The dashed cut line sits 0.21 cm below the stub's bottom edge (2.12 cm) and 0.21 cm
             ' above the header frame (2.54 cm).

@@ -62,7 +62,7 @@ Module ModImprime_PDF
    ''' gCen2Pix_PDF, so a script reads back centimetres.
    ''' </summary>
    Private gsPos_PDF As XRect
-   Private gsBrush_PDF As XBrush = Brushes.Black
+   Private gsBrush_PDF As XBrush = XBrushes.Black
    Private gsLinePen_PDF As XPen = New XPen(XColor.FromArgb(255, 0, 0, 0), 1)
    Private gsFontStyle_PDF As XFontStyle
 
@@ -237,6 +237,7 @@ Module ModImprime_PDF
       'Classe do PDF
       'Create a new PDF document
       Dim vDocumento As New PdfDocument
+      NorreRen.FontesPDF.gSubIniciaFontesPDF()
       vDocumento.Info.Title = "Created with PDFsharp"
 
       'Verifica os status iniciais da configuraçao e verifica se existe uma chamda para o recordset
@@ -425,6 +426,7 @@ Module ModImprime_PDF
       'Classe do PDF
       Dim vSavDialog As New SaveFileDialog
       Dim vDocumento As New PdfDocument
+      NorreRen.FontesPDF.gSubIniciaFontesPDF()
       Dim mNomDest As String
       Dim flaOrienta As Boolean
       Dim flaResolu As Boolean
@@ -839,10 +841,10 @@ Module ModImprime_PDF
       Dim mFuncao_wrk As Object
 
       'Testa se a funçao comeca com aspas. Neste caso o seu sistema retorna a propria funçao
-      If Mid$(Trim(mFuncao), 1, 1) = Chr$(34) Then
+      If Mid$(Trim(mFuncao), 1, 1) = Chr(34) Then
          mParam = Mid$(Trim(mFuncao), 2)
          If Len(mParam) Then
-            If Mid$(mParam, Len(mParam), 1) = Chr$(34) Then
+            If Mid$(mParam, Len(mParam), 1) = Chr(34) Then
                'Retira a ultima aspas se existir
                mParam = Mid$(mParam, 1, Len(mParam) - 1)
             End If
@@ -1752,7 +1754,7 @@ Module ModImprime_PDF
             Dim pFont As New XFont(mFont, gsFont_size, gsFontStyle_PDF)
             ' A font that PDFsharp resolves to a different name is not taken, and the previous
             ' font stays.
-            If pFont.Name = mFont Then
+            If pFont.Name2 = mFont Then
                gsFont_name = mFont
             End If
 
@@ -2692,10 +2694,10 @@ Module ModImprime_PDF
       Dim mParametro As Object
       Dim vGraf As XGraphics
 
-      If Mid$(Trim(mFuncao), 1, 1) = Chr$(34) Then
+      If Mid$(Trim(mFuncao), 1, 1) = Chr(34) Then
          mParametro = Mid$(Trim(mFuncao), 2)
          If Len(mParametro) Then
-            If Mid$(mParametro, Len(mParametro), 1) = Chr$(34) Then
+            If Mid$(mParametro, Len(mParametro), 1) = Chr(34) Then
                'Retira a ultima aspas se existir
                mParametro = Mid$(mParametro, 1, Len(mParametro) - 1)
             End If

@@ -32,6 +32,7 @@ Public Class frmDBName
         cmdCancela.Image = My.Resources.btn_cancel_16
         cmdOK.Image = My.Resources.btn_ok_16
 
+        txtServer.Items.Clear()
         ls_Buffer = Space(255)
         li_Tamanho = GetPrivateProfileString("DataBase", "Servers", "", ls_Buffer, Len(ls_Buffer), My.Application.Info.DirectoryPath & "\" & My.Application.Info.Title & ".ini")
         If li_Tamanho > 0 Then

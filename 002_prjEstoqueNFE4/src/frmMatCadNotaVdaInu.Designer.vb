@@ -46,7 +46,7 @@ Partial Class frmMatCadNotaVdaInu
         Me.PnlComando.Controls.Add(Me.BotOK)
         Me.PnlComando.Controls.Add(Me.BotCancela)
         Me.PnlComando.Dock = System.Windows.Forms.DockStyle.Bottom
-        Me.PnlComando.Location = New System.Drawing.Point(0, 198)
+        Me.PnlComando.Location = New System.Drawing.Point(0, 212)
         Me.PnlComando.Name = "PnlComando"
         Me.PnlComando.Size = New System.Drawing.Size(420, 50)
         Me.PnlComando.TabIndex = 56
@@ -202,7 +202,7 @@ Partial Class frmMatCadNotaVdaInu
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.BotCancela
-        Me.ClientSize = New System.Drawing.Size(420, 248)
+        Me.ClientSize = New System.Drawing.Size(420, 262)
         Me.ControlBox = False
         Me.Controls.Add(Me.txtMotivo)
         Me.Controls.Add(Me.Label6)

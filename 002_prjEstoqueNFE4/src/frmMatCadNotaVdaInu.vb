@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' Input for voiding a range of NF-e numbers (inutilização). frmMainNFE reads txtAno, txtModelo,
 ''' txtSerie, txtNFIni, txtNFFim and txtMotivo after ShowDialog unless mnCancel is True.
@@ -9,7 +7,7 @@ Public Class frmMatCadNotaVdaInu
     Public mnCancel As Boolean
 
     Private Sub frmMatCadNotaVdaInu_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim lrsEmp As SqlDataReader = Nothing
+        Dim lrsEmp As SqlClient.SqlDataReader = Nothing
 
         BotOK.Image = My.Resources.btn_ok_16
         BotCancela.Image = My.Resources.btn_cancel_16
@@ -19,7 +17,7 @@ Public Class frmMatCadNotaVdaInu
         txtAno.Text = Format(Now, "yy")
         txtModelo.Text = "55"
         Try
-            Dim lcCmd As New SqlCommand("SELECT CodSerie FROM SysEmpresa WHERE SeqReg = @SeqReg", gdbsys)
+            Dim lcCmd As New SqlClient.SqlCommand("SELECT CodSerie FROM SysEmpresa WHERE SeqReg = @SeqReg", gdbsys)
             lcCmd.Parameters.AddWithValue("@SeqReg", gnSeqEmp)
             lrsEmp = lcCmd.ExecuteReader()
             If lrsEmp.Read Then

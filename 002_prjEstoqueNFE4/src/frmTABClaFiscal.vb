@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' Registration of a fiscal class (SysClasFiscal), opened by the generic list frmTALGenerico
 ''' through ShowListaForm: the list sets mnFormLista and mnChamadoPelaLista, calls gSubMostraTela
@@ -25,7 +23,7 @@ Public Class frmTABClaFiscal
     ''' An empty code prepares a new class; any other code loads that class for editing.
     ''' </summary>
     Public Sub gSubMostraTela(ByVal vCodigo As String)
-        Dim dbsPos As SqlDataReader = Nothing
+        Dim dbsPos As SqlClient.SqlDataReader = Nothing
 
         txtCodClas.Text = ""
         txtCodClasExt.Text = ""
@@ -44,7 +42,7 @@ Public Class frmTABClaFiscal
             mnCodClas = ""
         Else
             Try
-                Dim lcCmd As New SqlCommand("SELECT * FROM SysClasFiscal WHERE CodClas = @CodClas", gdbsys)
+                Dim lcCmd As New SqlClient.SqlCommand("SELECT * FROM SysClasFiscal WHERE CodClas = @CodClas", gdbsys)
                 lcCmd.Parameters.AddWithValue("@CodClas", Trim(vCodigo))
                 dbsPos = lcCmd.ExecuteReader()
                 If dbsPos.Read Then
@@ -80,7 +78,7 @@ Public Class frmTABClaFiscal
 
     Private Sub BotOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         Dim SQL As String
-        Dim lcCmd As SqlCommand
+        Dim lcCmd As SqlClient.SqlCommand
 
         If Trim(txtCodClas.Text) = "" Then
             MsgBox("Codigo invalido")
@@ -90,7 +88,7 @@ Public Class frmTABClaFiscal
         Try
             If (mnAddRec = -1) Then
                 ' A duplicate code shows a message and keeps the form open with nothing written.
-                lcCmd = New SqlCommand("SELECT count(*) FROM SysClasFiscal WHERE CodClas = @CodClas", gdbsys)
+                lcCmd = New SqlClient.SqlCommand("SELECT count(*) FROM SysClasFiscal WHERE CodClas = @CodClas", gdbsys)
                 lcCmd.Parameters.AddWithValue("@CodClas", Trim(txtCodClas.Text))
                 If lcCmd.ExecuteScalar() > 0 Then
                     MsgBox("Código já existente")
@@ -106,7 +104,7 @@ Public Class frmTABClaFiscal
             End If
 
             If SQL <> "" Then
-                lcCmd = New SqlCommand(SQL, gdbsys)
+                lcCmd = New SqlClient.SqlCommand(SQL, gdbsys)
                 lcCmd.Parameters.AddWithValue("@CodClas", Trim(txtCodClas.Text))
                 lcCmd.Parameters.AddWithValue("@CodClasExt", Trim(txtCodClasExt.Text))
                 lcCmd.Parameters.AddWithValue("@Comp", Trim(txtComp.Text))

@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' Company registration (SysEmpresa): names, CNPJ, IE, tax regime, address, NF-e series and next
 ''' number, and the licence key (ChaveProd). frmMainNFE calls gSubMostraTela(SeqReg), shows the
@@ -17,7 +15,7 @@ Public Class frmTABEmpresa
     ''' Loads company vSeqReg into the fields.
     ''' </summary>
     Public Sub gSubMostraTela(ByVal vSeqReg As Integer)
-        Dim dbsPos As SqlDataReader = Nothing
+        Dim dbsPos As SqlClient.SqlDataReader = Nothing
 
         mnSeqReg = vSeqReg
         mnCancel = True
@@ -31,7 +29,7 @@ Public Class frmTABEmpresa
         cboCodCRT.SelectedIndex = 2
 
         Try
-            Dim lcCmd As New SqlCommand("SELECT * FROM SysEmpresa WHERE SeqReg = @SeqReg", gdbsys)
+            Dim lcCmd As New SqlClient.SqlCommand("SELECT * FROM SysEmpresa WHERE SeqReg = @SeqReg", gdbsys)
             lcCmd.Parameters.AddWithValue("@SeqReg", vSeqReg)
             dbsPos = lcCmd.ExecuteReader()
             If dbsPos.Read Then
@@ -99,7 +97,7 @@ Public Class frmTABEmpresa
         SQL = SQL & "WHERE "
         SQL = SQL & "   SeqReg = @SeqReg "
         Try
-            Dim lcCmd As New SqlCommand(SQL, gdbsys)
+            Dim lcCmd As New SqlClient.SqlCommand(SQL, gdbsys)
             lcCmd.Parameters.AddWithValue("@NomEmp", Trim(txtNomEmp.Text))
             lcCmd.Parameters.AddWithValue("@RazSoc", Trim(txtRazSoc.Text))
             lcCmd.Parameters.AddWithValue("@DocCGC", txtDocCGC.Text)

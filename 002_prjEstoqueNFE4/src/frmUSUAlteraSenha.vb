@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' Changes the password of the logged-in SQL Server login with sp_password, then puts the new
 ''' password into the session (gsSenhaUsuario and the connection strings built from it).
@@ -27,7 +25,7 @@ Public Class frmUSUAlteraSenha
     End Sub
 
     Private Sub BotOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BotOK.Click
-        Dim lcCmd As SqlCommand
+        Dim lcCmd As SqlClient.SqlCommand
 
         If txtSenhaAtual.Text <> gsSenhaUsuario Then
             MsgBox("Senha atual não confere")
@@ -42,7 +40,7 @@ Public Class frmUSUAlteraSenha
 
         ' Without @loginame sp_password changes the password of the current login.
         Try
-            lcCmd = New SqlCommand("EXEC sp_password @old, @new", gdbsys)
+            lcCmd = New SqlClient.SqlCommand("EXEC sp_password @old, @new", gdbsys)
             lcCmd.Parameters.AddWithValue("@old", txtSenhaAtual.Text)
             lcCmd.Parameters.AddWithValue("@new", txtSenhaNova.Text)
             lcCmd.ExecuteNonQuery()

@@ -1,6 +1,6 @@
 ' Stands in for Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6 (Printer, Printers):
-' only the members the coupon printing calls. What is printed is kept page by page and sent to
-' the printer through System.Drawing.Printing at EndDoc, as the VB6 Printer object does.
+' only the members the coupon printing calls. What is printed is kept page by page (in points) and
+' sent to the printer through System.Drawing.Printing at EndDoc, as the VB6 Printer object does.
 
 Public Module VB6
 
@@ -53,7 +53,7 @@ Public Module VB6
     ''' </summary>
     Public Class Printer
 
-        ' Um texto ou uma imagem da página, em milímetros
+        ' Um texto ou uma imagem da página, em pontos
         Private Class mItem
             Public Texto As String
             Public Fonte As Font
@@ -64,7 +64,7 @@ Public Module VB6
         Private ReadOnly mPaginas As New List(Of List(Of mItem))
         Private ReadOnly mDeviceName As String
         Private mAlturaPagina As Single = -1
-        Private mPosX, mPosY As Single   ' em milímetros
+        Private mPosX, mPosY As Single   ' em pontos
 
         Public Property DocumentName As String = "document"
         Public Property ScaleMode As Integer = 1
@@ -90,19 +90,19 @@ Public Module VB6
 
         Public Property CurrentX As Single
             Get
-                Return mPosX / mFunMMPorUnidade()
+                Return mPosX / mFunEscala()
             End Get
             Set(ByVal value As Single)
-                mPosX = value * mFunMMPorUnidade()
+                mPosX = value * mFunEscala()
             End Set
         End Property
 
         Public Property CurrentY As Single
             Get
-                Return mPosY / mFunMMPorUnidade()
+                Return mPosY / mFunEscala()
             End Get
             Set(ByVal value As Single)
-                mPosY = value * mFunMMPorUnidade()
+                mPosY = value * mFunEscala()
             End Set
         End Property
 
@@ -112,21 +112,8 @@ Public Module VB6
         Public Sub Print(ByVal ParamArray vArgs() As Object)
             Dim vFonte As Font = mFunFonte()
             mSubEscreve(String.Concat(vArgs), vFonte)
-            mPosY += vFonte.GetHeight(25.4F)
+            mPosY += vFonte.GetHeight(72)
             mPosX = 0
-        End Sub
-
-        ''' <summary>
-        ''' Writes the arguments at CurrentX, CurrentY and leaves CurrentX after them.
-        ''' </summary>
-        Public Sub Write(ByVal ParamArray vArgs() As Object)
-            Dim vTexto As String = String.Concat(vArgs)
-            Dim vFonte As Font = mFunFonte()
-            mSubEscreve(vTexto, vFonte)
-            Using vBmp As New Bitmap(1, 1), vGr As Graphics = Graphics.FromImage(vBmp)
-                vGr.PageUnit = GraphicsUnit.Millimeter
-                mPosX += vGr.MeasureString(vTexto, vFonte, PointF.Empty, StringFormat.GenericTypographic).Width
-            End Using
         End Sub
 
         ''' <summary>
@@ -136,17 +123,20 @@ Public Module VB6
         Public Sub PaintPicture(ByVal vImagem As Image, ByVal x1 As Single, ByVal y1 As Single, _
                                 Optional ByVal width1 As Object = Nothing, Optional ByVal height1 As Object = Nothing)
             Dim vItem As New mItem
-            Dim vEscala As Single = mFunMMPorUnidade()
+            Dim vEscala As Single = mFunEscala()
             vItem.Imagem = CType(vImagem.Clone, Image)
             vItem.X = x1 * vEscala
             vItem.Y = y1 * vEscala
+            ' Mono gives a new Bitmap no resolution; the screen's 96 dpi is what .NET gives it
+            Dim vDpiX As Single = If(vImagem.HorizontalResolution > 0, vImagem.HorizontalResolution, 96)
+            Dim vDpiY As Single = If(vImagem.VerticalResolution > 0, vImagem.VerticalResolution, 96)
             If width1 Is Nothing Then
-                vItem.Largura = vImagem.Width / vImagem.HorizontalResolution * 25.4F
+                vItem.Largura = vImagem.Width / vDpiX * 72
             Else
                 vItem.Largura = CSng(width1) * vEscala
             End If
             If height1 Is Nothing Then
-                vItem.Altura = vImagem.Height / vImagem.VerticalResolution * 25.4F
+                vItem.Altura = vImagem.Height / vDpiY * 72
             Else
                 vItem.Altura = CSng(height1) * vEscala
             End If
@@ -170,7 +160,10 @@ Public Module VB6
                 If mDeviceName <> "" Then vDoc.PrinterSettings.PrinterName = mDeviceName
                 AddHandler vDoc.PrintPage, _
                     Sub(sender As Object, e As PrintPageEventArgs)
-                        e.Graphics.PageUnit = GraphicsUnit.Millimeter
+                        ' Em pontos: o Mono posiciona o texto em pontos qualquer que seja a unidade
+                        e.Graphics.PageUnit = GraphicsUnit.Point
+                        ' Sem suavizar, como o StretchBlt do VB6: barras e QR ficam nítidos
+                        e.Graphics.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
                         For Each vItem As mItem In vPaginas(vInd)
                             If vItem.Imagem IsNot Nothing Then
                                 e.Graphics.DrawImage(vItem.Imagem, vItem.X, vItem.Y, vItem.Largura, vItem.Altura)
@@ -190,13 +183,15 @@ Public Module VB6
                 Try
                     Dim vConf As New PrinterSettings
                     If mDeviceName <> "" Then vConf.PrinterName = mDeviceName
-                    mAlturaPagina = vConf.DefaultPageSettings.PrintableArea.Height * 0.254F
+                    ' Mono gives no printable area; its page then starts at the paper's edge
+                    mAlturaPagina = vConf.DefaultPageSettings.PrintableArea.Height * 0.72F
+                    If mAlturaPagina <= 0 Then mAlturaPagina = vConf.DefaultPageSettings.PaperSize.Height * 0.72F
                 Catch
                     mAlturaPagina = 0
                 End Try
             End If
             If mAlturaPagina > 0 AndAlso mPaginas(mPaginas.Count - 1).Count > 0 _
-               AndAlso mPosY + vFonte.GetHeight(25.4F) > mAlturaPagina Then
+               AndAlso mPosY + vFonte.GetHeight(72) > mAlturaPagina Then
                 mPaginas.Add(New List(Of mItem))
                 mPosY = 0
             End If
@@ -216,14 +211,15 @@ Public Module VB6
             Return New Font(FontName, FontSize, vEstilo, GraphicsUnit.Point)
         End Function
 
-        Private Function mFunMMPorUnidade() As Single
+        ' Pontos por unidade de ScaleMode
+        Private Function mFunEscala() As Single
             Select Case ScaleMode
-                Case 2 : Return 25.4F / 72
-                Case 3 : Return 25.4F / 96
-                Case 5 : Return 25.4F
-                Case 6 : Return 1
-                Case 7 : Return 10
-                Case Else : Return 25.4F / 1440
+                Case 2 : Return 1
+                Case 3 : Return 72.0F / 96
+                Case 5 : Return 72
+                Case 6 : Return 72 / 25.4F
+                Case 7 : Return 720 / 25.4F
+                Case Else : Return 1.0F / 20
             End Select
         End Function
     End Class
