@@ -1,0 +1,27 @@
+#!/bin/bash
+# Starts the program under Mono with its stand-ins: builds if needed, starts the SQL Server stand-in,
+# writes the settings that point at this machine when they are missing, then runs the exe.
+#   SQL_PORT (default 14330), SA_PASSWORD (default: the password the login screen proposes at the first run),
+#   DATA_DIR (default ./data: the stand-in's databases)
+set -e
+cd "$(dirname "$0")"
+ROOT=$PWD
+export MONO_IOMAP=all
+SQL_PORT=${SQL_PORT:-14330}
+SA_PASSWORD=${SA_PASSWORD:-<DEFAULT_PASSWORD>}
+DATA_DIR=${DATA_DIR:-$ROOT/data}
+BIN=002_prjEstoqueNFE4/src/bin/Debug/net48
+[ -f $BIN/prjEstoqueNFE4.exe ] || dotnet build prjEstoqueNFE4.sln -c Debug -nologo -v:q
+[ -f stubs/SqlServer/bin/SqlServer.dll ] || dotnet build stubs/SqlServer/SqlServer.vbproj -c Release -nologo -v:q
+mkdir -p "$DATA_DIR"
+if ! (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null; then
+  dotnet stubs/SqlServer/bin/SqlServer.dll --port $SQL_PORT --data "$DATA_DIR" --script "$ROOT/$BIN/Banco/CriaBase.sql" \
+    --sa-password "$SA_PASSWORD" --log "$DATA_DIR/sqlserver.log" >> "$DATA_DIR/sqlserver.out" 2>&1 &
+  SQLPID=$!
+  trap 'kill $SQLPID 2>/dev/null' EXIT
+  for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null && break; sleep 0.2; done
+fi
+INI=$BIN/prjEstoqueNFE4.ini
+[ -f $INI ] || printf '[DataBase]\r\nServer=127.0.0.1,%s\r\nCatalogo=127.0.0.1,%s\r\n' $SQL_PORT $SQL_PORT > $INI
+cd $BIN
+mono prjEstoqueNFE4.exe "$@"
