@@ -7,7 +7,7 @@ Imports System.Drawing.Printing
 ''' The script reading, the parameters, the declares, the filter dialog and the record sets are
 ''' the shared routines of modImprime (gNumFil = 0 means the script is in mQueryCmd, otherwise it
 ''' is the open file gNumFil). Each PrintPage draws one page: the page graphics are kept in gGraf
-''' with the point as unit, so the script's centimetres convert with the same factor the PDF uses
+''' with the point as world unit, so the script's centimetres convert with the same factor the PDF uses
 ''' (72 / 2.54 points per centimetre) and every position matches the PDF output.
 ''' </summary>
 Module ModImprime_PRT
@@ -375,10 +375,7 @@ Module ModImprime_PRT
 
       e.HasMorePages = False
       gHasMorePages = False
-      gGraf = e.Graphics
-      gGraf.PageUnit = GraphicsUnit.Point
-      ' PageBounds are in hundredths of an inch.
-      gPageHeight = e.PageBounds.Height * 72 / 100
+      mSubPreparaPagina(e)
 
       If UBound(mmPrintLinha) > 0 And mmPrintLinha_Acao = "mSubInterpImpressaoGrid" Then
          mSubPrintHeader()
@@ -489,11 +486,27 @@ Module ModImprime_PRT
    End Function
 
 
+   ''' <summary>
+   ''' Takes the page's graphics with the point as world unit (a scale from the device
+   ''' resolution, which every GDI+ implementation applies to text as well as to lines) and its
+   ''' height in points (PageBounds are in hundredths of an inch).
+   ''' </summary>
+   Private Sub mSubPreparaPagina(ByVal e As PrintPageEventArgs)
+      gGraf = e.Graphics
+      gGraf.PageUnit = GraphicsUnit.Pixel
+      gGraf.ResetTransform()
+      gGraf.ScaleTransform(gGraf.DpiX / 72, gGraf.DpiY / 72)
+      gPageHeight = e.PageBounds.Height * 72 / 100
+   End Sub
+
    '*****************************************************************************
    ' Texto
    '*****************************************************************************
+   ''' <summary>
+   ''' The current font, sized in world units (points).
+   ''' </summary>
    Private Function mFunFonte() As Font
-      Return New Font(gsFont_name, gsFont_size, gsFontStyle, GraphicsUnit.Point)
+      Return New Font(gsFont_name, gsFont_size, gsFontStyle, GraphicsUnit.Pixel)
    End Function
 
    ''' <summary>
@@ -516,7 +529,7 @@ Module ModImprime_PRT
    ''' </summary>
    Private Sub mSubEscreve(ByVal vTexto As String)
       Using f As Font = mFunFonte(), vFmt As StringFormat = mFunFormato()
-         Dim vAscent As Single = f.SizeInPoints * f.FontFamily.GetCellAscent(f.Style) / f.FontFamily.GetEmHeight(f.Style)
+         Dim vAscent As Single = f.Size * f.FontFamily.GetCellAscent(f.Style) / f.FontFamily.GetEmHeight(f.Style)
          gGraf.DrawString(vTexto, f, gsBrush, gsPos.X, gsPos.Y - vAscent, vFmt)
       End Using
    End Sub
@@ -1457,9 +1470,7 @@ Module ModImprime_PRT
    ''' its commands run.
    ''' </summary>
    Private Sub mSubPrintLabelPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
-      gGraf = e.Graphics
-      gGraf.PageUnit = GraphicsUnit.Point
-      gPageHeight = e.PageBounds.Height * 72 / 100
+      mSubPreparaPagina(e)
 
       For vLin As Integer = 1 To gLabQtdLin
          For vCol As Integer = 1 To gLabQtdCol

@@ -190,7 +190,7 @@ Partial Public Class frmMainNFE
         ' The registry key comes from the current working directory, not the install folder used
         ' for the backup setting.
         sRegEmp = gFunGetPath(System.Environment.CurrentDirectory)
-        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\TorleTec\" + sRegEmp, "cert", "")
+        NorreRen.modGL.gFunGravaRegistro("cert", "", gnSeqEmp)
 
     End Sub
     Private Sub mnuMovLimNFe_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMovLimNFe.Click

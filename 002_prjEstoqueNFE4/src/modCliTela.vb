@@ -50,7 +50,7 @@ Module modCliTela
             ' CNPJ/CPF boxes take the dynamic CNPJ/CPF mask; the others keep their own.
             gSubSetValor_masked(vCtl, vValor & "", InStr(vCtl.Name, "CgcCpf") > 0 Or (vCtl.Name = "txtCodCli" And gParCodigoClienteCGC))
         ElseIf TypeOf vCtl Is NumericUpDown Then
-            CType(vCtl, NumericUpDown).Value = Val(vValor & "")
+            CType(vCtl, NumericUpDown).Value = IIf(IsNumeric(vValor) And Not TypeOf vValor Is String, vValor, Val(vValor & ""))
         ElseIf TypeOf vCtl Is ComboBox Then
             CType(vCtl, ComboBox).SelectedIndex = IIf(Val(vValor & "") < CType(vCtl, ComboBox).Items.Count, Val(vValor & ""), -1)
         ElseIf TypeOf vCtl Is CheckBox Then
@@ -172,7 +172,7 @@ Module modCliTela
         Dim cn As SqlConnection
         Dim rs As SqlDataReader
         Dim vCtl As Control
-        Dim vOld As String
+        Dim vOld As Object
         Dim vNew As String
         Dim vCodDoc As String
         Dim vDescr As String
@@ -198,7 +198,9 @@ Module modCliTela
             For i = 0 To UBound(mCamposCliente, 1)
                 vCtl = mFunControle(vForm, mCamposCliente(i, 0))
                 If vCtl IsNot Nothing Then
-                    vOld = Trim(gFunMostra(rs, mCamposCliente(i, 1), "") & "")
+                    vOld = gFunMostra(rs, mCamposCliente(i, 1), "")
+                    ' Stored numbers are written as Str writes the control's, with a point.
+                    vOld = Trim(IIf(IsNumeric(vOld) And Not TypeOf vOld Is String, Str(vOld), vOld & ""))
                     vNew = mFunPegaValor(vCtl)
                     ' Numbers compare by value, so 10 and 10.00 are the same.
                     If IIf(IsNumeric(vOld) And IsNumeric(vNew) And (TypeOf vCtl Is NumericUpDown Or TypeOf vCtl Is ComboBox Or TypeOf vCtl Is CheckBox), Val(vOld) <> Val(vNew), vOld <> vNew) Then
