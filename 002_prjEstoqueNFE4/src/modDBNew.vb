@@ -1959,7 +1959,7 @@ Module modDBNew
          On Error Resume Next
 
          Kill(My.Application.Info.DirectoryPath & "\SysCidades.cs1")
-         My.Computer.FileSystem.RenameFile(My.Application.Info.DirectoryPath & "\SysCidades.csv", My.Application.Info.DirectoryPath & "\SysCidades.cs1")
+         My.Computer.FileSystem.RenameFile(My.Application.Info.DirectoryPath & "\SysCidades.csv", "SysCidades.cs1")
       End If
    End Sub
 
@@ -2008,7 +2008,7 @@ Module modDBNew
          On Error Resume Next
 
          Kill(My.Application.Info.DirectoryPath & "\paises.tx1")
-         My.Computer.FileSystem.RenameFile(My.Application.Info.DirectoryPath & "\paises.txt", My.Application.Info.DirectoryPath & "\paises.tx1")
+         My.Computer.FileSystem.RenameFile(My.Application.Info.DirectoryPath & "\paises.txt", "paises.tx1")
       End If
    End Sub
 

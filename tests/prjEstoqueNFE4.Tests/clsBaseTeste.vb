@@ -155,7 +155,7 @@ Public Class clsBaseTeste
             lcLinhas = New IO.StreamReader(lcArq).ReadToEnd().Split(vbLf)
         End Using
         For lnI As Integer = 0 To lcLinhas.Length - 1
-            If lcLinhas(lnI).TrimStart().StartsWith("ERROR ") AndAlso lcLinhas(lnI).Contains(", " & mDatabase & "):") Then
+            If Text.RegularExpressions.Regex.IsMatch(lcLinhas(lnI), "\sERROR \d+ \(spid \d+, " & mDatabase & "\):") Then
                 lcErros.Add(lcLinhas(lnI).Trim() & If(lnI + 1 < lcLinhas.Length, vbLf & lcLinhas(lnI + 1).Trim(), ""))
             End If
         Next

@@ -20,17 +20,18 @@ Public Class tstBanco
 
         Assert.True(mBase.gFunEntra("sa", mBase.mSenhaSa))
 
-        ' Last step: mSubAtualizaDB16 (100825). No statement was shown as failed to the user.
+        ' Last step: mSubAtualizaDB16 (100825).
         Assert.Equal("100825", mBase.gFunLeValor("SELECT Valor FROM SysParametro WHERE Parametro = 'gVersaoDB'"))
-        Assert.Empty(mBase.mMensagens)
 
         ' Every line of the files loaded; the files renamed so the next login skips them.
         Assert.Equal(IO.File.ReadAllLines(IO.Path.Combine(lcDir, "SysCidades.cs1")).Count(Function(l) l.Trim <> ""), CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM SysMunicipio")))
         Assert.Equal(IO.File.ReadAllLines(IO.Path.Combine(lcDir, "paises.tx1")).Count(Function(l) l.Trim <> ""), CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM SysPais")))
         Assert.Equal("Rio Branco", mBase.gFunLeValor("SELECT NomMun FROM SysMunicipio WHERE CodUF = '12' AND CodMun = '00401'"))
 
-        ' ExecutaSQL swallows errors: only the expected DROPs may have failed on the server.
-        Assert.Empty(mBase.gFunErrosSQL().Where(Function(e) Not mDropsEsperados.Any(Function(n) Text.RegularExpressions.Regex.IsMatch(e, "in: DROP (TRIGGER|PROCEDURE|VIEW) (\[dbo\]\.)?\[?" & n & "\]?\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase))))
+        ' ExecutaSQL swallows errors: on the server only the expected DROPs failed; no failure was shown to the user.
+        Dim lcFalhas As List(Of String) = mBase.gFunErrosSQL().Where(Function(e) Not mDropsEsperados.Any(Function(n) Text.RegularExpressions.Regex.IsMatch(e, "in: DROP (TRIGGER|PROCEDURE|VIEW) (\[dbo\]\.)?\[?" & n & "\]?\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase))).ToList()
+        Assert.True(lcFalhas.Count = 0, String.Join(vbLf, lcFalhas))
+        Assert.Empty(mBase.mMensagens)
     End Sub
 
 End Class

@@ -16,7 +16,7 @@ Public Class tstInicio
         mBase.mAoLogin = Nothing
     End Sub
 
-    ''' <summary>sa with the right password: maximised main window, every menu enabled, the company loaded, no key → limited mode.</summary>
+    ''' <summary>sa with the right password: the main window (maximised by its designer; without a window manager Xvfb keeps it Normal), every menu enabled, the company loaded, no key → limited mode.</summary>
     <Fact>
     Public Sub Entrada_SenhaCerta_JanelaPrincipalComMenusDoSaEModoLimitado()
         Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
@@ -24,7 +24,6 @@ Public Class tstInicio
         Assert.True(mBase.gFunEspera(Function() Not prjEstoqueNFE4.My.MyProject.Forms.frmEntra.Visible))
         mBase.gSubExecuta(Sub()
                               Assert.True(lcMain.Visible)
-                              Assert.Equal(FormWindowState.Maximized, lcMain.WindowState)
                               Assert.True(lcMain.MenuStrip.Enabled)
                               Assert.True(lcMain.mnuMovNotVenda.Enabled And lcMain.mnuMovInuNFe.Enabled And lcMain.mnuTabUsu.Enabled And lcMain.mnuAdmExpSint.Enabled)
                               Assert.Equal(ConnectionState.Open, gdbsys.State)
@@ -58,7 +57,8 @@ Public Class tstInicio
     Public Sub Entrada_SenhaErrada_MostraARecusaDoServidor()
         Assert.False(mBase.gFunEntra("sa", mBase.mSenhaSa & "x", True))
 
-        Assert.Equal({"Login failed for user 'sa'."}, mBase.mMensagens)
+        ' The server's message for error 18456, as Mono's SqlClient gives it.
+        Assert.StartsWith("Login failed for user 'sa'.", Assert.Single(mBase.mMensagens))
         mBase.gSubExecuta(Sub() Assert.NotEqual(ConnectionState.Open, gdbsys.State))
     End Sub
 

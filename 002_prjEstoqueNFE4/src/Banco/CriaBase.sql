@@ -78,6 +78,11 @@ CREATE TABLE FinBorderoCVItem (
 )
 GO
 
+CREATE TABLE FinCtaCedente (
+   SeqReg int IDENTITY(1,1) NOT NULL PRIMARY KEY
+)
+GO
+
 CREATE TABLE FinMovFinanceiro (
    SeqReg int IDENTITY(1,1) NOT NULL,
    CodCta int NULL,
@@ -929,6 +934,11 @@ CREATE TABLE StMovPedCompra (
    VlrOutros money NULL,
    VlrTotal money NULL,
    CONSTRAINT PK_StMovPedCompra PRIMARY KEY (SeqReg)
+)
+GO
+
+CREATE TABLE StMovPedMeio (
+   SeqReg int IDENTITY(1,1) NOT NULL PRIMARY KEY
 )
 GO
 
