@@ -145,8 +145,8 @@ Partial Public Class frmMainNFE
         ' screen.
         Try
             Dim oForm As Form
-            For Each oForm In My.Application.OpenForms
-                oForm.Close()
+            For Each oForm In My.Application.OpenForms.Cast(Of Form).ToArray()
+                If oForm IsNot Me Then oForm.Close()
             Next
         Catch sExcept
             'erro ao tentar fechar todas as telas
@@ -173,6 +173,7 @@ Partial Public Class frmMainNFE
 
         ' Rebuilds the menu for the user who just logged in.
         gSubCarregaMenu()
+        mSubCarregaListagem()
 
     End Sub
 

@@ -1886,6 +1886,13 @@ vErro:
 
     End Sub
 
+    ' MultiSelect = False: Mono's grid keeps earlier rows selected when code selects a row, so keep only the last one
+    Private Sub dbGrid1_SelectionChanged(sender As Object, e As EventArgs) Handles dbGrid1.SelectionChanged
+        While dbGrid1.SelectedRows.Count > 1
+            dbGrid1.SelectedRows(dbGrid1.SelectedRows.Count - 1).Selected = False
+        End While
+    End Sub
+
     Private Sub LansavanCombo30_MarginChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MarginChanged
         txt_LansavanCombo_pesquisa.Margin = Me.Margin
     End Sub
