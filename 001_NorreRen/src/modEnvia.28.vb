@@ -1190,7 +1190,7 @@ Partial Public Class modEnvia
                         vRect.X = mePrtEsq + 12.32 * gCen2Pix_PDF
                         gfunPrintTexto_PDF(msTexto, vRect, 8.14 * gCen2Pix_PDF, vFonte, XBrushes.Black, "C", vGraph, False)
 
-                        msTexto = gFunMostra(rsTmp, "vnProt", "") + " " + Format(gFunMostra(rsTmp, "dhRecbto", ""), "dd/MM/yyyy hh:mm.ss")
+                        msTexto = gFunMostra(rsTmp, "vnProt", "") + " " + Format(gFunMostra(rsTmp, "dhRecbto", ""), "dd/MM/yyyy HH:mm.ss")
                         vRect.Y = mnPrtTopo + 6.9 * gCen2Pix_PDF
                         vRect.X = mePrtEsq + 13.22 * gCen2Pix_PDF
                         gfunPrintTexto_PDF(msTexto, vRect, 15.3 * gCen2Pix_PDF, vFonte, XBrushes.Black, "L", vGraph, False)
@@ -2533,12 +2533,12 @@ Partial Public Class modEnvia
                         mnSeqEvento = CInt(gFunMostra(rsTmp, "nSeqEvento", 99999))
 
                         vFonte = New XFont(msFonte, 8, XFontStyle.Bold)
-                        msTexto = "110110-" & Trim(CStr(gFunMostra(rsTmp, "nSeqEvento", 0))) & " - Carta de Correção - " & Format(gFunMostra(rsTmp, "dhEvento", Now), "dd/MM/yyyy hh:mm.ss")
+                        msTexto = "110110-" & Trim(CStr(gFunMostra(rsTmp, "nSeqEvento", 0))) & " - Carta de Correção - " & Format(gFunMostra(rsTmp, "dhEvento", Now), "dd/MM/yyyy HH:mm.ss")
                         vRect.Y = mnPrtTopo + 9.78 * gCen2Pix_PDF
                         vRect.X = mePrtEsq + 0.28 * gCen2Pix_PDF
                         gfunPrintTexto_PDF(msTexto, vRect, 8 * gCen2Pix_PDF, vFonte, XBrushes.Black, "L", vGraph, False)
 
-                        msTexto = Trim(CStr(gFunMostra(rsTmp, "nProt", ""))) + " - " + Format(gFunMostra(rsTmp, "dhRegEvento", ""), "dd/MM/yyyy hh:mm.ss") + " - " + gFunMostra(rsTmp, "xMotivo", "")
+                        msTexto = Trim(CStr(gFunMostra(rsTmp, "nProt", ""))) + " - " + Format(gFunMostra(rsTmp, "dhRegEvento", ""), "dd/MM/yyyy HH:mm.ss") + " - " + gFunMostra(rsTmp, "xMotivo", "")
                         vRect.X = mePrtEsq + 7.78 * gCen2Pix_PDF
                         gfunPrintTexto_PDF(msTexto, vRect, 12 * gCen2Pix_PDF, vFonte, XBrushes.Black, "C", vGraph, False)
 
