@@ -81,9 +81,8 @@ CREATE VIEW syscomments AS SELECT id, 1 AS number, 1 AS colid, 0 AS status, defi
    Public Function Connect(s As Session) As Lite
       Dim l As New Lite(Path)
       Fn.Register(l, s)
-      l.Exec("PRAGMA journal_mode=WAL")
-      l.Exec("PRAGMA synchronous=NORMAL")
       l.Exec("PRAGMA busy_timeout=10000")
+      l.Exec("PRAGMA synchronous=NORMAL")
       l.Exec("PRAGMA legacy_alter_table=ON")
       l.Exec("PRAGMA recursive_triggers=OFF")
       Return l

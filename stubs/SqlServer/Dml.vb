@@ -222,7 +222,12 @@ Public Module Dml
          Finally
             l.Exec("DROP TRIGGER IF EXISTS temp." & Tr.QI("_tt" & lv))
          End Try
+         s.RowCount = n
          s.FireTriggers(ti.Name, kind, ins, del, If(kind = "I", New HashSet(Of String)(StringComparer.OrdinalIgnoreCase), updated))
+         If s.TrigRollback Then
+            s.TrigRollback = False
+            Throw New SqlErr(3609, "The transaction ended in the trigger. The batch has been aborted.", 16, True)
+         End If
          Return n
       Finally
          Level -= 1

@@ -46,7 +46,7 @@ Public Class Session
    Public TempIdent As New Dictionary(Of String, Long())(StringComparer.OrdinalIgnoreCase)
    Public TempIdentCols As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
    Public Funcs As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
-   Public IsScript As Boolean
+   Public IsScript As Boolean, TrigRollback As Boolean
    Dim Sp As Integer, HeldLock As Object
    Public ReadOnly Property DbName As String
       Get
@@ -181,7 +181,7 @@ Public Class Session
          Dim script As TSqlScript
          Try
             If declText IsNot Nothing AndAlso declText.Trim() <> "" Then
-               For Each b In Parse("DECLARE " & declText).Batches
+               For Each b In Parse("DECLARE " & Regex.Replace(declText, "\s+OUT(PUT)?\b", "", RegexOptions.IgnoreCase)).Batches
                   For Each st In b.Statements
                      For Each d In CType(st, DeclareVariableStatement).Declarations
                         DeclareVar(d.VariableName.Value, TType.FromRef(d.DataType))
@@ -257,6 +257,7 @@ Public Class Session
          Dim st = list(i)
          Try
             Exec(st, text)
+            If Not TypeOf st Is IfStatement AndAlso Not TypeOf st Is BeginEndBlockStatement AndAlso Not TypeOf st Is WhileStatement Then LastError = 0
          Catch g As GotoEx
             Dim ix = -1
             For j = 0 To list.Count - 1
@@ -268,6 +269,10 @@ Public Class Session
          Catch e As SqlErr
             Report(e, StmtText(st, text))
             If e.AbortBatch Then Throw New AbortEx
+         Catch e As Exception When Not (TypeOf e Is BreakEx OrElse TypeOf e Is ContinueEx OrElse TypeOf e Is ReturnEx OrElse TypeOf e Is AbortEx)
+            Srv.Log("  internal error: " & e.ToString())
+            Report(New SqlErr(50000, "Internal error in the SQL Server stand-in: " & e.Message, 16, True), StmtText(st, text))
+            Throw New AbortEx
          End Try
          i += 1
       End While
@@ -356,6 +361,16 @@ Public Class Session
                If Not IsNull(r(i)) Then ml = Math.Max(ml, ToStr(r(i)).Length)
             Next
             If ml <= If(t.IsUni, 4000, 8000) Then t = New TType(t.Name, ml)
+         End If
+         If t.Name = "decimal" OrElse t.Name = "numeric" Then
+            ' widen the precision when a value does not fit (e.g. sums of decimal(18,2))
+            Dim need = t.Prec
+            For Each r In lr.Rows
+               If IsNull(r(i)) OrElse TypeOf r(i) Is String OrElse TypeOf r(i) Is Byte() Then Continue For
+               Dim a = Math.Abs(ToDbl(r(i)))
+               If a >= 1 Then need = Math.Max(need, CInt(Math.Floor(Math.Log10(a))) + 1 + t.Scale)
+            Next
+            If need > t.Prec Then t = TType.Dec(Math.Min(38, need), t.Scale)
          End If
          If nm IsNot Nothing AndAlso nm.StartsWith("_c") AndAlso Not useQ Then nm = ""
          rs.Cols.Add(New ColInfo(If(nm, ""), t))
@@ -486,7 +501,7 @@ Public Class Session
             Lite.Exec("ROLLBACK") : TxGen += 1 : Lite.Exec("BEGIN")
             TranCount = 0
             If had Then Out.EnvBin(10, {}, BitConverter.GetBytes(CLng(Spid) * 1000 + TxGen - 1))
-            If Trig IsNot Nothing Then Throw New SqlErr(3609, "The transaction ended in the trigger. The batch has been aborted.", 16, True)
+            If Trig IsNot Nothing Then TrigRollback = True
          Case TypeOf st Is UseStatement : UseDb(CType(st, UseStatement).DatabaseName.Value)
          Case TypeOf st Is TruncateTableStatement
             Dim n = CType(st, TruncateTableStatement).TableName.BaseIdentifier.Value

@@ -388,12 +388,20 @@ Public Module Fn
       Reg(l, "_getutcdate", 0, Function(a) DateTime.UtcNow, False)
       Reg(l, "_cv", 2, Function(a) ToType(a(0), TType.Parse(CStr(a(1))), -1, True))
       Reg(l, "_convert", 4, Function(a)
-                               Dim t = TType.Parse(CStr(a(0)))
+                               Dim t = TType.Parse(CStr(a(0))), src = TType.Parse(CStr(If(a(3), "")))
                                Dim st = If(IsNull(a(2)), -1, CInt(ToType(a(2), TType.Int)))
-                               Dim v = a(0 + 1)
-                               ' a date stored as text converts as a date
-                               If TypeOf v Is String AndAlso Not t.IsDate AndAlso CLng(a(3)) = 1 Then v = ParseDate(CStr(v))
-                               If t.IsStr AndAlso TypeOf v Is Double AndAlso st < 0 AndAlso CDbl(v) = Math.Floor(CDbl(v)) Then v = CLng(CDbl(v))
+                               Dim v = a(1)
+                               If IsNull(v) Then Return Nothing
+                               If src IsNot Nothing AndAlso src.Rank > 0 AndAlso Not src.IsStr Then v = FromLite(v, src)
+                               If t.IsStr AndAlso TypeOf v Is Decimal AndAlso src IsNot Nothing Then
+                                  Dim d = CDec(v)
+                                  If src.Name.EndsWith("money") Then
+                                     v = If(st = 1, d.ToString("#,##0.00", Inv), If(st = 2, d.ToString("0.0000", Inv), Math.Round(d, 2, MidpointRounding.AwayFromZero).ToString("0.00", Inv)))
+                                  Else
+                                     v = d.ToString("F" & src.Scale, Inv)
+                                  End If
+                               End If
+                               If t.IsStr AndAlso TypeOf v Is Double AndAlso CDbl(v) = Math.Floor(CDbl(v)) AndAlso Math.Abs(CDbl(v)) < 1000000.0 Then v = CLng(CDbl(v))
                                Return ToType(v, t, st)
                             End Function)
       Reg(l, "_todate", 1, Function(a) LiteDate(a(0)))

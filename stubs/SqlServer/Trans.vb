@@ -101,6 +101,7 @@ Public Class Tr
             If v.ToUpperInvariant().Contains("E") Then Return New TExp(v, TType.Flt)
             Dim dp = v.IndexOf("."c), sc2 = If(dp < 0, 0, v.Length - dp - 1)
             Return New TExp(If(v.StartsWith("."), "0" & v, v), TType.Dec(Math.Max(v.Replace(".", "").TrimStart("0"c).Length, sc2 + 1), sc2))
+         Case TypeOf e Is RealLiteral : Return New TExp(CType(e, RealLiteral).Value, TType.Flt)
          Case TypeOf e Is MoneyLiteral : Return New TExp(CType(e, MoneyLiteral).Value.TrimStart("$"c), TType.Money)
          Case TypeOf e Is NullLiteral : Return New TExp("NULL", Nothing) With {.IsNullLit = True}
          Case TypeOf e Is BinaryLiteral
@@ -314,7 +315,7 @@ Public Class Tr
 
    Function ConvertEx(t As TType, x As TExp, style As TExp) As TExp
       Dim st = If(style Is Nothing, "-1", style.Sql)
-      Return New TExp("_convert(" & Lit(t.ToString()) & ", " & x.Sql & ", " & st & ", " & If(x.T IsNot Nothing AndAlso x.T.IsDate, "1", "0") & ")", t) With {.Coll = If(t.IsStr, If(x.Coll, "TSQL"), Nothing)}
+      Return New TExp("_convert(" & Lit(t.ToString()) & ", " & x.Sql & ", " & st & ", " & Lit(If(x.T Is Nothing, "", x.T.ToString())) & ")", t) With {.Coll = If(t.IsStr, If(x.Coll, "TSQL"), Nothing)}
    End Function
 
    Function Arg(f As FunctionCall, i As Integer, sc As Scope) As TExp

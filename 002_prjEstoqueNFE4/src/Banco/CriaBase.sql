@@ -1526,9 +1526,9 @@ CREATE TABLE SysPais (
 GO
 
 CREATE TABLE SysParametro (
-   Descricao varchar(255) NULL,
    Parametro varchar(50) NOT NULL,
    Valor varchar(255) NULL,
+   Descricao varchar(255) NULL,
    CONSTRAINT PK_SysParametro PRIMARY KEY (Parametro)
 )
 GO
@@ -1587,6 +1587,20 @@ BEGIN
    IF LEN(@Texto) < @Digitos
       SELECT @Texto = REPLICATE('0', @Digitos - LEN(@Texto)) + @Texto
    RETURN(@Texto)
+END
+GO
+
+/* Texto sem os zeros a esquerda: dbo.gFunTiraZero('000123') = '123'; so zeros da '0'. */
+CREATE FUNCTION dbo.gFunTiraZero (@Texto varchar(20))
+RETURNS varchar(20)
+AS
+BEGIN
+   DECLARE @Pos integer
+   SELECT @Texto = LTRIM(RTRIM(@Texto))
+   SELECT @Pos = PATINDEX('%[^0]%', @Texto)
+   IF @Pos = 0
+      RETURN('0')
+   RETURN(SUBSTRING(@Texto, @Pos, 20))
 END
 GO
 
