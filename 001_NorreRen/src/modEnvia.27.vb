@@ -1332,7 +1332,7 @@ Partial Public Class modEnvia
                         oPonto.X = cPrtHorLin + (12.32 * gCen2Pix())
                         gfunPrintTexto(lPrtTexto, oPonto, (8.14 * gCen2Pix()), oFonte, Brushes.Black, "C", e, False)
                         'Protocolo de recebimento.
-                        lPrtTexto = gFunMostra(oDynPag1, "vnProt", "") + " " + Format(gFunMostra(oDynPag1, "dhRecbto", ""), "dd/MM/yyyy hh:mm.ss")
+                        lPrtTexto = gFunMostra(oDynPag1, "vnProt", "") + " " + Format(gFunMostra(oDynPag1, "dhRecbto", ""), "dd/MM/yyyy HH:mm.ss")
                         oPonto.Y = cPrtVerLin + (6.9 * gCen2Pix())
                         oPonto.X = cPrtHorLin + (13.22 * gCen2Pix())
                         gfunPrintTexto(lPrtTexto, oPonto, (15.3 * gCen2Pix()), oFonte, Brushes.Black, "L", e, False)

@@ -302,7 +302,7 @@ Module modImpXML
             vSQL &= "MotivoNFE = '" & gFunRetText(lNode, "cStat") & "-" & gFunRetText(lNode, "xMotivo") & "' ;" & vbNullChar
             vSQL &= "vnProt = '" & gFunRetText(lNode, "nProt") & "' ;" & vbNullChar
             vSQL &= "digVal = '" & gFunRetText(lNode, "digVal") & "' ;" & vbNullChar
-            vSQL &= "dhRecbto = '" & Format(DateValue(gFunRetText(lNode, "dhRecbto")), "yyyyMMdd") & " " & Format(TimeValue(gFunRetText(lNode, "dhRecbto")), "hh:mm.ss") & "' ;" & vbNullChar
+            vSQL &= "dhRecbto = '" & Format(DateValue(gFunRetText(lNode, "dhRecbto")), "yyyyMMdd") & " " & Format(TimeValue(gFunRetText(lNode, "dhRecbto")), "HH:mm.ss") & "' ;" & vbNullChar
             vSQL &= "versaoXML = '" & vVersaoXML & "' ;" & vbNullChar
 
             vSQL &= "DtaEdt = getdate() ;" & vbNullChar

@@ -339,7 +339,7 @@ Partial Public Class frmCLICadastraMDI
         End If
     End Sub
 
-    Private Sub txtPesquisa_Change(ByVal sender As Object, ByVal Retorno As Object, ByVal Cancel As Boolean, ByVal NoMatch As Boolean, ByVal vRet1 As Object, ByVal vRet2 As Object, ByVal vRet3 As Object)
+    Private Sub txtPesquisa_Change(ByVal sender As Object, ByVal Retorno As Object, ByVal Cancel As Boolean, ByVal NoMatch As Boolean, ByVal vRet1 As Object, ByVal vRet2 As Object, ByVal vRet3 As Object) Handles txtPesquisa.Change
 
         Dim RdoCon As New SqlClient.SqlConnection
         Dim RdoCad As SqlDataReader = Nothing

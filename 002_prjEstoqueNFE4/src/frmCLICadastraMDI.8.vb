@@ -79,7 +79,7 @@ Partial Public Class frmCLICadastraMDI
         txtDtaFimVda_0.Value = Now
         '
         txtDtaIniVda_1.Value = DateAdd("m", -1, Now)
-        txtDtaFimVda_1.Text = Now
+        txtDtaFimVda_1.Value = Now
         '
         '=================================================================================
         'Para visualizar o campo limite de credito, a gente testa se o direito esta habilitado.

@@ -1,0 +1,23 @@
+Namespace My
+
+    ' The program's dialogs end with Me.Hide (frmUSULogin, frmLicenca, frmGENPeriodo, ...). On
+    ' Windows the forms that ShowDialog disabled are enabled again when the dialog's loop ends; Mono
+    ' enables them again only when the dialog closes, so after a hidden dialog the main window and
+    ' its children stayed disabled. When no modal dialog is shown, the open forms are enabled again.
+    Partial Friend Class MyApplication
+
+        Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As ApplicationServices.StartupEventArgs) Handles Me.Startup
+            AddHandler System.Windows.Forms.Application.Idle, AddressOf mSubReabilitaForms
+        End Sub
+
+        Private Sub mSubReabilitaForms(ByVal sender As Object, ByVal e As EventArgs)
+            Dim lcForms() As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToArray()
+            If lcForms.Any(Function(f) f.Visible And f.Modal) Then Exit Sub
+            For Each lcForm As Form In lcForms
+                If Not lcForm.Enabled Then lcForm.Enabled = True
+            Next
+        End Sub
+
+    End Class
+
+End Namespace
