@@ -242,6 +242,8 @@ End Class
 
 Public Class Server
    Public Port As Integer, DataDir As String, ScriptPath As String, SaPassword As String, LogPath As String
+   ' Databases that are not made at login (--no-create): opening one that isn't there fails with 4060, as on SQL Server.
+   Public NoCreate As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
    Public Name As String = "SQLSTANDIN"
    Dim Dbs As New Dictionary(Of String, DbInfo)(StringComparer.OrdinalIgnoreCase)
    Dim NextSpid As Integer = 51
@@ -319,7 +321,7 @@ Public Class Server
          If Dbs.TryGetValue(name, d) Then Return d
          Dim f = DbFile(name)
          Dim isNew = Not IO.File.Exists(f)
-         If isNew AndAlso Not create Then Throw New SqlErr(4060, "Cannot open database """ & name & """ requested by the login. The login failed.", 11)
+         If isNew AndAlso (Not create OrElse NoCreate.Contains(name)) Then Throw New SqlErr(4060, "Cannot open database """ & name & """ requested by the login. The login failed.", 11)
          d = New DbInfo With {.Name = name, .Path = f, .Srv = Me}
          If isNew Then
             Dim l As New Lite(f)

@@ -1,5 +1,5 @@
 ' Stand-in for SQL Server for this project: command line and start-up.
-' dotnet SqlServer.dll --port <n> --data <folder> --script <create-database.sql> [--sa-password <pw>] [--log <file>]
+' dotnet SqlServer.dll --port <n> --data <folder> --script <create-database.sql> [--sa-password <pw>] [--log <file>] [--no-create <db>[,<db>]]
 Module Program
    Function Main(args As String()) As Integer
       Encoding.RegisterProvider(CodePagesEncodingProvider.Instance)
@@ -12,6 +12,7 @@ Module Program
             Case "--script" : srv.ScriptPath = IO.Path.GetFullPath(args(i + 1))
             Case "--sa-password" : srv.SaPassword = args(i + 1)
             Case "--log" : srv.LogPath = IO.Path.GetFullPath(args(i + 1))
+            Case "--no-create" : srv.NoCreate.UnionWith(args(i + 1).Split(","c))
          End Select
       Next
       srv.DataDir = IO.Path.GetFullPath(srv.DataDir)
