@@ -21,6 +21,13 @@ if ! (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null; then
   trap 'kill $SQLPID 2>/dev/null' EXIT
   for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null && break; sleep 0.2; done
 fi
+# The printer of the jobs that print: CUPS with a cups-pdf queue PDF (the default when none is set), started when not running.
+if [ -x /usr/sbin/cupsd ]; then
+  cupsup() { LC_ALL=C lpstat -r 2>/dev/null | grep -q 'scheduler is running'; }
+  cupsup || { /usr/sbin/cupsd; for i in $(seq 50); do cupsup && break; sleep 0.1; done; }
+  lpstat -v PDF >/dev/null 2>&1 || lpadmin -p PDF -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd -E 2>/dev/null
+  LC_ALL=C lpstat -d 2>/dev/null | grep -q 'destination:' || lpadmin -d PDF
+fi
 INI=$BIN/prjEstoqueNFE4.ini
 [ -f $INI ] || printf '[DataBase]\r\nServer=127.0.0.1,%s\r\nCatalogo=127.0.0.1,%s\r\n' $SQL_PORT $SQL_PORT > $INI
 # The licence/update web service: pointed at this machine (LIC_URL), where nothing answers unless a stand-in is started.

@@ -278,7 +278,7 @@ Partial Public Class frmCLICadastraMDI
     ''' Lets the user choose a report and prints it, passing a WHERE clause built from the global
     ''' customer, contact, order and seller filters.
     ''' </summary>
-    Private Sub cmdImprime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdImprime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdImprime.Click
 
 
         Dim snSQL As String = ""
@@ -536,7 +536,7 @@ Partial Public Class frmCLICadastraMDI
     ''' <summary>
     ''' Shows the operation log entries recorded for this customer's StCliente row.
     ''' </summary>
-    Private Sub cmdLogOper_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdLogOper_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLogOper.Click
         If mnCodCli Then
             Dim snSQLn As String = ""
 

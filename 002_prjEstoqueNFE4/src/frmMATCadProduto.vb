@@ -30,7 +30,7 @@ Public Class frmMATCadProduto
 
     ''' <summary>
     ''' Clears the screen for a new product and proposes the next numeric code (highest numeric
-    ''' CodPrd + 1, seven digits).
+    ''' CodPrd + 1, as many digits as gParCodigoMaterialFormato, e.g. "000042").
     ''' </summary>
     Public Sub gSubLimpaTela()
         mSubCarregaClasFis("")
@@ -40,7 +40,7 @@ Public Class frmMATCadProduto
         Try
             Dim lcCmd As New SqlClient.SqlCommand("SELECT max(Convert(int, CodPrd)) FROM StCadPro WHERE ISNUMERIC(CodPrd) = 1", gdbsys)
             Dim lcMax As Object = lcCmd.ExecuteScalar()
-            txtCodPrd.Text = Format(IIf(IsDBNull(lcMax) Or IsNothing(lcMax), 0, lcMax) + 1, "0000000")
+            txtCodPrd.Text = Format(IIf(IsDBNull(lcMax) Or IsNothing(lcMax), 0, lcMax) + 1, New String("0", Len(gParCodigoMaterialFormato)))
         Catch ex As Exception
         End Try
         txtCodPrd.ReadOnly = False

@@ -90,7 +90,8 @@ Module modCAD
                 vArrayType(ncol - 1) = vType
             End If
 
-            frm.Grid1.Columns.Item(ncol).Width = Val(modGLNew.gFunPegaPalDelimitado(vFieldColDefault, ";"))
+            ' A width under MinimumWidth (e.g. "Cod;A;2") is raised to it, as .NET does; Mono throws.
+            frm.Grid1.Columns.Item(ncol).Width = Math.Max(frm.Grid1.Columns.Item(ncol).MinimumWidth, Val(modGLNew.gFunPegaPalDelimitado(vFieldColDefault, ";")))
 
             ncol = ncol + 1
 

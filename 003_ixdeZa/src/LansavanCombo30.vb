@@ -1789,7 +1789,7 @@ vErro:
         Else
             If -1 < e.RowIndex And 1 = e.ColumnIndex Then
                 e.Handled = True
-                e.PaintBackground(e.CellBounds, True)
+                e.Paint(e.CellBounds, DataGridViewPaintParts.Background Or DataGridViewPaintParts.SelectionBackground Or DataGridViewPaintParts.Border)
 
                 mPesq = Trim(txt_LansavanCombo_pesquisa.Text)
                 Dim FindText As String
