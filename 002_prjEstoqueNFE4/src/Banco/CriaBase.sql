@@ -353,6 +353,8 @@ GO
 CREATE TABLE StCadproCom (
    CodMat varchar(20) NULL,
    CodMatOri varchar(20) NULL,
+   FlaDel int NULL,
+   PercDesc money NULL,
    Qtde money NULL
 )
 GO
