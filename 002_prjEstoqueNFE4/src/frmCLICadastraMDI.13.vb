@@ -442,11 +442,11 @@ Partial Public Class frmCLICadastraMDI
 
     End Sub
 
-    Private Sub cboUsuAdt_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboUsuAdt_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboUsuAdt.SelectedIndexChanged
         mSubFormaTxtFiltro_Data()
     End Sub
 
-    Private Sub txtDtaAltIni_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtDtaAltIni_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDtaAltIni.TextChanged
         mSubFormaTxtFiltro_Data()
 
     End Sub

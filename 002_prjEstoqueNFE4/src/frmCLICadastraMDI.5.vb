@@ -130,7 +130,7 @@ Partial Public Class frmCLICadastraMDI
 
     End Sub
 
-    Private Sub cmdDetObs_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdDetObs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDetObs.Click
         ' This mirrors the screen's read-only state. Editable text gets a white background;
         ' read-only text takes the parent's background.
         frmCLIObsCom.txtObsCom.BackColor = IIf(Not txtObsCom.ReadOnly, Color.White, frmCLIObsCom.txtObsCom.Parent.BackColor)
@@ -176,7 +176,7 @@ Partial Public Class frmCLICadastraMDI
     ''' <summary>
     ''' Deletes the loaded customer and its addresses, then clears every part of the screen.
     ''' </summary>
-    Private Sub cmdExcluir_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdExcluir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdExcluir.Click
 
         If mnCodCli Then
             If MsgBox("Confirma a exclusão", vbQuestion Or vbYesNo) = vbYes Then

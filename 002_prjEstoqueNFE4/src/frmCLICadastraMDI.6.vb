@@ -9,7 +9,7 @@ Partial Public Class frmCLICadastraMDI
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         'Salva
         Dim I As Integer
         Dim sSQL As String

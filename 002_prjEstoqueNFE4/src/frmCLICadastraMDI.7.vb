@@ -236,19 +236,19 @@ Partial Public Class frmCLICadastraMDI
         RdoTrans.Close()
     End Sub
 
-    Private Sub txtNomVend_0_Change(ByVal sender As Object, ByVal Retorno As Object, ByVal Cancel As Boolean, ByVal NoMatch As Boolean, ByVal vRet1 As Object, ByVal vRet2 As Object, ByVal vRet3 As Object)
+    Private Sub txtNomVend_0_Change(ByVal sender As Object, ByVal Retorno As Object, ByVal Cancel As Boolean, ByVal NoMatch As Boolean, ByVal vRet1 As Object, ByVal vRet2 As Object, ByVal vRet3 As Object) Handles txtNomVend_0.Change
         ' The chosen code is copied into the code box and validated the same way as a typed code,
         ' which fills the name and Tag.
         txtCodVend_0.Text = Retorno
         Call txtCodVend_Validating(txtCodVend_0, New CancelEventArgs)
     End Sub
 
-    Private Sub txtNomVend_1_Change(ByVal sender As Object, ByVal Retorno As Object, ByVal Cancel As Boolean, ByVal NoMatch As Boolean, ByVal vRet1 As Object, ByVal vRet2 As Object, ByVal vRet3 As Object)
+    Private Sub txtNomVend_1_Change(ByVal sender As Object, ByVal Retorno As Object, ByVal Cancel As Boolean, ByVal NoMatch As Boolean, ByVal vRet1 As Object, ByVal vRet2 As Object, ByVal vRet3 As Object) Handles txtNomVend_1.Change
         txtCodVend_1.Text = Retorno
         Call txtCodVend_Validating(txtCodVend_1, New CancelEventArgs)
     End Sub
 
-    Private Sub txtNomVend_2_Change(ByVal sender As Object, ByVal Retorno As Object, ByVal Cancel As Boolean, ByVal NoMatch As Boolean, ByVal vRet1 As Object, ByVal vRet2 As Object, ByVal vRet3 As Object)
+    Private Sub txtNomVend_2_Change(ByVal sender As Object, ByVal Retorno As Object, ByVal Cancel As Boolean, ByVal NoMatch As Boolean, ByVal vRet1 As Object, ByVal vRet2 As Object, ByVal vRet3 As Object) Handles txtNomVend_2.Change
         txtCodVend_2.Text = Retorno
         Call txtCodVend_Validating(txtCodVend_2, New CancelEventArgs)
     End Sub
@@ -327,7 +327,7 @@ Partial Public Class frmCLICadastraMDI
         RdoCon.Close()
     End Sub
 
-    Private Sub txtCodAtv_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub txtCodAtv_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtCodAtv.Validating
         Call gSubtxtCodAtv_LostFocus(Me, mnSeqAtv)
     End Sub
 

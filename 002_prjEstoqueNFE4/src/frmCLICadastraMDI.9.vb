@@ -112,7 +112,7 @@ Partial Public Class frmCLICadastraMDI
         pnlDataAdt.SendToBack()
 
     End Sub
-    Private Sub pnlCursor_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub pnlCursor_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlCursor.Paint
         Dim pnl As Control = sender
         ' Paint coordinates are relative to the panel, so the gradient covers the whole panel from
         ' the origin.
@@ -174,7 +174,7 @@ Partial Public Class frmCLICadastraMDI
 
         myPen.Dispose()
     End Sub
-    Private Sub pnlEdicao_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub pnlEdicao_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlEdicao.Paint
         Dim vGraphic As Graphics
 
         vGraphic = e.Graphics
@@ -225,7 +225,7 @@ Partial Public Class frmCLICadastraMDI
 
         myPen.Dispose()
     End Sub
-    Private Sub pnlPrincipal_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub pnlPrincipal_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlPrincipal.Paint
         Dim pnl As Control = sender
         Dim rec As New Rectangle(0, 0, pnl.Width, pnl.Height)
         Dim fill As Brush = New LinearGradientBrush(rec, Color.FromArgb(160, 135, 237), Color.FromArgb(200, 175, 255), LinearGradientMode.BackwardDiagonal)
@@ -237,7 +237,7 @@ Partial Public Class frmCLICadastraMDI
 
     End Sub
 
-    Private Sub VScroll1_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub VScroll1_ValueChanged(sender As Object, e As EventArgs) Handles VScroll1.ValueChanged
         'Move para o registro
         If VScroll1.Tag <> "NaoProcura" Then
             Dim n As Integer

@@ -605,7 +605,7 @@ Partial Public Class frmMatCadNotaVenda
         End If
 
     End Sub
-    Private Sub cboFatura_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboFatura_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboFatura.Leave
 
         pnlCombo.Visible = False
         txtCodNot.Focus()

@@ -35,7 +35,7 @@ Public Class frmTABImportaIBPT
 
     End Sub
 
-    Private Sub pnlComando_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub pnlComando_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlComando.Paint
         Dim vControle As Control = CType(sender, Control)
         Dim vRetangulo As New Rectangle(0, 0, vControle.Width, vControle.Height)
         Dim vPincel As Brush = New System.Drawing.Drawing2D.LinearGradientBrush(vRetangulo, Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), System.Drawing.Drawing2D.LinearGradientMode.Vertical)

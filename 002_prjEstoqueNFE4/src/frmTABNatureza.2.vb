@@ -4,7 +4,7 @@ Imports System.Data.SqlClient
 Partial Public Class frmTABNatureza
     Inherits System.Windows.Forms.Form
 
-    Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         Dim I                               As Integer
         Dim x, y                            As String
         Dim vUF                             As String
