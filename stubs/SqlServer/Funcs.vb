@@ -441,10 +441,15 @@ Public Module Fn
                                End Function)
       Reg(l, "_len", 1, Function(a) If(IsNull(a(0)), Nothing, CObj(CLng(ToStr(a(0)).TrimEnd(" "c).Length))))
       Reg(l, "_substring", 3, Function(a) SubStr(a(0), a(1), a(2)))
-      Reg(l, "_left", 2, Function(a) If(IsNull(a(0)) OrElse IsNull(a(1)), Nothing, SubStr(a(0), 1L, Math.Max(0L, CLng(ToType(a(1), TType.BigInt))))))
+      Reg(l, "_left", 2, Function(a)
+                            If IsNull(a(0)) OrElse IsNull(a(1)) Then Return Nothing
+                            If CLng(ToType(a(1), TType.BigInt)) < 0 Then Throw New SqlErr(536, "Invalid length parameter passed to the left function.", 16)
+                            Return SubStr(a(0), 1L, CLng(ToType(a(1), TType.BigInt)))
+                         End Function)
       Reg(l, "_right", 2, Function(a)
                              If IsNull(a(0)) OrElse IsNull(a(1)) Then Return Nothing
-                             Dim str = ToStr(a(0)), n = CInt(Math.Min(str.Length, Math.Max(0L, CLng(ToType(a(1), TType.BigInt)))))
+                             If CLng(ToType(a(1), TType.BigInt)) < 0 Then Throw New SqlErr(536, "Invalid length parameter passed to the right function.", 16)
+                             Dim str = ToStr(a(0)), n = CInt(Math.Min(str.Length, CLng(ToType(a(1), TType.BigInt))))
                              Return str.Substring(str.Length - n)
                           End Function)
       Reg(l, "_upper", 1, Function(a) If(IsNull(a(0)), Nothing, ToStr(a(0)).ToUpperInvariant()))

@@ -18,6 +18,10 @@ Public Class Lite
    Public Sub New(path As String)
       Conn = New Microsoft.Data.Sqlite.SqliteConnection("Data Source=" & path & ";Pooling=False")
       Conn.Open()
+      ' "x" is an identifier only (SQLite would take an unknown one as a string; SQL Server answers 207)
+      Dim lnR As Integer
+      raw.sqlite3_db_config(H, 1013, 0, lnR)
+      raw.sqlite3_db_config(H, 1014, 0, lnR)
    End Sub
 
    Function Prep(sql As String) As sqlite3_stmt
@@ -121,7 +125,7 @@ Public Class Lite
       Dim x As Match
       x = Regex.Match(m, "no such table: (?:main\.|temp\.)?(.+)$")
       If x.Success Then Return New SqlErr(208, "Invalid object name '" & x.Groups(1).Value & "'.", 16, True)
-      x = Regex.Match(m, "no such column: (.+)$")
+      x = Regex.Match(m, "no such column: ""?(.+?)""?(?: - should this be.*)?$")
       If x.Success Then Return New SqlErr(207, "Invalid column name '" & x.Groups(1).Value.Split("."c).Last() & "'.", 16, True)
       x = Regex.Match(m, "UNIQUE constraint failed: ([^.]+)\.")
       If x.Success Then Return New SqlErr(2627, "Violation of PRIMARY KEY constraint 'PK_" & x.Groups(1).Value & "'. Cannot insert duplicate key in object 'dbo." & x.Groups(1).Value & "'.", 14)

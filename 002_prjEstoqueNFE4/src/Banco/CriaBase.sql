@@ -37,6 +37,7 @@ CREATE TABLE EveEvento (
    TipAte varchar(10) NULL,
    TipMov varchar(10) NULL,
    UserID varchar(128) NULL,
+   UserIDAdd int NULL,
    CONSTRAINT PK_EveEvento PRIMARY KEY (SeqReg)
 )
 GO
@@ -625,9 +626,9 @@ CREATE TABLE StMovItemVda (
    FlaICMSAlt int NULL,
    FlaICMSSTAlt int NULL,
    FlaServ int NULL,
-   IndIBPT_EST int NULL,
-   IndIBPT_IMP int NULL,
-   IndIBPT_NAC int NULL,
+   IndIBPT_EST money NULL,
+   IndIBPT_IMP money NULL,
+   IndIBPT_NAC money NULL,
    pCOFINS money NULL,
    pDif money NULL,
    PerDesc money NULL,
@@ -844,8 +845,8 @@ CREATE TABLE StMovNotaVda (
    ImptpViaTransp varchar(255) NULL,
    ImpUFTerceiro varchar(255) NULL,
    ImpvAFRMM money NULL,
-   IndIBPT_CHV int NULL,
-   IndIBPT_VER int NULL,
+   IndIBPT_CHV varchar(20) NULL,
+   IndIBPT_VER varchar(20) NULL,
    indPres int NULL,
    modFrete int NULL,
    MotivoNFe varchar(255) NULL,
@@ -1035,6 +1036,8 @@ CREATE TABLE StMovPedVenda (
    SeqSitPed int NULL,
    SeqStaPed int NULL,
    SeqVend int NULL,
+   SeqVend1 int NULL,
+   SeqVend2 int NULL,
    StatusNFE int NULL,
    TipCPF int NULL,
    Tipo_Envio_ECF int NULL,
@@ -1186,10 +1189,10 @@ CREATE TABLE SysClasFiscal (
    CodClas varchar(20) NULL,
    CodClasExt varchar(20) NULL,
    comp varchar(255) NULL,
-   IndIBPT_EST int NULL,
-   IndIBPT_IMP int NULL,
-   IndIBPT_MUN int NULL,
-   IndIBPT_NAC int NULL,
+   IndIBPT_EST money NULL,
+   IndIBPT_IMP money NULL,
+   IndIBPT_MUN money NULL,
+   IndIBPT_NAC money NULL,
    VlrMVA money NULL
 )
 GO
@@ -1372,7 +1375,6 @@ CREATE TABLE SysIndIBPT (
    AliqImp money NULL,
    AliqMun money NULL,
    AliqNac money NULL,
-   CodClasExt varchar(20) NULL,
    codigo varchar(20) NULL,
    Descricao varchar(255) NULL,
    EX varchar(10) NULL,
