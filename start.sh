@@ -32,23 +32,15 @@ INI=$BIN/prjEstoqueNFE4.ini
 [ -f $INI ] || printf '[DataBase]\r\nServer=127.0.0.1,%s\r\nCatalogo=127.0.0.1,%s\r\n' $SQL_PORT $SQL_PORT > $INI
 # The licence/update web service: pointed at this machine (LIC_URL), where nothing answers unless a stand-in is started.
 LIC_URL=${LIC_URL:-http://127.0.0.1:1/webservice/validaempresa.asmx}
-if [ ! -f $BIN/prjEstoqueNFE4.exe.config ]; then
+CFG=$BIN/prjEstoqueNFE4.exe.config
+if ! grep -q validaempresa $CFG 2>/dev/null; then
+  # the build writes the binding redirects into the .config; the two settings are added beside them
+  [ -f $CFG ] || printf '<?xml version="1.0" encoding="utf-8"?>\n<configuration>\n</configuration>\n' > $CFG
   S='System.Configuration.ClientSettingsSection, System, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089'
-  cat > $BIN/prjEstoqueNFE4.exe.config <<XML
-<?xml version="1.0" encoding="utf-8"?>
-<configuration>
-  <configSections>
-    <sectionGroup name="applicationSettings" type="System.Configuration.ApplicationSettingsGroup, System, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089">
-      <section name="prjEstoqueNFE4.My.MySettings" type="$S" requirePermission="false" />
-      <section name="NorreRen.My.MySettings" type="$S" requirePermission="false" />
-    </sectionGroup>
-  </configSections>
-  <applicationSettings>
-    <prjEstoqueNFE4.My.MySettings><setting name="prjEstoqueNFE4_br_com_sydevik_www2_validaempresa" serializeAs="String"><value>$LIC_URL</value></setting></prjEstoqueNFE4.My.MySettings>
-    <NorreRen.My.MySettings><setting name="NorreRen_br_com_sydevik_www2_validaempresa" serializeAs="String"><value>$LIC_URL</value></setting></NorreRen.My.MySettings>
-  </applicationSettings>
-</configuration>
-XML
+  G='System.Configuration.ApplicationSettingsGroup, System, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089'
+  SECTIONS="<configSections><sectionGroup name=\"applicationSettings\" type=\"$G\"><section name=\"prjEstoqueNFE4.My.MySettings\" type=\"$S\" requirePermission=\"false\" /><section name=\"NorreRen.My.MySettings\" type=\"$S\" requirePermission=\"false\" /></sectionGroup></configSections>"
+  SETTINGS="<applicationSettings><prjEstoqueNFE4.My.MySettings><setting name=\"prjEstoqueNFE4_br_com_sydevik_www2_validaempresa\" serializeAs=\"String\"><value>$LIC_URL</value></setting></prjEstoqueNFE4.My.MySettings><NorreRen.My.MySettings><setting name=\"NorreRen_br_com_sydevik_www2_validaempresa\" serializeAs=\"String\"><value>$LIC_URL</value></setting></NorreRen.My.MySettings></applicationSettings>"
+  awk -v a="$SECTIONS" -v b="$SETTINGS" '/<configuration>/{print; print a; next} /<\/configuration>/{print b} {print}' $CFG > $CFG.new && mv $CFG.new $CFG
 fi
 cd $BIN
 mono prjEstoqueNFE4.exe "$@"

@@ -196,6 +196,7 @@ Public Class clsBaseTeste
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
             gSubExecuta(Sub()
+                            mTimer.Stop()
                             mSubFechaTelas()
                             If gdbsys IsNot Nothing AndAlso gdbsys.State = ConnectionState.Open Then gdbsys.Close()
                             If gDBCep IsNot Nothing AndAlso gDBCep.State = ConnectionState.Open Then gDBCep.Close()
