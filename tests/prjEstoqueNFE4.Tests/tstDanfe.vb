@@ -1,0 +1,103 @@
+Imports System.Threading.Tasks
+
+''' <summary>
+''' Issue 8: the DANFE of an authorised invoice from the invoice screen's DANFE button
+''' (gSubPrintDanfe → mSubPrintDanfe_PDF, then the print to the default printer) opens as a PDF
+''' and its access-key bars read as Code 128 of the 44-digit key; the accountant ZIP, the other
+''' caller of mSubPrintDanfe_PDF, stays behind the licence.
+''' </summary>
+Public Class tstDanfe
+    Implements IClassFixture(Of clsBaseTeste)
+
+    Private mBase As clsBaseTeste
+
+    Public Sub New(ByVal vBase As clsBaseTeste)
+        mBase = vBase
+        mBase.mMensagens.Clear()
+    End Sub
+
+    <Fact>
+    Public Sub NotaFiscal_BotaoDanfe_PdfComCodigoDeBarrasDaChave()
+        Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase)
+        Dim lnSeqEmp As Integer
+        Dim lcChave As String
+
+        ' The program started (limited mode: no licence key) and its company.
+        Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubExecuta(Sub() lnSeqEmp = gnSeqEmp)
+        mBase.mMensagens.Clear()
+
+        ' The NF-e folder of the company, as the NF-e parameters screen keeps it.
+        NorreRen.modGL.gFunGravaRegistro("Path", lcPasta, lnSeqEmp)
+
+        ' Invoice 123 series 1 of 10/03/2024 as the invoice screen saves it, authorised as the
+        ' transmission records it (key, status 99, protocol, the nfeProc in StMovNotaVdaNFe).
+        lcChave = "35" & "2403" & "11222333000181" & "55" & "001" & "000000123" & "1" & "12345678"
+        lcChave &= New NorreRen.modEnvia().mFunDigVerMod11(lcChave)
+        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', RazSoc = 'Comercio Teste Ltda', NomEmp = 'Comercio Teste', EndNom = 'Rua das Flores', " &
+                        "EndNum = '100', EndBai = 'Centro', EndCid = 'Campinas', EndUFE = 'SP', EndCEP = '13010000', NumTelEmp = '1932320000', DocIES = '244000000111' WHERE SeqReg = @p0 " &
+                        "INSERT INTO StCliente (CodCli, NomCli, RazSoc, CodCgcCpf, CodReg, EndLog, EndNom, EndNum, EndBai, EndCid, EndUF, EndCEP, NumTel) " &
+                        "VALUES ('1', 'Cliente Teste', 'Cliente Teste S/A', '33444555000172', '110042490114', 'Av.', 'Brasil', '500', 'Jardim', 'Sao Paulo', 'SP', '01430000', '1133330000') " &
+                        "INSERT INTO StCadPro (CodPrd, CodInt, Descricao, UN, SitTrib) VALUES ('P1', 'P1', 'Parafuso sextavado', 'UN', '000') " &
+                        "INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, SeqAlt, CodNot, CodSerie, SeqCli, DtaEnt, DtaSai, HorSai, TipNot, CfoOpr, NatOperacao, modFrete, FlaNFComp, EndNomPEnt, " &
+                        "VlrProduto, VlrBruVenda, VlrBaseICM, VlrICMS, VlrTotal, VlrFatura, AliICMSNF, cNF, ChaveAcesso, tpEmis, StatusNFE, vnProt, dhRecbto, UserID, CodGrpDB) " &
+                        "SELECT SeqReg, COALESCE(SeqCtaPri, 0), 1, 0, '000000123', '1', (SELECT MAX(SeqReg) FROM StCliente), '20240310 10:00', '20240310', '10:00', '0', '5102', 'Venda', 9, 0, '', " &
+                        "250, 250, 250, 45, 250, 250, 18, '12345678', @p1, '1', 99, '135240000000001', '20240310 15:05:00', 'sa', 'D8' FROM SysEmpresa WHERE SeqReg = @p0 " &
+                        "INSERT INTO stMovItemVda (TipMov, SeqEmp, CodLoj, CodMov, CodMovSeq, SeqOrdDoc, CodMat, Descricao, UN, Qtde, VlrUnit, VlrTotal, SitTrib, CodCfo, VlrBase, PerIcms, VlrIcms, PerIPI) " &
+                        "SELECT 'VEND', SeqEmp, CodLoj, CodMov, 0, 1, 'P1', 'Parafuso sextavado', 'UN', 100, 2.5, 250, '000', '5102', 250, 18, 45, 0 FROM stMovNotaVda " &
+                        "INSERT INTO StMovNotaVdaNFe (SeqReg, ArqNFeAut) SELECT MAX(SeqReg), '<nfeProc versao=""4.00""><protNFe><infProt><chNFe>' + @p1 + '</chNFe></infProt></protNFe></nfeProc>' FROM stMovNotaVda",
+                        lnSeqEmp, lcChave)
+
+        ' Movimento → Nota Fiscal de venda; the invoice by its number (Enter in the search box);
+        ' DANFE, then OK in the print dialog (the default printer is the CUPS queue PDF). Its licence
+        ' call (verificaCNPJ4) gets no answer here (App.config: closed port); the code goes on then.
+        Dim lcTela As frmMatCadNotaVenda = mBase.gFunExecuta(Function()
+                                                                 lcMain.mnuMovNotVenda.PerformClick()
+                                                                 Dim f As frmMatCadNotaVenda = prjEstoqueNFE4.My.MyProject.Forms.frmMatCadNotaVenda
+                                                                 f.txtCodNotPes.Text = "000000123"
+                                                                 GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.txtCodNotPes, {New KeyEventArgs(Keys.Enter)})
+                                                                 Return f
+                                                             End Function)
+        mBase.gSubExecuta(Sub() Assert.True(lcTela.cmdImprimeDanfe.Enabled))
+        Dim lcDanfe As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() lcTela.cmdImprimeDanfe.PerformClick()))
+        Dim lcDialogo As Form = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcDialogo = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = "Print" AndAlso f.Visible)
+                                         Return lcDialogo IsNot Nothing
+                                     End Function))
+        mBase.gSubExecuta(Sub() lcDialogo.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick())
+        Assert.True(lcDanfe.Wait(60000))
+        Assert.Empty(mBase.mMensagens)
+
+        ' A PDF of one A4 page with the protocol (24-hour time) whose bars read as the key.
+        Dim lcPdf As String = IO.Path.Combine(lcPasta, "PDF", lcChave & "-nfe.PDF")
+        Assert.Matches("Pages:\s+1\s", mFunExecuta("pdfinfo", """" & lcPdf & """"))
+        Assert.Matches("Page size:\s+595(\.\d+)? x 842(\.\d+)? pts \(A4\)", mFunExecuta("pdfinfo", """" & lcPdf & """"))
+        Assert.Contains("135240000000001 10/03/2024 15:05", mFunExecuta("pdftotext", """" & lcPdf & """ -"))
+        mFunExecuta("pdftoppm", "-r 300 -gray -png """ & lcPdf & """ """ & IO.Path.Combine(lcPasta, "danfe") & """")
+        Assert.Equal("CODE-128:" & lcChave, mFunExecuta("zbarimg", "-q -Sdisable -Scode128.enable """ & IO.Path.Combine(lcPasta, "danfe-1.png") & """").Trim())
+        IO.Directory.Delete(lcPasta, True)
+    End Sub
+
+    ''' <summary>Without a licence "Gera arquivo Contador" (the ZIP of XML and DANFE) refuses and opens nothing.</summary>
+    <Fact>
+    Public Sub GeraArquivoContador_SemLicenca_Recusa()
+        Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.mMensagens.Clear()
+
+        mBase.gSubExecuta(Sub() lcMain.munMovGeraArqLote.PerformClick())
+
+        Assert.Equal({"Operação não permitida, licença de uso vencida!"}, mBase.mMensagens)
+        mBase.gSubExecuta(Sub() Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) TypeOf f Is frmGerRemessa))
+    End Sub
+
+    Private Function mFunExecuta(ByVal vPrograma As String, ByVal vArgs As String) As String
+        Using lcProc As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo(vPrograma, vArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim lcSaida As String = lcProc.StandardOutput.ReadToEnd()
+            lcProc.StandardError.ReadToEnd()
+            lcProc.WaitForExit()
+            Return lcSaida
+        End Using
+    End Function
+
+End Class
