@@ -52,7 +52,15 @@ Public Class clsBaseTeste
                                  AddHandler mTimer.Tick, AddressOf mSubResponde
                                  mTimer.Start()
                                  lcPronto.Set()
-                                 Application.Run()
+                                 ' Mono's message loop can throw from its own painting (Hwnd.AddInvalidArea) while
+                                 ' a fixture ends; the loop goes on then instead of ending the test process.
+                                 Do
+                                     Try
+                                         Application.Run()
+                                         Exit Do
+                                     Catch ex As NullReferenceException
+                                     End Try
+                                 Loop
                              End Sub)
         mThread.SetApartmentState(ApartmentState.STA)
         mThread.IsBackground = True
