@@ -186,11 +186,8 @@ Partial Public Class frmMainNFE
     End Sub
 
     Private Sub mnuAdmResCertificado_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAdmResCertificado.Click
-        Dim sRegEmp As String
-
         ' The registry key comes from the current working directory, not the install folder used
         ' for the backup setting.
-        sRegEmp = gFunGetPath(System.Environment.CurrentDirectory)
         NorreRen.modGL.gFunGravaRegistro("cert", "", gnSeqEmp)
 
     End Sub

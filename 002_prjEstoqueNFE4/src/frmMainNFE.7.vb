@@ -68,8 +68,6 @@ Partial Public Class frmMainNFE
         mSubCarregaListagem()
         MenuStrip.Enabled = True
 
-        ' Mono leaves the main window disabled after the dialogs shown while it loads.
-        Me.Enabled = True
         tmrEspera.Enabled = True
     End Sub
 
