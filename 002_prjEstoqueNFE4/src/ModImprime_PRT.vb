@@ -487,15 +487,14 @@ Module ModImprime_PRT
 
 
    ''' <summary>
-   ''' Takes the page's graphics with the point as world unit (a scale from the device
-   ''' resolution, which every GDI+ implementation applies to text as well as to lines) and its
+   ''' Takes the page's graphics with the point as page unit (Mono's printer surface is in
+   ''' points whatever DPI it reports, so no scale from the device resolution) and its
    ''' height in points (PageBounds are in hundredths of an inch).
    ''' </summary>
    Private Sub mSubPreparaPagina(ByVal e As PrintPageEventArgs)
       gGraf = e.Graphics
-      gGraf.PageUnit = GraphicsUnit.Pixel
+      gGraf.PageUnit = GraphicsUnit.Point
       gGraf.ResetTransform()
-      gGraf.ScaleTransform(gGraf.DpiX / 72, gGraf.DpiY / 72)
       gPageHeight = e.PageBounds.Height * 72 / 100
    End Sub
 
@@ -506,7 +505,7 @@ Module ModImprime_PRT
    ''' The current font, sized in world units (points).
    ''' </summary>
    Private Function mFunFonte() As Font
-      Return New Font(gsFont_name, gsFont_size, gsFontStyle, GraphicsUnit.Pixel)
+      Return New Font(gsFont_name, gsFont_size, gsFontStyle, GraphicsUnit.World)
    End Function
 
    ''' <summary>

@@ -301,7 +301,7 @@ Partial Public Class frmCLICadastraMDI
         ReDim laRela(0)
 
         frmPRTSeleciona.lstListagem.Items.Clear()
-        If Dir(My.Application.Info.DirectoryPath & "\RelCliente.PRT") <> "" Then
+        If Dir(My.Application.Info.DirectoryPath & "\relCliente.PRT") <> "" Then
             frmPRTSeleciona.lstListagem.Items.Add("Ficha Cadastral")
             ReDim Preserve laRela(UBound(laRela) + 1)
             laRela(frmPRTSeleciona.lstListagem.Items.Count - 1) = "relCliente"

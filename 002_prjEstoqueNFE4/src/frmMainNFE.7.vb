@@ -137,9 +137,8 @@ Partial Public Class frmMainNFE
     End Sub
 
     ''' <summary>
-    ''' The Listagens menu: one item a report of SysListagem (those of the customer screen, Hab
-    ''' CLI/CL1/CLP, stay there), Tag = its SeqReg for mnuListaConf_Click, enabled by the user's
-    ''' right on the report's TAG.
+    ''' The Listagens menu: one item a report of SysListagem, Tag = its SeqReg for
+    ''' mnuListaConf_Click, enabled by the user's right on the report's TAG.
     ''' </summary>
     Private Sub mSubCarregaListagem()
         Dim lrsLis As SqlDataReader = Nothing
@@ -147,8 +146,7 @@ Partial Public Class frmMainNFE
         Dim lcSQL As String
 
         mnuLista.DropDownItems.Clear()
-        lcSQL = "SELECT SeqReg, TAG, Descricao FROM SysListagem " & _
-                "WHERE NOT (COALESCE(Hab, '') LIKE '%CLI%' OR COALESCE(Hab, '') LIKE '%CL1%' OR COALESCE(Hab, '') LIKE '%CLP%') ORDER BY Seq"
+        lcSQL = "SELECT SeqReg, TAG, Descricao FROM SysListagem ORDER BY Seq"
         If gSubOpenDynaset(gdbsys, lcSQL, lrsLis, 0) Then
             While lrsLis.Read
                 lcItem = New ToolStripMenuItem(CStr(gFunMostra(lrsLis, "Descricao", "")))

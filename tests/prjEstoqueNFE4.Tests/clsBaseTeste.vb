@@ -39,7 +39,7 @@ Public Class clsBaseTeste
         ' The program folder as shipped: the INI that points at this machine and the data files
         ' that the first sa login loads (the loaders rename them once loaded).
         IO.File.WriteAllText(IO.Path.Combine(lcDir, "prjEstoqueNFE4.ini"), "[DataBase]" & vbCrLf & "Server=127.0.0.1," & mPorta & vbCrLf & "Catalogo=127.0.0.1," & mPorta & vbCrLf)
-        For Each lcArq As String In {"SysCidades.csv", "paises.txt"}
+        For Each lcArq As String In {"SysCidades.csv", "paises.txt", "Clientes.LST"}
             Dim lcCarregado As String = IO.Path.Combine(lcDir, IO.Path.GetFileNameWithoutExtension(lcArq) & Left(IO.Path.GetExtension(lcArq), 3) & "1")
             If IO.File.Exists(lcCarregado) And Not IO.File.Exists(IO.Path.Combine(lcDir, lcArq)) Then IO.File.Move(lcCarregado, IO.Path.Combine(lcDir, lcArq))
         Next
