@@ -131,7 +131,7 @@ Partial Public Class frmMainNFE
                 x += "3"
                 x += "3" ' Operaçao
                 x += "1" ' Perfil
-                Print(xFnum, x)
+                PrintLine(xFnum, x)
                 x = ""
                 x += "11"
                 x += gFunFormataCampoImp(gFunMostra(rsRegDoc, "EndNom", ""), 34, 1)
@@ -145,7 +145,7 @@ Partial Public Class frmMainNFE
                 x += gFunFormataCampoImp(gFunMostra(rsRegDoc, "Contato", ""), 28, 1)
                 xNumTel = gFunRetornaNumero(gFunMostra(rsRegDoc, "NumTelEmp", ""))
                 x += gFunFormataCampoImp(New String("0", 12 - Len(xNumTel)) & xNumTel, 12, 0)
-                Print(xFnum, x)
+                PrintLine(xFnum, x)
 
             End If
             rsRegDoc.Close()
@@ -366,7 +366,7 @@ Partial Public Class frmMainNFE
                 Else
                     x += "N"
                 End If
-                Print(xFnum, x)
+                PrintLine(xFnum, x)
                 ' Contabiliza o total de registros
                 tot50 = tot50 + 1
 
@@ -514,7 +514,7 @@ Partial Public Class frmMainNFE
                 Else
                     x += "N"
                 End If
-                Print(xFnum, x)
+                PrintLine(xFnum, x)
                 ' Contabiliza o total de registros
                 tot50 = tot50 + 1
             Loop
@@ -657,7 +657,7 @@ Partial Public Class frmMainNFE
                 Else
                     x += "N"
                 End If
-                Print(xFnum, x)
+                PrintLine(xFnum, x)
                 ' Contabiliza o total de registros
                 tot51 = tot51 + 1
             Loop
@@ -747,7 +747,7 @@ Partial Public Class frmMainNFE
                     x += "4"
                     ' Espacos
                     x += Space(29)
-                    Print(xFnum, x)
+                    PrintLine(xFnum, x)
                     tot53 = tot53 + 1
                 End If
             Loop
@@ -1112,7 +1112,7 @@ Partial Public Class frmMainNFE
                         xNumTel = Trim(Math.Round(gFunMostra(rsMovItemVendUC, "PerIcms", 0) * 100, 0))
                         xNumTel = New String("0", 4 - Len(xNumTel)) & xNumTel
                         x = x & xNumTel
-                        Print(xFnum, x)
+                        PrintLine(xFnum, x)
                         ' Contabiliza o total de registros
                         tot54 = tot54 + 1
                         ' Incrementa no item de registros
@@ -1165,7 +1165,7 @@ Partial Public Class frmMainNFE
                     x += New String("0", 12) ' Valor do ICMS
                     x += New String("0", 12) ' Valor do ISS
                     x += New String("0", 4)
-                    Print(xFnum, x)
+                    PrintLine(xFnum, x)
                     ' Contabiliza o total de registros
                     tot54 = tot54 + 1
                 End If
@@ -1201,7 +1201,7 @@ Partial Public Class frmMainNFE
                     x += New String("0", 12) 'Valor do ICMS
                     x += New String("0", 12) 'Valor do ISS
                     x += New String("0", 4)
-                    Print(xFnum, x)
+                    PrintLine(xFnum, x)
                     ' Contabiliza o total de registros
                     tot54 = tot54 + 1
                 End If
@@ -1237,7 +1237,7 @@ Partial Public Class frmMainNFE
                     x += New String("0", 12) 'Valor do ICMS
                     x += New String("0", 12) 'Valor do ISS
                     x += New String("0", 4)
-                    Print(xFnum, x)
+                    PrintLine(xFnum, x)
                     ' Contabiliza o total de registros
                     tot54 = tot54 + 1
                 End If
@@ -1315,7 +1315,7 @@ Partial Public Class frmMainNFE
                 x = x & New String("0", 4)
                 x = x & New String("0", 5)
                 x = x & New String("0", 13)
-                Print(xFnum, x)
+                PrintLine(xFnum, x)
                 ' Contabiliza o total de registros
                 tot75 = tot75 + 1
             Loop
@@ -1378,7 +1378,7 @@ Partial Public Class frmMainNFE
                 x = x & New String("0", 4)
                 x = x & New String("0", 5)
                 x = x & New String("0", 13)
-                Print(xFnum, x)
+                PrintLine(xFnum, x)
                 '' Contabiliza o total de registros
                 tot75 = tot75 + 1
             Loop
@@ -1433,7 +1433,7 @@ Partial Public Class frmMainNFE
         ' Pads with spaces so the final 1 lands at position 126. For example, a 60-character
         ' record gets 65 spaces. Beyond 125 characters, Space gets a negative count and throws.
         x = x & Space(125 - Len(x)) & "1"
-        Print(xFnum, x)
+        PrintLine(xFnum, x)
 
         FileClose(xFnum)
 
