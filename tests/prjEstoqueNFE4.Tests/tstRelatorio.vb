@@ -104,6 +104,86 @@ Public Class tstRelatorio
         IO.File.Delete(lcArq)
     End Sub
 
+    ''' <summary>
+    ''' Administrador → Importa NFe, a folder with two authorised NF-e (nfeProc): the company's is
+    ''' offered and imported (invoice, item, customer, product, authorised XML); the other CNPJ's
+    ''' is rejected.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportaNFe_PastaComDuasNotas_ImportaADaEmpresaERecusaAOutra()
+        Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-xml")
+        Dim lcChave As String = mFunChave("11222333000181", "000000321")
+        IO.Directory.CreateDirectory(lcPasta)
+        IO.File.WriteAllText(IO.Path.Combine(lcPasta, lcChave & "-procNFe.xml"), mFunNFe("11222333000181", lcChave))
+        IO.File.WriteAllText(IO.Path.Combine(lcPasta, "outra-procNFe.xml"), mFunNFe("99888777000166", mFunChave("99888777000166", "000000321")))
+        Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', EndUFE = 'SP'")
+        mBase.mMensagens.Clear()
+
+        ' The screen, then Carrega XML: a file of the folder in the open dialog.
+        Dim lcTela As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() lcMain.mnuAdmImp.PerformClick()))
+        Dim lcForm As NorreRen.frmImportaXML = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcForm = Application.OpenForms.OfType(Of NorreRen.frmImportaXML).FirstOrDefault(Function(f) f.Visible)
+                                         Return lcForm IsNot Nothing
+                                     End Function))
+        Dim lcCarrega As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "cmdCarregaXML").PerformClick()))
+        Dim lcAbrir As Button = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcAbrir = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).SelectMany(Function(f) mFunControles(f)).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open")
+                                         Return lcAbrir IsNot Nothing
+                                     End Function))
+        mBase.gSubExecuta(Sub()
+                              mFunControles(lcAbrir.FindForm()).OfType(Of ComboBox).First(Function(c) c.Text = "*.xml").Text = IO.Path.Combine(lcPasta, lcChave & "-procNFe.xml")
+                              lcAbrir.PerformClick()
+                          End Sub)
+        Assert.True(lcCarrega.Wait(30000))
+        Assert.Equal({"Selecione as NFe's para efetuar a importação"}, mBase.mMensagens)
+        mBase.gSubExecuta(Sub()
+                              Assert.Equal({lcChave & "-procNFe.xml|Inclusão"}, mFunCtl(Of ListView)(lcForm, "lstArquivos").Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(1).Text & If(i.Checked, "", "|não marcado")))
+                              Assert.Equal({"outra-procNFe.xml|CNPJ Divergente do CNPJ do Emissor"}, mFunCtl(Of ListView)(lcForm, "lstArquivosInv").Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(1).Text))
+                          End Sub)
+
+        ' Importa para base.
+        mBase.mMensagens.Clear()
+        Dim lnErros As Integer = mBase.gFunErrosSQL().Count
+        mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "cmdImpBase").PerformClick())
+        Assert.Equal({"Importação efetuada com sucesso"}, mBase.mMensagens)
+        mBase.gSubExecuta(Sub() Assert.Equal("Incluido (OK)", mFunCtl(Of ListView)(lcForm, "lstArquivos").Items(0).SubItems(1).Text))
+        Assert.Equal("000321|001|99|135240000000001|250.00|Cliente Importado S/A", mBase.gFunLeValor("SELECT CodNot + '|' + CodSerie + '|' + CONVERT(varchar, StatusNFE) + '|' + vnProt + '|' + CONVERT(varchar, VlrTotal) + '|' + (SELECT RazSoc FROM StCliente WHERE StCliente.SeqReg = StMovNotaVda.SeqCli) FROM StMovNotaVda WHERE ChaveAcesso = '" & lcChave & "'"))
+        Assert.Equal("Arruela lisa|100|250.00", mBase.gFunLeValor("SELECT I.Descricao + '|' + CONVERT(varchar, CONVERT(int, I.Qtde)) + '|' + CONVERT(varchar, I.VlrTotal) FROM StMovItemVda I JOIN StMovNotaVda N ON N.SeqEmp = I.SeqEmp AND N.CodLoj = I.CodLoj AND N.CodMov = I.CodMov WHERE N.ChaveAcesso = '" & lcChave & "'"))
+        Assert.Contains(lcChave, CStr(mBase.gFunLeValor("SELECT ArqNFeAut FROM StMovNotaVdaNFe A JOIN StMovNotaVda N ON N.SeqReg = A.SeqReg WHERE N.ChaveAcesso = '" & lcChave & "'")))
+        Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StMovNotaVda")))
+        Assert.Empty(mBase.gFunErrosSQL().Skip(lnErros))
+        mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "Button1").PerformClick())
+        Assert.True(lcTela.Wait(10000))
+        IO.Directory.Delete(lcPasta, True)
+    End Sub
+
+    Private Function mFunChave(ByVal vCNPJ As String, ByVal vNumero As String) As String
+        Dim lcChave As String = "35" & "2403" & vCNPJ & "55" & "001" & vNumero & "1" & "12345678"
+        Return lcChave & New NorreRen.modEnvia().mFunDigVerMod11(lcChave)
+    End Function
+
+    ''' <summary>An authorised NF-e 4.00 (nfeProc with protNFe) of the emitter vCNPJ: one item, 250,00 with 18% ICMS.</summary>
+    Private Function mFunNFe(ByVal vCNPJ As String, ByVal vChave As String) As String
+        Return "<?xml version=""1.0"" encoding=""UTF-8""?><nfeProc versao=""4.00"" xmlns=""http://www.portalfiscal.inf.br/nfe""><NFe><infNFe Id=""NFe" & vChave & """ versao=""4.00"">" &
+            "<ide><cUF>35</cUF><cNF>12345678</cNF><natOp>Venda</natOp><mod>55</mod><serie>1</serie><nNF>321</nNF><dhEmi>2024-03-10T10:00:00-03:00</dhEmi><dhSaiEnt>2024-03-10T10:00:00-03:00</dhSaiEnt>" &
+            "<tpNF>1</tpNF><idDest>1</idDest><cMunFG>3509502</cMunFG><tpImp>1</tpImp><tpEmis>1</tpEmis><cDV>" & Right(vChave, 1) & "</cDV><tpAmb>1</tpAmb><finNFe>1</finNFe><indFinal>0</indFinal><indPres>1</indPres><procEmi>0</procEmi><verProc>1.0</verProc></ide>" &
+            "<emit><CNPJ>" & vCNPJ & "</CNPJ><xNome>Emitente</xNome><enderEmit><xLgr>Rua das Flores</xLgr><nro>100</nro><xBairro>Centro</xBairro><cMun>3509502</cMun><xMun>Campinas</xMun><UF>SP</UF><CEP>13010000</CEP><cPais>1058</cPais><xPais>Brasil</xPais></enderEmit><IE>244000000111</IE><CRT>3</CRT></emit>" &
+            "<dest><CNPJ>33444555000172</CNPJ><xNome>Cliente Importado S/A</xNome><enderDest><xLgr>Av. Brasil</xLgr><nro>500</nro><xBairro>Jardim</xBairro><cMun>3550308</cMun><xMun>Sao Paulo</xMun><UF>SP</UF><CEP>01430000</CEP><cPais>1058</cPais><xPais>Brasil</xPais><fone>1133330000</fone></enderDest><indIEDest>1</indIEDest><IE>110042490114</IE></dest>" &
+            "<det nItem=""1""><prod><cProd>P9</cProd><cEAN>SEM GTIN</cEAN><xProd>Arruela lisa</xProd><NCM>73182200</NCM><CFOP>5102</CFOP><uCom>UN</uCom><qCom>100.0000</qCom><vUnCom>2.50</vUnCom><vProd>250.00</vProd><cEANTrib>SEM GTIN</cEANTrib><uTrib>UN</uTrib><qTrib>100.0000</qTrib><vUnTrib>2.50</vUnTrib><indTot>1</indTot></prod>" &
+            "<imposto><ICMS><ICMS00><orig>0</orig><CST>00</CST><modBC>3</modBC><vBC>250.00</vBC><pICMS>18.00</pICMS><vICMS>45.00</vICMS></ICMS00></ICMS></imposto></det>" &
+            "<total><ICMSTot><vBC>250.00</vBC><vICMS>45.00</vICMS><vBCST>0.00</vBCST><vST>0.00</vST><vProd>250.00</vProd><vFrete>0.00</vFrete><vSeg>0.00</vSeg><vDesc>0.00</vDesc><vIPI>0.00</vIPI><vOutro>0.00</vOutro><vNF>250.00</vNF></ICMSTot></total>" &
+            "<transp><modFrete>9</modFrete></transp><pag><detPag><tPag>01</tPag><vPag>250.00</vPag></detPag></pag></infNFe>" &
+            "<Signature xmlns=""http://www.w3.org/2000/09/xmldsig#""><SignedInfo><Reference URI=""#NFe" & vChave & """><DigestValue>AAAA</DigestValue></Reference></SignedInfo><SignatureValue>AAAA</SignatureValue></Signature></NFe>" &
+            "<protNFe versao=""4.00""><infProt><tpAmb>1</tpAmb><verAplic>SP_NFE_PL009_V4</verAplic><chNFe>" & vChave & "</chNFe><dhRecbto>2024-03-10T10:05:00-03:00</dhRecbto><nProt>135240000000001</nProt><digVal>AAAA</digVal><cStat>100</cStat><xMotivo>Autorizado o uso da NF-e</xMotivo></infProt></protNFe></nfeProc>"
+    End Function
+
+    Private Function mFunCtl(Of T As Control)(ByVal vForm As Form, ByVal vNome As String) As T
+        Return DirectCast(vForm.Controls.Find(vNome, True)(0), T)
+    End Function
+
     Private Function mFunControles(ByVal vPai As Control) As IEnumerable(Of Control)
         Return vPai.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(mFunControles(c)))
     End Function
