@@ -2,7 +2,7 @@
 # Starts the program under Mono with its stand-ins: builds if needed, starts the SQL Server stand-in,
 # writes the settings that point at this machine when they are missing, then runs the exe.
 #   SQL_PORT (default 14330), SA_PASSWORD (default: the password the login screen proposes at the first run),
-#   DATA_DIR (default ./data: the stand-in's databases)
+#   DATA_DIR (default ./data: the stand-in's databases), LIC_PORT (default 14340: the licence service stand-in)
 set -e
 cd "$(dirname "$0")"
 ROOT=$PWD
@@ -13,6 +13,7 @@ DATA_DIR=${DATA_DIR:-$ROOT/data}
 BIN=002_prjEstoqueNFE4/src/bin/Debug/net48
 [ -f $BIN/prjEstoqueNFE4.exe ] || dotnet build prjEstoqueNFE4.sln -c Debug -nologo -v:q
 [ -f stubs/SqlServer/bin/SqlServer.dll ] || dotnet build stubs/SqlServer/SqlServer.vbproj -c Release -nologo -v:q
+[ -f stubs/Licenca/bin/Licenca.dll ] || dotnet build stubs/Licenca/Licenca.vbproj -c Release -nologo -v:q
 mkdir -p "$DATA_DIR"
 if ! (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null; then
   dotnet stubs/SqlServer/bin/SqlServer.dll --port $SQL_PORT --data "$DATA_DIR" --script "$ROOT/$BIN/Banco/CriaBase.sql" \
@@ -30,8 +31,15 @@ if [ -x /usr/sbin/cupsd ]; then
 fi
 INI=$BIN/prjEstoqueNFE4.ini
 [ -f $INI ] || printf '[DataBase]\r\nServer=127.0.0.1,%s\r\nCatalogo=127.0.0.1,%s\r\n' $SQL_PORT $SQL_PORT > $INI
-# The licence/update web service: pointed at this machine (LIC_URL), where nothing answers unless a stand-in is started.
-LIC_URL=${LIC_URL:-http://127.0.0.1:1/webservice/validaempresa.asmx}
+# The licence/update web service: its stand-in (always refuses) on this machine, LIC_PORT.
+LIC_PORT=${LIC_PORT:-14340}
+if ! (echo > /dev/tcp/127.0.0.1/$LIC_PORT) 2>/dev/null; then
+  dotnet stubs/Licenca/bin/Licenca.dll --port $LIC_PORT --log "$DATA_DIR/licenca.log" >> "$DATA_DIR/licenca.out" 2>&1 &
+  LICPID=$!
+  trap 'kill $SQLPID $LICPID 2>/dev/null' EXIT
+  for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$LIC_PORT) 2>/dev/null && break; sleep 0.2; done
+fi
+LIC_URL=http://127.0.0.1:$LIC_PORT/webservice/validaempresa.asmx
 CFG=$BIN/prjEstoqueNFE4.exe.config
 if ! grep -q validaempresa $CFG 2>/dev/null; then
   # the build writes the binding redirects into the .config; the two settings are added beside them
@@ -42,5 +50,7 @@ if ! grep -q validaempresa $CFG 2>/dev/null; then
   SETTINGS="<applicationSettings><prjEstoqueNFE4.My.MySettings><setting name=\"prjEstoqueNFE4_br_com_sydevik_www2_validaempresa\" serializeAs=\"String\"><value>$LIC_URL</value></setting></prjEstoqueNFE4.My.MySettings><NorreRen.My.MySettings><setting name=\"NorreRen_br_com_sydevik_www2_validaempresa\" serializeAs=\"String\"><value>$LIC_URL</value></setting></NorreRen.My.MySettings></applicationSettings>"
   awk -v a="$SECTIONS" -v b="$SETTINGS" '/<configuration>/{print; print a; next} /<\/configuration>/{print b} {print}' $CFG > $CFG.new && mv $CFG.new $CFG
 fi
+# an existing .config (e.g. one of an earlier start) is pointed at the stand-in's port
+sed -i "s#<value>[^<]*validaempresa.asmx</value>#<value>$LIC_URL</value>#g" $CFG
 cd $BIN
 mono prjEstoqueNFE4.exe "$@"

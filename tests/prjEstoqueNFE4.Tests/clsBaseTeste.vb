@@ -44,6 +44,16 @@ Public Class clsBaseTeste
             If IO.File.Exists(lcCarregado) And Not IO.File.Exists(IO.Path.Combine(lcDir, lcArq)) Then IO.File.Move(lcCarregado, IO.Path.Combine(lcDir, lcArq))
         Next
 
+        ' Both parts' settings (the licence service's address, pointed by .ci/test at its stand-in) from
+        ' this test's .config: Mono's settings provider reads only the entry assembly's, and here there is none.
+        For Each lcAsm As Reflection.Assembly In {GetType(prjEstoqueNFE4.frmMainNFE).Assembly, GetType(NorreRen.modEnvia).Assembly}
+            Dim lcNome As String = lcAsm.GetName.Name & ".My.MySettings"
+            Dim lcSettings As Configuration.ApplicationSettingsBase = lcAsm.GetType(lcNome).GetProperty("Default").GetValue(Nothing)
+            For Each lcSet As Configuration.SettingElement In CType(Configuration.ConfigurationManager.GetSection("applicationSettings/" & lcNome), Configuration.ClientSettingsSection).Settings
+                lcSettings(lcSet.Name) = lcSet.Value.ValueXml.InnerText
+            Next
+        Next
+
         mThread = New Thread(Sub()
                                  mTela = New Control
                                  mTela.CreateControl()

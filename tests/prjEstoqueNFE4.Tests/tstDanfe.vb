@@ -1,10 +1,10 @@
 Imports System.Threading.Tasks
 
 ''' <summary>
-''' Issue 8: the DANFE of an authorised invoice from the invoice screen's DANFE button
-''' (gSubPrintDanfe → mSubPrintDanfe_PDF, then the print to the default printer) opens as a PDF
-''' and its access-key bars read as Code 128 of the 44-digit key; the accountant ZIP, the other
-''' caller of mSubPrintDanfe_PDF, stays behind the licence.
+''' Issue 8: the DANFE of an authorised invoice (mSubPrintDanfe_PDF, what gSubPrintDanfe runs after
+''' its licence check) opens as a PDF and its access-key bars read as Code 128 of the 44-digit key.
+''' Issue 13: the invoice screen's DANFE button stops at the licence check (the licence service's
+''' stand-in refuses), and so does the accountant ZIP, the other caller of mSubPrintDanfe_PDF.
 ''' </summary>
 Public Class tstDanfe
     Implements IClassFixture(Of clsBaseTeste)
@@ -16,41 +16,14 @@ Public Class tstDanfe
         mBase.mMensagens.Clear()
     End Sub
 
+    ''' <summary>The DANFE button: the licence service refuses (verificaCNPJ4 False), the code says so; no print dialog, no PDF.</summary>
     <Fact>
-    Public Sub NotaFiscal_BotaoDanfe_PdfComCodigoDeBarrasDaChave()
+    Public Sub NotaFiscal_BotaoDanfe_RecusaDaLicenca()
         Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase)
-        Dim lnSeqEmp As Integer
-        Dim lcChave As String
-
-        ' The program started (limited mode: no licence key) and its company.
         Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
-        mBase.gSubExecuta(Sub() lnSeqEmp = gnSeqEmp)
-        mBase.mMensagens.Clear()
+        Dim lcChave As String = mFunNotaAutorizada(lcPasta)
 
-        ' The NF-e folder of the company, as the NF-e parameters screen keeps it.
-        NorreRen.modGL.gFunGravaRegistro("Path", lcPasta, lnSeqEmp)
-
-        ' Invoice 123 series 1 of 10/03/2024 as the invoice screen saves it, authorised as the
-        ' transmission records it (key, status 99, protocol, the nfeProc in StMovNotaVdaNFe).
-        lcChave = "35" & "2403" & "11222333000181" & "55" & "001" & "000000123" & "1" & "12345678"
-        lcChave &= New NorreRen.modEnvia().mFunDigVerMod11(lcChave)
-        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', RazSoc = 'Comercio Teste Ltda', NomEmp = 'Comercio Teste', EndNom = 'Rua das Flores', " &
-                        "EndNum = '100', EndBai = 'Centro', EndCid = 'Campinas', EndUFE = 'SP', EndCEP = '13010000', NumTelEmp = '1932320000', DocIES = '244000000111' WHERE SeqReg = @p0 " &
-                        "INSERT INTO StCliente (CodCli, NomCli, RazSoc, CodCgcCpf, CodReg, EndLog, EndNom, EndNum, EndBai, EndCid, EndUF, EndCEP, NumTel) " &
-                        "VALUES ('1', 'Cliente Teste', 'Cliente Teste S/A', '33444555000172', '110042490114', 'Av.', 'Brasil', '500', 'Jardim', 'Sao Paulo', 'SP', '01430000', '1133330000') " &
-                        "INSERT INTO StCadPro (CodPrd, CodInt, Descricao, UN, SitTrib) VALUES ('P1', 'P1', 'Parafuso sextavado', 'UN', '000') " &
-                        "INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, SeqAlt, CodNot, CodSerie, SeqCli, DtaEnt, DtaSai, HorSai, TipNot, CfoOpr, NatOperacao, modFrete, FlaNFComp, EndNomPEnt, " &
-                        "VlrProduto, VlrBruVenda, VlrBaseICM, VlrICMS, VlrTotal, VlrFatura, AliICMSNF, cNF, ChaveAcesso, tpEmis, StatusNFE, vnProt, dhRecbto, UserID, CodGrpDB) " &
-                        "SELECT SeqReg, COALESCE(SeqCtaPri, 0), 1, 0, '000000123', '1', (SELECT MAX(SeqReg) FROM StCliente), '20240310 10:00', '20240310', '10:00', '0', '5102', 'Venda', 9, 0, '', " &
-                        "250, 250, 250, 45, 250, 250, 18, '12345678', @p1, '1', 99, '135240000000001', '20240310 15:05:00', 'sa', 'D8' FROM SysEmpresa WHERE SeqReg = @p0 " &
-                        "INSERT INTO stMovItemVda (TipMov, SeqEmp, CodLoj, CodMov, CodMovSeq, SeqOrdDoc, CodMat, Descricao, UN, Qtde, VlrUnit, VlrTotal, SitTrib, CodCfo, VlrBase, PerIcms, VlrIcms, PerIPI) " &
-                        "SELECT 'VEND', SeqEmp, CodLoj, CodMov, 0, 1, 'P1', 'Parafuso sextavado', 'UN', 100, 2.5, 250, '000', '5102', 250, 18, 45, 0 FROM stMovNotaVda " &
-                        "INSERT INTO StMovNotaVdaNFe (SeqReg, ArqNFeAut) SELECT MAX(SeqReg), '<nfeProc versao=""4.00""><protNFe><infProt><chNFe>' + @p1 + '</chNFe></infProt></protNFe></nfeProc>' FROM stMovNotaVda",
-                        lnSeqEmp, lcChave)
-
-        ' Movimento → Nota Fiscal de venda; the invoice by its number (Enter in the search box);
-        ' DANFE, then OK in the print dialog (the default printer is the CUPS queue PDF). Its licence
-        ' call (verificaCNPJ4) gets no answer here (App.config: closed port); the code goes on then.
+        ' Movimento → Nota Fiscal de venda; the invoice by its number (Enter in the search box); DANFE.
         Dim lcTela As frmMatCadNotaVenda = mBase.gFunExecuta(Function()
                                                                  lcMain.mnuMovNotVenda.PerformClick()
                                                                  Dim f As frmMatCadNotaVenda = prjEstoqueNFE4.My.MyProject.Forms.frmMatCadNotaVenda
@@ -59,18 +32,45 @@ Public Class tstDanfe
                                                                  Return f
                                                              End Function)
         mBase.gSubExecuta(Sub() Assert.True(lcTela.cmdImprimeDanfe.Enabled))
+        mBase.mMensagens.Clear()
         Dim lcDanfe As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() lcTela.cmdImprimeDanfe.PerformClick()))
-        Dim lcDialogo As Form = Nothing
-        Assert.True(mBase.gFunEspera(Function()
-                                         lcDialogo = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = "Print" AndAlso f.Visible)
-                                         Return lcDialogo IsNot Nothing
-                                     End Function))
-        mBase.gSubExecuta(Sub() lcDialogo.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick())
         Assert.True(lcDanfe.Wait(60000))
+
+        Assert.Equal({"Licença do Software vencida, entre em contato com a Fornecedor Exemplo. www.fornecedor.example"}, mBase.mMensagens)
+        mBase.gSubExecuta(Sub() Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) f.Text = "Print"))
+        Assert.False(IO.File.Exists(IO.Path.Combine(lcPasta, "PDF", lcChave & "-nfe.PDF")))
+    End Sub
+
+    ''' <summary>Behind the licence check: the DANFE PDF as gSubPrintDanfe makes it (Begin, Print while True, End, saved under Path\PDF).</summary>
+    <Fact>
+    Public Sub NotaFiscal_DanfePdf_ComCodigoDeBarrasDaChave()
+        Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase)
+        mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        Dim lcChave As String = mFunNotaAutorizada(lcPasta)
+        Dim lcPdf As String = IO.Path.Combine(lcPasta, "PDF", lcChave & "-nfe.PDF")
+        Dim lnSeqReg As Integer = CInt(mBase.gFunLeValor("SELECT SeqReg FROM stMovNotaVda WHERE CodNot = '000000123'"))
+
+        ' What gSubPrintDanfe sets before its check (the invoice screen's connection, its company, the
+        ' print options' defaults), then what it runs after it.
+        mBase.gSubExecuta(Sub()
+                              Dim lcNFe As New NorreRen.modEnvia
+                              NorreRen.modDB.gServerName = gServerName : NorreRen.modDB.gDtabaseName = gDtabaseName
+                              NorreRen.modDB.gsUserId = gsUserId : NorreRen.modDB.gsSenhaUsuario = gsSenhaUsuario
+                              NorreRen.modDB.gnSeqEmp = gnSeqEmp
+                              NorreRen.modGL.mnTipAmb = "2" : NorreRen.modGL.mnContig = False
+                              NorreRen.modGL.mnFlaImpFatura = 1 : NorreRen.modGL.mnFlaFaturaVista = 1 : NorreRen.modGL.mnFlaPrtDtaSai = 1 : NorreRen.modGL.mnFlaPrtSYDEVIK = 1
+                              GetType(NorreRen.modEnvia).GetField("mnSeqRegImp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(lcNFe, lnSeqReg)
+                              Dim lcDoc As New PdfSharp.Pdf.PdfDocument
+                              IO.Directory.CreateDirectory(IO.Path.Combine(lcPasta, "PDF"))
+                              lcNFe.mSubBeginPrintDanfe_PDF()
+                              Do While lcNFe.mSubPrintDanfe_PDF(lcDoc)
+                              Loop
+                              lcNFe.mSubEndPrintDanfe_PDF()
+                              lcDoc.Save(lcPdf)
+                          End Sub)
         Assert.Empty(mBase.mMensagens)
 
         ' A PDF of one A4 page with the protocol (24-hour time) whose bars read as the key.
-        Dim lcPdf As String = IO.Path.Combine(lcPasta, "PDF", lcChave & "-nfe.PDF")
         Assert.Matches("Pages:\s+1\s", mFunExecuta("pdfinfo", """" & lcPdf & """"))
         Assert.Matches("Page size:\s+595(\.\d+)? x 842(\.\d+)? pts \(A4\)", mFunExecuta("pdfinfo", """" & lcPdf & """"))
         Assert.Contains("135240000000001 10/03/2024 15:05", mFunExecuta("pdftotext", """" & lcPdf & """ -"))
@@ -90,6 +90,36 @@ Public Class tstDanfe
         Assert.Equal({"Operação não permitida, licença de uso vencida!"}, mBase.mMensagens)
         mBase.gSubExecuta(Sub() Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) TypeOf f Is frmGerRemessa))
     End Sub
+
+    ''' <summary>
+    ''' The company's NF-e folder vPasta, as the NF-e parameters screen keeps it, and (once) invoice
+    ''' 123 series 1 of 10/03/2024 as the invoice screen saves it, authorised as the transmission
+    ''' records it (key, status 99, protocol, the nfeProc in StMovNotaVdaNFe). Returns its key.
+    ''' </summary>
+    Private Function mFunNotaAutorizada(ByVal vPasta As String) As String
+        Dim lnSeqEmp As Integer
+        Dim lcChave As String
+        mBase.gSubExecuta(Sub() lnSeqEmp = gnSeqEmp)
+        mBase.mMensagens.Clear()
+        NorreRen.modGL.gFunGravaRegistro("Path", vPasta, lnSeqEmp)
+        lcChave = "35" & "2403" & "11222333000181" & "55" & "001" & "000000123" & "1" & "12345678"
+        lcChave &= New NorreRen.modEnvia().mFunDigVerMod11(lcChave)
+        If mBase.gFunLeValor("SELECT COUNT(*) FROM stMovNotaVda WHERE CodNot = '000000123'") > 0 Then Return lcChave
+        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', RazSoc = 'Comercio Teste Ltda', NomEmp = 'Comercio Teste', EndNom = 'Rua das Flores', " &
+                        "EndNum = '100', EndBai = 'Centro', EndCid = 'Campinas', EndUFE = 'SP', EndCEP = '13010000', NumTelEmp = '1932320000', DocIES = '244000000111' WHERE SeqReg = @p0 " &
+                        "INSERT INTO StCliente (CodCli, NomCli, RazSoc, CodCgcCpf, CodReg, EndLog, EndNom, EndNum, EndBai, EndCid, EndUF, EndCEP, NumTel) " &
+                        "VALUES ('1', 'Cliente Teste', 'Cliente Teste S/A', '33444555000172', '110042490114', 'Av.', 'Brasil', '500', 'Jardim', 'Sao Paulo', 'SP', '01430000', '1133330000') " &
+                        "INSERT INTO StCadPro (CodPrd, CodInt, Descricao, UN, SitTrib) VALUES ('P1', 'P1', 'Parafuso sextavado', 'UN', '000') " &
+                        "INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, SeqAlt, CodNot, CodSerie, SeqCli, DtaEnt, DtaSai, HorSai, TipNot, CfoOpr, NatOperacao, modFrete, FlaNFComp, EndNomPEnt, " &
+                        "VlrProduto, VlrBruVenda, VlrBaseICM, VlrICMS, VlrTotal, VlrFatura, AliICMSNF, cNF, ChaveAcesso, tpEmis, StatusNFE, vnProt, dhRecbto, UserID, CodGrpDB) " &
+                        "SELECT SeqReg, COALESCE(SeqCtaPri, 0), 1, 0, '000000123', '1', (SELECT MAX(SeqReg) FROM StCliente), '20240310 10:00', '20240310', '10:00', '0', '5102', 'Venda', 9, 0, '', " &
+                        "250, 250, 250, 45, 250, 250, 18, '12345678', @p1, '1', 99, '135240000000001', '20240310 15:05:00', 'sa', 'D8' FROM SysEmpresa WHERE SeqReg = @p0 " &
+                        "INSERT INTO stMovItemVda (TipMov, SeqEmp, CodLoj, CodMov, CodMovSeq, SeqOrdDoc, CodMat, Descricao, UN, Qtde, VlrUnit, VlrTotal, SitTrib, CodCfo, VlrBase, PerIcms, VlrIcms, PerIPI) " &
+                        "SELECT 'VEND', SeqEmp, CodLoj, CodMov, 0, 1, 'P1', 'Parafuso sextavado', 'UN', 100, 2.5, 250, '000', '5102', 250, 18, 45, 0 FROM stMovNotaVda " &
+                        "INSERT INTO StMovNotaVdaNFe (SeqReg, ArqNFeAut) SELECT MAX(SeqReg), '<nfeProc versao=""4.00""><protNFe><infProt><chNFe>' + @p1 + '</chNFe></infProt></protNFe></nfeProc>' FROM stMovNotaVda",
+                        lnSeqEmp, lcChave)
+        Return lcChave
+    End Function
 
     Private Function mFunExecuta(ByVal vPrograma As String, ByVal vArgs As String) As String
         Using lcProc As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo(vPrograma, vArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
