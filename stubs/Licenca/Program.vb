@@ -2,6 +2,7 @@
 ' document/literal wrapped, namespace http://tempuri.org/), on 127.0.0.1 only. It ALWAYS refuses:
 ' verificaCNPJ4 answers false, GeraChaveProduto gives no key (a reply without "00:"),
 ' VerificaUpdate answers false with a message that no update is offered. Nothing changes that.
+' gravalog (the program's online log) writes its line to --log.
 ' Any other operation, or one without the elements the program's proxy sends, gets a SOAP fault.
 ' dotnet Licenca.dll --port <n> [--log <file>]
 Module Program
@@ -11,7 +12,8 @@ Module Program
    ReadOnly Operacoes As New Dictionary(Of String, String()) From {
       {"verificaCNPJ4", {"vCNPJ", "vRazSocial", "vTelefone", "vEMAIL", "vVerPro", "vFlaEmi"}},
       {"GeraChaveProduto", {"vCNPJ"}},
-      {"VerificaUpdate", {"vCNPJ", "vVersao", "vMSG"}}}
+      {"VerificaUpdate", {"vCNPJ", "vVersao", "vMSG"}},
+      {"gravalog", {"MacAdress", "CNPJ", "log", "app", "machinename"}}}
    Dim LogPath As String
 
    Function Main(args As String()) As Integer
@@ -62,6 +64,8 @@ Module Program
                resposta = Resultado("verificaCNPJ4", "<verificaCNPJ4Result>false</verificaCNPJ4Result>")
             Case "GeraChaveProduto"
                resposta = Resultado("GeraChaveProduto", "<GeraChaveProdutoResult>01:Nenhuma chave liberada para o CNPJ " & Esc(valores("vCNPJ")) & "</GeraChaveProdutoResult>")
+            Case "gravalog"
+               resposta = Resultado("gravalog", "")
             Case Else
                resposta = Resultado("VerificaUpdate", "<VerificaUpdateResult>false</VerificaUpdateResult><vMSG>Nenhuma atualização disponível para a versão " & Esc(valores("vVersao")) & ".</vMSG>")
          End Select

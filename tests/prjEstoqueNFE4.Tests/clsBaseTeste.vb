@@ -28,6 +28,21 @@ Public Class clsBaseTeste
     Private mTimer As Windows.Forms.Timer
     Private mfResponde As Boolean
 
+    ''' <summary>
+    ''' Once a process: both parts' settings (the licence service's address, pointed by .ci/test at
+    ''' its stand-in) from this test's .config, as Mono's settings provider reads only the entry
+    ''' assembly's .config and a test process has none.
+    ''' </summary>
+    Shared Sub New()
+        For Each lcAsm As Reflection.Assembly In {GetType(prjEstoqueNFE4.frmMainNFE).Assembly, GetType(NorreRen.modEnvia).Assembly}
+            Dim lcNome As String = lcAsm.GetName.Name & ".My.MySettings"
+            Dim lcSettings As Configuration.ApplicationSettingsBase = lcAsm.GetType(lcNome).GetProperty("Default").GetValue(Nothing)
+            For Each lcSet As Configuration.SettingElement In CType(Configuration.ConfigurationManager.GetSection("applicationSettings/" & lcNome), Configuration.ClientSettingsSection).Settings
+                lcSettings(lcSet.Name) = lcSet.Value.ValueXml.InnerText
+            Next
+        Next
+    End Sub
+
     Public Sub New()
         Dim lcPronto As New ManualResetEvent(False)
         Dim lcDir As String = IO.Path.GetDirectoryName(GetType(prjEstoqueNFE4.frmMainNFE).Assembly.Location)
@@ -42,16 +57,6 @@ Public Class clsBaseTeste
         For Each lcArq As String In {"SysCidades.csv", "paises.txt"}
             Dim lcCarregado As String = IO.Path.Combine(lcDir, IO.Path.GetFileNameWithoutExtension(lcArq) & Left(IO.Path.GetExtension(lcArq), 3) & "1")
             If IO.File.Exists(lcCarregado) And Not IO.File.Exists(IO.Path.Combine(lcDir, lcArq)) Then IO.File.Move(lcCarregado, IO.Path.Combine(lcDir, lcArq))
-        Next
-
-        ' Both parts' settings (the licence service's address, pointed by .ci/test at its stand-in) from
-        ' this test's .config: Mono's settings provider reads only the entry assembly's, and here there is none.
-        For Each lcAsm As Reflection.Assembly In {GetType(prjEstoqueNFE4.frmMainNFE).Assembly, GetType(NorreRen.modEnvia).Assembly}
-            Dim lcNome As String = lcAsm.GetName.Name & ".My.MySettings"
-            Dim lcSettings As Configuration.ApplicationSettingsBase = lcAsm.GetType(lcNome).GetProperty("Default").GetValue(Nothing)
-            For Each lcSet As Configuration.SettingElement In CType(Configuration.ConfigurationManager.GetSection("applicationSettings/" & lcNome), Configuration.ClientSettingsSection).Settings
-                lcSettings(lcSet.Name) = lcSet.Value.ValueXml.InnerText
-            Next
         Next
 
         mThread = New Thread(Sub()
