@@ -160,6 +160,50 @@ Public Class tstRelatorio
         IO.Directory.Delete(lcPasta, True)
     End Sub
 
+    ''' <summary>
+    ''' Gera arquivo Contador behind the menu's licence check (the screen the menu opens), a period
+    ''' and a ZIP name: mSubGeraLoteNFe asks the licence service, which refuses; no ZIP, the
+    ''' screen stays.
+    ''' </summary>
+    <Fact>
+    Public Sub GeraArquivoContador_ServicoDeLicencaRecusa()
+        Dim lcZip As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-LOTE.zip")
+        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', RazSoc = 'Comercio Teste Ltda'")
+        mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.mMensagens.Clear()
+
+        Dim lcTela As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() prjEstoqueNFE4.My.MyProject.Forms.frmGerRemessa.ShowDialog()))
+        Dim lcForm As frmGerRemessa = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcForm = Application.OpenForms.OfType(Of frmGerRemessa).FirstOrDefault(Function(f) f.Visible)
+                                         Return lcForm IsNot Nothing
+                                     End Function))
+        Dim lcGera As Task = Task.Run(Sub() mBase.gSubExecuta(Sub()
+                                                                   lcForm.txtDtaInicial.Value = #3/1/2024#
+                                                                   lcForm.txtDtaFinal.Value = #3/31/2024#
+                                                                   lcForm.cmdSalvar.PerformClick()
+                                                               End Sub))
+        Dim lcSalvar As Button = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcSalvar = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).SelectMany(Function(f) mFunControles(f)).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
+                                         Return lcSalvar IsNot Nothing
+                                     End Function))
+        mBase.gSubExecuta(Sub()
+                              mFunControles(lcSalvar.FindForm()).OfType(Of ComboBox).First(Function(c) c.Text = "LOTE_0103_3103.zip").Text = lcZip
+                              lcSalvar.PerformClick()
+                          End Sub)
+        Assert.True(lcGera.Wait(30000))
+
+        Assert.Equal({"Licença do Software vencida, entre em contato com a Fornecedor Exemplo Ltda. www.fornecedor.example"}, mBase.mMensagens)
+        Assert.Contains("verificaCNPJ4 vCNPJ=11222333000181", IO.File.ReadAllText(Environment.GetEnvironmentVariable("LICSTUB_LOG")))
+        Assert.False(IO.File.Exists(lcZip))
+        mBase.gSubExecuta(Sub()
+                              Assert.True(lcForm.Visible)
+                              lcForm.BotCancela.PerformClick()
+                          End Sub)
+        Assert.True(lcTela.Wait(10000))
+    End Sub
+
     Private Function mFunChave(ByVal vCNPJ As String, ByVal vNumero As String) As String
         Dim lcChave As String = "35" & "2403" & vCNPJ & "55" & "001" & vNumero & "1" & "12345678"
         Return lcChave & New NorreRen.modEnvia().mFunDigVerMod11(lcChave)
