@@ -204,6 +204,51 @@ Public Class tstRelatorio
         Assert.True(lcTela.Wait(10000))
     End Sub
 
+    ''' <summary>
+    ''' The invoice screen's Fatura button with a RelFAT layout beside the exe (test data; the
+    ''' program ships none and its Load then hides the button): the shown invoice printed.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaFiscal_BotaoFatura_ImprimeANotaMostrada()
+        Dim lcLayout As String = IO.Path.Combine(prjEstoqueNFE4.My.Application.Info.DirectoryPath, "RelFAT99.PRT")
+        IO.File.WriteAllText(lcLayout, "#PARAMETRO" & vbLf & "{" & vbLf & "@SEQNOTA AS NUMERO" & vbLf & "}" & vbLf & "#RECORDSET" & vbLf & "{" & vbLf &
+                             "SELECT CodNot, VlrTotal, StCliente.NomCli FROM StMovNotaVda LEFT JOIN StCliente ON StCliente.SeqReg = StMovNotaVda.SeqCli WHERE StMovNotaVda.SeqReg = @SEQNOTA " & vbLf & "}" & vbLf &
+                             "#PRINT" & vbLf & "{" & vbLf & "PRINT(1, 1, 10, ""L"", ""Fatura da nota"")" & vbLf & "PRINT(1, 5, 5, ""L"", QUERY(""CodNot"", """"))" & vbLf &
+                             "PRINT(2, 1, 10, ""L"", QUERY(""NomCli"", """"))" & vbLf & "PRINT(3, 1, 5, ""R"", FORMAT(QUERY(""VlrTotal"", """"), ""#,##0.00""))" & vbLf & "}" & vbLf)
+        Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubGrava("INSERT INTO StCliente (CodCli, NomCli) VALUES ('41', 'Cliente da Fatura') " &
+                        "INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, SeqAlt, CodNot, CodSerie, SeqCli, DtaEnt, TipNot, CfoOpr, VlrTotal, StatusNFE) " &
+                        "SELECT SeqReg, COALESCE(SeqCtaPri, 0), 7, 0, '000000456', '1', (SELECT MAX(SeqReg) FROM StCliente), '20240310', '0', '5102', 1234.5, 0 FROM SysEmpresa WHERE SeqReg = (SELECT MIN(SeqReg) FROM SysEmpresa) " &
+                        "INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, SeqAlt, CodNot, CodSerie, SeqCli, DtaEnt, TipNot, CfoOpr, VlrTotal, StatusNFE) " &
+                        "SELECT SeqReg, COALESCE(SeqCtaPri, 0), 8, 0, '000000457', '1', (SELECT MAX(SeqReg) FROM StCliente), '20240310', '0', '5102', 99, 0 FROM SysEmpresa WHERE SeqReg = (SELECT MIN(SeqReg) FROM SysEmpresa)")
+        mBase.mMensagens.Clear()
+
+        Try
+            Dim lcTela As frmMatCadNotaVenda = mBase.gFunExecuta(Function()
+                                                                     lcMain.mnuMovNotVenda.PerformClick()
+                                                                     Dim f As frmMatCadNotaVenda = prjEstoqueNFE4.My.MyProject.Forms.frmMatCadNotaVenda
+                                                                     f.txtCodNotPes.Text = "000000456"
+                                                                     GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.txtCodNotPes, {New KeyEventArgs(Keys.Enter)})
+                                                                     Return f
+                                                                 End Function)
+            ' The button as a Load that found the layout leaves it; the windows enabled again after
+            ' the hidden login dialog, as the program's Idle handler (ApplicationEvents) does.
+            Dim lcTexto As String = mFunImprime(Sub()
+                                                    lcMain.Enabled = True
+                                                    lcTela.cmdImprimeFat.Visible = True
+                                                    lcTela.cmdImprimeFat.Enabled = True
+                                                    lcTela.cmdImprimeFat.PerformClick()
+                                                End Sub, "Fatura da nota")
+
+            Assert.Matches("Fatura da nota\s+000000456", lcTexto)
+            Assert.Contains("Cliente da Fatura", lcTexto)
+            Assert.Matches("1[.,]234[.,]50", lcTexto)
+            Assert.Empty(mBase.mMensagens)
+        Finally
+            IO.File.Delete(lcLayout)
+        End Try
+    End Sub
+
     Private Function mFunChave(ByVal vCNPJ As String, ByVal vNumero As String) As String
         Dim lcChave As String = "35" & "2403" & vCNPJ & "55" & "001" & vNumero & "1" & "12345678"
         Return lcChave & New NorreRen.modEnvia().mFunDigVerMod11(lcChave)
