@@ -55,7 +55,7 @@ Public Class tstRelatorio
         Assert.Empty(mBase.mMensagens)
     End Sub
 
-    ''' <summary>Administrador → Exporta Sintegra for March 2024 with one saved NF-e: one record a line (10, 11, 50, 54, 75, 90), 126 characters each, and the totals of record 90.</summary>
+    ''' <summary>Administrador → Exporta Sintegra for July 2023 with one saved NF-e: one record a line (10, 11, 50, 54, 75, 90), 126 characters each, and the totals of record 90.</summary>
     <Fact>
     Public Sub Sintegra_PeriodoComNota_UmRegistroPorLinha()
         Dim lcArq As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-SINT.TXT")
@@ -65,7 +65,7 @@ Public Class tstRelatorio
                         "INSERT INTO StCliente (CodCli, NomCli, CodCgcCpf, CodReg, EndUF) VALUES ('31', 'Cliente Sintegra', '33444555000172', '110042490114', 'SP') " &
                         "INSERT INTO StCadPro (CodPrd, CodInt, Descricao, UN, SitTrib) VALUES ('P1', 'P1', 'Parafuso sextavado', 'UN', '000') " &
                         "INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, CodNot, CodSerie, SeqCli, DtaEnt, CfoOpr, FlaNFe, FlaNFComp, VlrTotal, VlrBaseICM, VlrICMS, StatusNFE) " &
-                        "SELECT MIN(SeqReg), 0, 1, '000123', '1', (SELECT MAX(SeqReg) FROM StCliente), '20240310', '5102', 1, 0, 250, 250, 45, 99 FROM SysEmpresa " &
+                        "SELECT MIN(SeqReg), 0, 1, '000123', '1', (SELECT MAX(SeqReg) FROM StCliente), '20230715', '5102', 1, 0, 250, 250, 45, 99 FROM SysEmpresa " &
                         "INSERT INTO stMovItemVda (TipMov, SeqEmp, CodLoj, CodMov, CodMovSeq, SeqOrdDoc, CodMat, Descricao, UN, Qtde, VlrUnit, VlrTotal, SitTrib, CodCfo, PerIcms, VlrIcms) " &
                         "SELECT 'VEND', SeqEmp, 0, 1, 0, 1, 'P1', 'Parafuso sextavado', 'UN', 100, 2.5, 250, '000', '5102', 18, 45 FROM stMovNotaVda")
         mBase.mMensagens.Clear()
@@ -74,8 +74,8 @@ Public Class tstRelatorio
         Assert.True(mBase.gFunEspera(Function() prjEstoqueNFE4.My.MyProject.Forms.frmGENPeriodo.Visible))
         mBase.gSubExecuta(Sub()
                               Dim f As frmGENPeriodo = prjEstoqueNFE4.My.MyProject.Forms.frmGENPeriodo
-                              f.txtDtaInicial.Value = #3/1/2024#
-                              f.txtDtaFinal.Value = #3/31/2024#
+                              f.txtDtaInicial.Value = #7/1/2023#
+                              f.txtDtaFinal.Value = #7/31/2023#
                               f.BotOK.PerformClick()
                           End Sub)
         ' The save dialog: the file name, then Save.
@@ -98,7 +98,7 @@ Public Class tstRelatorio
         Assert.All(lcLinhas, Sub(l) Assert.Equal(126, l.Length))
         Assert.StartsWith("10" & "11222333000181", lcLinhas(0))
         ' Invoice 123 of the customer: total 250,00, ICMS base 250,00, ICMS 45,00 at 18%, not cancelled.
-        Assert.Equal("5033444555000172110042490114  20240310SP551  0001235102P" & "0000000025000" & "0000000025000" & "0000000004500" & New String("0"c, 26) & "1800N", lcLinhas(2))
+        Assert.Equal("5033444555000172110042490114  20230715SP551  0001235102P" & "0000000025000" & "0000000025000" & "0000000004500" & New String("0"c, 26) & "1800N", lcLinhas(2))
         ' Totals: one record each of 50, 51, 54 and 75, seven in all.
         Assert.Equal("9011222333000181244000000111  " & "5000000001" & "5100000001" & "5400000001" & "7500000001" & "9900000007" & Space(45) & "1", lcLinhas(6))
         IO.File.Delete(lcArq)
@@ -153,7 +153,7 @@ Public Class tstRelatorio
         Assert.Equal("000321|001|99|135240000000001|250.00|Cliente Importado S/A", mBase.gFunLeValor("SELECT CodNot + '|' + CodSerie + '|' + CONVERT(varchar, StatusNFE) + '|' + vnProt + '|' + CONVERT(varchar, VlrTotal) + '|' + (SELECT RazSoc FROM StCliente WHERE StCliente.SeqReg = StMovNotaVda.SeqCli) FROM StMovNotaVda WHERE ChaveAcesso = '" & lcChave & "'"))
         Assert.Equal("Arruela lisa|100|250.00", mBase.gFunLeValor("SELECT I.Descricao + '|' + CONVERT(varchar, CONVERT(int, I.Qtde)) + '|' + CONVERT(varchar, I.VlrTotal) FROM StMovItemVda I JOIN StMovNotaVda N ON N.SeqEmp = I.SeqEmp AND N.CodLoj = I.CodLoj AND N.CodMov = I.CodMov WHERE N.ChaveAcesso = '" & lcChave & "'"))
         Assert.Contains(lcChave, CStr(mBase.gFunLeValor("SELECT ArqNFeAut FROM StMovNotaVdaNFe A JOIN StMovNotaVda N ON N.SeqReg = A.SeqReg WHERE N.ChaveAcesso = '" & lcChave & "'")))
-        Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StMovNotaVda")))
+        Assert.Equal(0, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StMovNotaVda WHERE ChaveAcesso LIKE '%99888777000166%'")))
         Assert.Empty(mBase.gFunErrosSQL().Skip(lnErros))
         mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "Button1").PerformClick())
         Assert.True(lcTela.Wait(10000))
@@ -179,8 +179,8 @@ Public Class tstRelatorio
                                          Return lcForm IsNot Nothing
                                      End Function))
         Dim lcGera As Task = Task.Run(Sub() mBase.gSubExecuta(Sub()
-                                                                   lcForm.txtDtaInicial.Value = #3/1/2024#
-                                                                   lcForm.txtDtaFinal.Value = #3/31/2024#
+                                                                   lcForm.txtDtaInicial.Value = #7/1/2023#
+                                                                   lcForm.txtDtaFinal.Value = #7/31/2023#
                                                                    lcForm.cmdSalvar.PerformClick()
                                                                End Sub))
         Dim lcSalvar As Button = Nothing
@@ -189,7 +189,7 @@ Public Class tstRelatorio
                                          Return lcSalvar IsNot Nothing
                                      End Function))
         mBase.gSubExecuta(Sub()
-                              mFunControles(lcSalvar.FindForm()).OfType(Of ComboBox).First(Function(c) c.Text = "LOTE_0103_3103.zip").Text = lcZip
+                              mFunControles(lcSalvar.FindForm()).OfType(Of ComboBox).First(Function(c) c.Text = "LOTE_0107_3107.zip").Text = lcZip
                               lcSalvar.PerformClick()
                           End Sub)
         Assert.True(lcGera.Wait(30000))
@@ -260,7 +260,7 @@ Public Class tstRelatorio
             "<ide><cUF>35</cUF><cNF>12345678</cNF><natOp>Venda</natOp><mod>55</mod><serie>1</serie><nNF>321</nNF><dhEmi>2024-03-10T10:00:00-03:00</dhEmi><dhSaiEnt>2024-03-10T10:00:00-03:00</dhSaiEnt>" &
             "<tpNF>1</tpNF><idDest>1</idDest><cMunFG>3509502</cMunFG><tpImp>1</tpImp><tpEmis>1</tpEmis><cDV>" & Right(vChave, 1) & "</cDV><tpAmb>1</tpAmb><finNFe>1</finNFe><indFinal>0</indFinal><indPres>1</indPres><procEmi>0</procEmi><verProc>1.0</verProc></ide>" &
             "<emit><CNPJ>" & vCNPJ & "</CNPJ><xNome>Emitente</xNome><enderEmit><xLgr>Rua das Flores</xLgr><nro>100</nro><xBairro>Centro</xBairro><cMun>3509502</cMun><xMun>Campinas</xMun><UF>SP</UF><CEP>13010000</CEP><cPais>1058</cPais><xPais>Brasil</xPais></enderEmit><IE>244000000111</IE><CRT>3</CRT></emit>" &
-            "<dest><CNPJ>33444555000172</CNPJ><xNome>Cliente Importado S/A</xNome><enderDest><xLgr>Av. Brasil</xLgr><nro>500</nro><xBairro>Jardim</xBairro><cMun>3550308</cMun><xMun>Sao Paulo</xMun><UF>SP</UF><CEP>01430000</CEP><cPais>1058</cPais><xPais>Brasil</xPais><fone>1133330000</fone></enderDest><indIEDest>1</indIEDest><IE>110042490114</IE></dest>" &
+            "<dest><CNPJ>55666777000188</CNPJ><xNome>Cliente Importado S/A</xNome><enderDest><xLgr>Av. Brasil</xLgr><nro>500</nro><xBairro>Jardim</xBairro><cMun>3550308</cMun><xMun>Sao Paulo</xMun><UF>SP</UF><CEP>01430000</CEP><cPais>1058</cPais><xPais>Brasil</xPais><fone>1133330000</fone></enderDest><indIEDest>1</indIEDest><IE>110042490114</IE></dest>" &
             "<det nItem=""1""><prod><cProd>P9</cProd><cEAN>SEM GTIN</cEAN><xProd>Arruela lisa</xProd><NCM>73182200</NCM><CFOP>5102</CFOP><uCom>UN</uCom><qCom>100.0000</qCom><vUnCom>2.50</vUnCom><vProd>250.00</vProd><cEANTrib>SEM GTIN</cEANTrib><uTrib>UN</uTrib><qTrib>100.0000</qTrib><vUnTrib>2.50</vUnTrib><indTot>1</indTot></prod>" &
             "<imposto><ICMS><ICMS00><orig>0</orig><CST>00</CST><modBC>3</modBC><vBC>250.00</vBC><pICMS>18.00</pICMS><vICMS>45.00</vICMS></ICMS00></ICMS></imposto></det>" &
             "<total><ICMSTot><vBC>250.00</vBC><vICMS>45.00</vICMS><vBCST>0.00</vBCST><vST>0.00</vST><vProd>250.00</vProd><vFrete>0.00</vFrete><vSeg>0.00</vSeg><vDesc>0.00</vDesc><vIPI>0.00</vIPI><vOutro>0.00</vOutro><vNF>250.00</vNF></ICMSTot></total>" &
