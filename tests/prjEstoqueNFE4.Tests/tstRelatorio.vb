@@ -28,6 +28,8 @@ Public Class tstRelatorio
         mBase.gSubExecuta(Sub() Assert.True(lcMain.mnuLista.Visible And lcItem.Enabled))
         Dim lcTexto As String = mFunImprime(Sub() lcItem.PerformClick(), "Listagem")
 
+        ' The listing's right is an activity of its own, beside the program's (VDA stays).
+        Assert.Equal("LISCLI|VDA", mBase.gFunLeValor("SELECT A.CodAtv + '|' + (SELECT CodAtv FROM SegAtividade WHERE SeqReg = 1) FROM SysListagem L JOIN SegAtividade A ON A.SeqReg = L.SeqReg"))
         Assert.Contains("Listagem de Clientes", lcTexto)
         Assert.Matches("Mercado Boa Vista\s+33\.444\.555/0001-72\s+Recife\s+PE", lcTexto)
         Assert.Matches("Padaria Aurora\s+11\.222\.333/0001-81\s+Campinas\s+SP", lcTexto)

@@ -1382,8 +1382,9 @@ CREATE TABLE SysIndIBPT (
 )
 GO
 
+/* Cada listagem tem a atividade SegAtividade.SeqReg = SysListagem.SeqReg (gSubCarregaArqImpressao), na faixa 8101-8499 */
 CREATE TABLE SysListagem (
-   SeqReg int IDENTITY(1,1) NOT NULL,
+   SeqReg int IDENTITY(8101,1) NOT NULL,
    Descricao varchar(255) NULL,
    DtaFile datetime NULL,
    Hab varchar(50) NULL,
