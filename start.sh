@@ -21,6 +21,13 @@ if ! (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null; then
   trap 'kill $SQLPID 2>/dev/null' EXIT
   for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null && break; sleep 0.2; done
 fi
+# The SAT fiscal device's stand-in (for callers of NorreRen's gFunTransmiteSAT): answers the requests dropped in SAT_DIR,
+# the folder the library's SAT "Path" setting names.
+SAT_DIR=${SAT_DIR:-$DATA_DIR/sat}
+[ -f stubs/SAT/bin/SAT.dll ] || dotnet build stubs/SAT/SAT.vbproj -c Release -nologo -v:q
+dotnet stubs/SAT/bin/SAT.dll --dir "$SAT_DIR" >> "$DATA_DIR/sat.out" 2>&1 &
+SATPID=$!
+trap 'kill $SQLPID $SATPID 2>/dev/null' EXIT
 # The printer of the jobs that print: CUPS with a cups-pdf queue PDF (the default when none is set), started when not running.
 if [ -x /usr/sbin/cupsd ]; then
   cupsup() { LC_ALL=C lpstat -r 2>/dev/null | grep -q 'scheduler is running'; }

@@ -47,6 +47,7 @@ Partial Public Class modEnvia
       Dim mNomeCli As String = ""
       Dim mFlaPrdImp As Boolean = False
 
+      gnSeqEmp = vSeqEmp
       gsUserId = vLogin
       gServerName = vServer
       gsSenhaUsuario = vSenha

@@ -1021,7 +1021,7 @@ CREATE TABLE StMovPedVenda (
    PerProp money NULL,
    QRCode varchar(255) NULL,
    RazSocPEnt varchar(255) NULL,
-   SAT_assinaturaQRCODE varchar(255) NULL,
+   SAT_assinaturaQRCODE varchar(500) NULL,
    SAT_chaveConsulta varchar(255) NULL,
    SAT_chaveConsulta_CANC varchar(255) NULL,
    SAT_CPFCNPJValue varchar(255) NULL,

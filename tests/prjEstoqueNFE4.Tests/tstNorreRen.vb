@@ -1,0 +1,109 @@
+Imports Microsoft.Win32
+
+''' <summary>
+''' Issue 19: NorreRen's entry points that the program itself does not call, each called as a caller
+''' would (a New NorreRen.modEnvia with the server, database, login and password) against the
+''' program's database and the stand-ins that .ci/test starts.
+''' </summary>
+Public Class tstNorreRen
+    Implements IClassFixture(Of clsBaseTeste)
+
+    Private mBase As clsBaseTeste
+    Private mServidor As String
+    Private mnSeqEmp As Integer
+
+    Public Sub New(ByVal vBase As clsBaseTeste)
+        mBase = vBase
+        mServidor = "127.0.0.1," & mBase.mPorta
+        ' The database made and upgraded by the first sa login, and its company as a shop.
+        If mBase.mLogins = 0 Then
+            Assert.True(mBase.gFunEntra("sa", mBase.mSenhaSa))
+            mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', RazSoc = 'Comercio Teste Ltda', NomEmp = 'Comercio Teste', EndNom = 'Rua das Flores', " &
+                            "EndNum = '100', EndBai = 'Centro', EndCid = 'Campinas', EndUFE = 'SP', EndCEP = '13010000', NumTelEmp = '1932320000', DocIES = '244000000111', CodCRT = 3 " &
+                            "INSERT INTO StCliente (CodCli, NomCli, RazSoc, CodCgcCpf, EMail) VALUES ('1', 'Cliente Teste', 'Cliente Teste S/A', '33444555000172', 'cliente@teste.example') " &
+                            "INSERT INTO SysClasFiscal (CodClas, CodClasExt, IndIBPT_NAC, IndIBPT_EST, IndIBPT_IMP) VALUES ('C1', '7318.15.00', 13.45, 18, 15) " &
+                            "INSERT INTO SysNatOperacao (CodCfo, NomCfo, CST, AliICMS, FlaECF) VALUES ('5102', 'Venda', '00', 18, 1) " &
+                            "INSERT INTO StCadPro (CodPrd, CodInt, Descricao, UN, SitTrib, ClasFis) VALUES ('P1', 'P1', 'Parafuso sextavado', 'UN', '000', 'C1')")
+        End If
+        mnSeqEmp = CInt(mBase.gFunLeValor("SELECT MIN(SeqReg) FROM SysEmpresa"))
+        mBase.mMensagens.Clear()
+    End Sub
+
+    ''' <summary>A sale (order) of 10 screws at 25.00 to customer 1; returns its SeqReg.</summary>
+    Private Function mFunPedido(ByVal vCodMov As Integer) As Integer
+        mBase.gSubGrava("INSERT INTO StMovPedVenda (SeqEmp, CodLoj, CodMov, COD_CLI, CodNF, DtaEnt, VlrTotal, VlrTotPed) VALUES (@p0, 0, @p1, '1', @p2, GETDATE(), 250, 250) " &
+                        "INSERT INTO StMovItemPed (TipMov, SeqEmp, CodLoj, CodMov, CodMovSeq, CodMat, Descricao, UN, Qtde, VlrUnit, VlrTotal, SitTrib) " &
+                        "VALUES ('VEND', @p0, 0, @p1, 1, 'P1', 'Parafuso sextavado', 'UN', 10, 25, 250, '000')", mnSeqEmp, vCodMov, Format(vCodMov, "000000"))
+        Return CInt(mBase.gFunLeValor("SELECT MAX(SeqReg) FROM StMovPedVenda"))
+    End Function
+
+    ''' <summary>The library's SAT settings (HKCU\Software\SMSNFe\&lt;folder&gt;\SAT), as a caller sets them.</summary>
+    Private Sub mSubRegistroSAT(ByVal vNome As String, ByVal vValor As String)
+        Using lcChave As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\SMSNFe\" & NorreRen.modGL.gFunGetPath(Environment.CurrentDirectory) & "\SAT")
+            lcChave.SetValue(vNome, vValor)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' SAT: the sale's CF-e request goes to the device (stand-in), its answer (key, number, QR
+    ''' signature) is stored on the order, the CF-e filed under Autorizados and the coupon printed
+    ''' on the raw port (ESC/POS printer, "\\" port: a file here).
+    ''' </summary>
+    <Fact>
+    Public Sub SAT_VendaGeraCFeEImprimeCupom()
+        Dim lcPorta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-sat.prn")
+        Dim lcDir As String = Environment.GetEnvironmentVariable("SATSTUB_DIR")
+        Dim lcMsg As String = ""
+        Dim lnSeqPed As Integer = mFunPedido(101)
+
+        Dim lnErros As Integer = mBase.gFunErrosSQL().Count
+        mSubRegistroSAT("Path", lcDir)
+        mSubRegistroSAT("Modelo_SAT", "1")
+        mSubRegistroSAT("ModImpressora", "1")
+        mSubRegistroSAT("PrtPort", "\" & Replace(lcPorta, "/", "\"))
+
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunTransmiteSAT(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqPed, lcMsg, mnSeqEmp)), lcMsg)
+
+        Dim lcChave As String = mBase.gFunLeValor("SELECT SAT_chaveConsulta FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed)
+        Assert.Matches("^CFe35\d{4}1122233300018159\d{22}$", lcChave)
+        Assert.Equal(5, CInt(mBase.gFunLeValor("SELECT SAT_Status FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed)))
+        Assert.Equal(Mid(lcChave, 35, 6), mBase.gFunLeValor("SELECT CodCupFis FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed))
+        Assert.Equal("250.00", mBase.gFunLeValor("SELECT SAT_valorTotalCFe FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed))
+        Dim lcCFe As New Xml.XmlDocument
+        lcCFe.Load(IO.Path.Combine(lcDir, "Autorizados", "AD" & Mid(lcChave, 4) & ".XML"))
+        Assert.Equal("250.00", lcCFe.SelectSingleNode("/CFe/infCFe/total/vCFe").InnerText)
+        Assert.Equal("73181500", lcCFe.SelectSingleNode("/CFe/infCFe/det/prod/NCM").InnerText)
+
+        Dim lcCupom As String = IO.File.ReadAllText(lcPorta)
+        Assert.Contains("CUPOM FISCAL ELETRONICO - SAT", lcCupom)
+        Assert.Contains("Parafuso sextavado", lcCupom)
+        Assert.Contains(Mid(lcChave, 4), lcCupom)
+        Assert.Equal(lnErros, mBase.gFunErrosSQL().Count)
+    End Sub
+
+    ''' <summary>mSubAssinaECF: the two CNPJs signed (RSA-SHA256) with a PFX made by openssl; the signature verifies with its certificate.</summary>
+    <Fact>
+    Public Sub AssinaECF_ComPFX_AssinaturaConfereComCertificado()
+        Dim lcDir As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-ecf")
+        IO.Directory.CreateDirectory(lcDir)
+        mFunExecuta("openssl", "req -x509 -newkey rsa:2048 -nodes -days 30 -subj /CN=ECF -keyout " & lcDir & "/chave.pem -out " & lcDir & "/cert.pem")
+        mFunExecuta("openssl", "pkcs12 -export -legacy -inkey " & lcDir & "/chave.pem -in " & lcDir & "/cert.pem -out " & lcDir & "/ecf.pfx -passout pass:senha1")
+
+        Dim lcAssinatura As String = New NorreRen.modEnvia().mSubAssinaECF("11222333000181", "33444555000172", lcDir & "/ecf.pfx", "senha1")
+
+        Dim lcCert As New Security.Cryptography.X509Certificates.X509Certificate2(lcDir & "/cert.pem")
+        Dim lcRsa As Security.Cryptography.RSACryptoServiceProvider = lcCert.PublicKey.Key
+        Assert.True(lcRsa.VerifyData(Text.Encoding.UTF8.GetBytes("1122233300018133444555000172"), "SHA256", Convert.FromBase64String(lcAssinatura)))
+        IO.Directory.Delete(lcDir, True)
+    End Sub
+
+    Private Function mFunExecuta(ByVal vPrograma As String, ByVal vArgs As String) As String
+        Using lcProc As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo(vPrograma, vArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim lcSaida As String = lcProc.StandardOutput.ReadToEnd()
+            lcProc.StandardError.ReadToEnd()
+            lcProc.WaitForExit()
+            Return lcSaida
+        End Using
+    End Function
+
+End Class
