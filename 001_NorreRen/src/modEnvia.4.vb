@@ -47,7 +47,7 @@ Partial Public Class modEnvia
 
         'Verifica a Url do SEFAZ
         If mnTipAmb = "1" Then
-            gURL_NFeDistribuicaoDFe = "https://www1.nfe.fazenda.gov.br/NFeDistribuicaoDFe/NFeDistribuicaoDFe.asmx"
+            gURL_NFeDistribuicaoDFe = gFunPegaRegistro("NFeDistribuicaoDFe", "https://www1.nfe.fazenda.gov.br/NFeDistribuicaoDFe/NFeDistribuicaoDFe.asmx", 1)
         Else
             gURL_NFeDistribuicaoDFe = "https://hom.nfe.fazenda.gov.br/NFeDistribuicaoDFe/NFeDistribuicaoDFe.asmx"
         End If

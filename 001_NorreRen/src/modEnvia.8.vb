@@ -74,9 +74,9 @@ Partial Public Class modEnvia
         ' tpAmb 1 selects the production endpoint, and any other value selects the homologation
         ' endpoint.
         If mnTipAmb = 1 Then
-            gURL_RecepcaoEvento = "https://www.nfe.fazenda.gov.br/NFeRecepcaoEvento4/NFeRecepcaoEvento4.asmx"
+            gURL_RecepcaoEvento = gFunPegaRegistro("RecepcaoEvento_AN", "https://www.nfe.fazenda.gov.br/NFeRecepcaoEvento4/NFeRecepcaoEvento4.asmx", 1)
         Else
-            gURL_RecepcaoEvento = "https://hom.nfe.fazenda.gov.br/NFeRecepcaoEvento4/NFeRecepcaoEvento4.asmx"
+            gURL_RecepcaoEvento = gFunPegaRegistro("RecepcaoEvento_AN_Hom", "https://hom.nfe.fazenda.gov.br/NFeRecepcaoEvento4/NFeRecepcaoEvento4.asmx", 1)
         End If
 
         Dim vDirectoryPath As String = My.Application.Info.DirectoryPath
