@@ -28,7 +28,7 @@ SAT_DIR=${SAT_DIR:-$DATA_DIR/sat}
 [ -f stubs/SAT/bin/SAT.dll ] || dotnet build stubs/SAT/SAT.vbproj -c Release -nologo -v:q
 dotnet stubs/SAT/bin/SAT.dll --dir "$SAT_DIR" >> "$DATA_DIR/sat.out" 2>&1 &
 SATPID=$!
-trap 'kill $SQLPID $SATPID 2>/dev/null' EXIT
+trap 'kill $SQLPID $SATPID $LICPID 2>/dev/null' EXIT
 # The printer of the jobs that print: CUPS with a cups-pdf queue PDF (the default when none is set), started when not running.
 if [ -x /usr/sbin/cupsd ]; then
   cupsup() { LC_ALL=C lpstat -r 2>/dev/null | grep -q 'scheduler is running'; }
@@ -43,7 +43,7 @@ LIC_PORT=${LIC_PORT:-14340}
 if ! (echo > /dev/tcp/127.0.0.1/$LIC_PORT) 2>/dev/null; then
   dotnet stubs/Licenca/bin/Licenca.dll --port $LIC_PORT --log "$DATA_DIR/licenca.log" >> "$DATA_DIR/licenca.out" 2>&1 &
   LICPID=$!
-  trap 'kill $SQLPID $LICPID 2>/dev/null' EXIT
+  trap 'kill $SQLPID $SATPID $LICPID 2>/dev/null' EXIT
   for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$LIC_PORT) 2>/dev/null && break; sleep 0.2; done
 fi
 LIC_URL=http://127.0.0.1:$LIC_PORT/webservice/validaempresa.asmx

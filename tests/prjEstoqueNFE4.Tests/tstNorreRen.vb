@@ -19,7 +19,7 @@ Public Class tstNorreRen
         If mBase.mLogins = 0 Then
             Assert.True(mBase.gFunEntra("sa", mBase.mSenhaSa))
             mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', RazSoc = 'Comercio Teste Ltda', NomEmp = 'Comercio Teste', EndNom = 'Rua das Flores', " &
-                            "EndNum = '100', EndBai = 'Centro', EndCid = 'Campinas', EndUFE = 'SP', EndCEP = '13010000', NumTelEmp = '1932320000', DocIES = '244000000111', CodCRT = 3 " &
+                            "EndNum = '100', EndBai = 'Centro', EndCid = 'Campinas', EndUFE = 'SP', EndCEP = '13010000', NumTelEmp = '1932320000', DocIES = '244000000111', CodCRT = 3, CodUltCupFis = '000000', CodSerCupFis = '001' " &
                             "INSERT INTO StCliente (CodCli, NomCli, RazSoc, CodCgcCpf, EMail) VALUES ('1', 'Cliente Teste', 'Cliente Teste S/A', '33444555000172', 'cliente@teste.example') " &
                             "INSERT INTO SysClasFiscal (CodClas, CodClasExt, IndIBPT_NAC, IndIBPT_EST, IndIBPT_IMP) VALUES ('C1', '7318.15.00', 13.45, 18, 15) " &
                             "INSERT INTO SysNatOperacao (CodCfo, NomCfo, CST, AliICMS, FlaECF) VALUES ('5102', 'Venda', '00', 18, 1) " &
@@ -31,7 +31,7 @@ Public Class tstNorreRen
 
     ''' <summary>A sale (order) of 10 screws at 25.00 to customer 1; returns its SeqReg.</summary>
     Private Function mFunPedido(ByVal vCodMov As Integer) As Integer
-        mBase.gSubGrava("INSERT INTO StMovPedVenda (SeqEmp, CodLoj, CodMov, COD_CLI, CodNF, DtaEnt, VlrTotal, VlrTotPed) VALUES (@p0, 0, @p1, '1', @p2, GETDATE(), 250, 250) " &
+        mBase.gSubGrava("INSERT INTO StMovPedVenda (SeqEmp, CodLoj, CodMov, COD_CLI, SeqCli, CodNF, DtaEnt, VlrTotal, VlrTotPed) SELECT @p0, 0, @p1, '1', MAX(SeqReg), @p2, GETDATE(), 250, 250 FROM StCliente WHERE CodCli = '1' " &
                         "INSERT INTO StMovItemPed (TipMov, SeqEmp, CodLoj, CodMov, CodMovSeq, CodMat, Descricao, UN, Qtde, VlrUnit, VlrTotal, SitTrib) " &
                         "VALUES ('VEND', @p0, 0, @p1, 1, 'P1', 'Parafuso sextavado', 'UN', 10, 25, 250, '000')", mnSeqEmp, vCodMov, Format(vCodMov, "000000"))
         Return CInt(mBase.gFunLeValor("SELECT MAX(SeqReg) FROM StMovPedVenda"))
@@ -79,6 +79,72 @@ Public Class tstNorreRen
         Assert.Contains("Parafuso sextavado", lcCupom)
         Assert.Contains(Mid(lcChave, 4), lcCupom)
         Assert.Equal(lnErros, mBase.gFunErrosSQL().Count)
+    End Sub
+
+    ''' <summary>
+    ''' The NFC-e settings of the company (as the library's parameters keep them): services and folder,
+    ''' homologation environment (its question answered Yes), the certificate of the NF-e.
+    ''' </summary>
+    Private Function mFunRegistroNFCe() As String
+        Dim lcUrl As String = "http://127.0.0.1:" & Environment.GetEnvironmentVariable("SEFAZ_PORT") & "/ws/"
+        Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-nfce")
+        For Each lcPar As String() In {({"NFCeRecepcao", lcUrl & "NFeAutorizacao4.asmx"}), ({"NFCeRetRecepcao", lcUrl & "NFeRetAutorizacao4.asmx"}),
+                                     ({"NFCeRecepcaoEvento", lcUrl & "NFeRecepcaoEvento4.asmx"}), ({"NFCeInutilizacao", lcUrl & "NFeInutilizacao4.asmx"}),
+                                     ({"NFCe_Path", lcPasta}), ({"NFCeTipAmb", "2"}), ({"NFCeVersao", "4.00"}), ({"NFCeUF", "SP"}),
+                                     ({"IdToken", "000001"}), ({"CSC", "0123456789ABCDEF0123456789ABCDEF"}), ({"cert_NFCe", NorreRen.modGL.gFunPegaRegistro("cert", "", mnSeqEmp)})}
+            NorreRen.modGL.gFunGravaRegistro(lcPar(0), lcPar(1), mnSeqEmp)
+        Next
+        mBase.mSim = True
+        Return lcPasta
+    End Function
+
+    ''' <summary>
+    ''' NFC-e: a sale authorised by the tax authority's stand-in (QR code built with the CSC, the
+    ''' authorised XML and the sale's protocol written), its coupon printed on the default printer
+    ''' (VB6 Printer → CUPS PDF), then cancelled.
+    ''' </summary>
+    <Fact>
+    Public Sub NFCe_TransmiteImprimeCancela()
+        Dim lcPasta As String = mFunRegistroNFCe()
+        Dim lcMsg As String = ""
+        Dim lnSeqPed As Integer = mFunPedido(201)
+        Dim lnErros As Integer = mBase.gFunErrosSQL().Count
+        Dim lcPDF As New IO.DirectoryInfo(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF"))
+        Dim ldInicio As Date = Now
+
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunTransmiteNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqPed, "4.00", "1", lcMsg, True, mnSeqEmp)), lcMsg)
+
+        Dim lcChave As String = mBase.gFunLeValor("SELECT ChaveAcesso FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed)
+        Assert.Matches("^35\d{4}1122233300018165\d{22}$", lcChave)
+        Assert.NotNull(mBase.gFunLeValor("SELECT vnProt FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed))
+        Dim lcProc As New Xml.XmlDocument
+        lcProc.Load(IO.Path.Combine(lcPasta, "Autorizados", lcChave & "-nfe.xml"))
+        Assert.Equal("100", lcProc.GetElementsByTagName("cStat")(0).InnerText)
+        Assert.Contains("p=" & lcChave & "|2|", lcProc.GetElementsByTagName("qrCode")(0).InnerText)
+        Assert.True(mBase.gFunEspera(Function() lcPDF.Exists AndAlso lcPDF.GetFiles("*.pdf").Any(Function(f) f.LastWriteTime >= ldInicio)))
+
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunCancelaNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqPed, "Venda registrada em duplicidade", "4.00", lcMsg, mnSeqEmp)), lcMsg)
+        Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT FlaOK FROM StMovPedVenda_Evento WHERE descEvento = 'Cancelamento' AND SeqRegPed = " & lnSeqPed)))
+        Assert.Equal(lnErros, mBase.gFunErrosSQL().Count)
+    End Sub
+
+    ''' <summary>A cancel reason shorter than 15 characters is refused with the code's message; nothing is sent.</summary>
+    <Fact>
+    Public Sub NFCe_CancelaMotivoCurto_Recusa()
+        Dim lcMsg As String = ""
+        Assert.False(New NorreRen.modEnvia().gFunCancelaNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, mFunPedido(202), "Erro", "4.00", lcMsg, mnSeqEmp))
+        Assert.Equal("Motivo de cancelamento tem que ter pelo menos 15 caracteres", lcMsg)
+    End Sub
+
+    ''' <summary>NFC-e number range voided by the stand-in: the procInutNFe file and the row.</summary>
+    <Fact>
+    Public Sub NFCe_InutilizaFaixa()
+        Dim lcPasta As String = mFunRegistroNFCe()
+        Dim lcMsg As String = ""
+
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunInutilizaNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, "4.00", Format(Now, "yy"), "65", "1", "500", "510", "Falha no sistema ao emitir os cupons", lcMsg, mnSeqEmp)), lcMsg)
+        Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StMovInutilizaNFe WHERE ModNFe = '65'")))
+        Assert.NotEmpty(IO.Directory.GetFiles(IO.Path.Combine(lcPasta, "Autorizados"), "*-procInutNFe.xml"))
     End Sub
 
     ''' <summary>mSubAssinaECF: the two CNPJs signed (RSA-SHA256) with a PFX made by openssl; the signature verifies with its certificate.</summary>
