@@ -30,10 +30,10 @@ Public Class tstNorreRen
     End Sub
 
     ''' <summary>A sale (order) of 10 screws at 25.00 to customer 1; returns its SeqReg.</summary>
-    Private Function mFunPedido(ByVal vCodMov As Integer) As Integer
-        mBase.gSubGrava("INSERT INTO StMovPedVenda (SeqEmp, CodLoj, CodMov, COD_CLI, SeqCli, CodNF, DtaEnt, VlrTotal, VlrTotPed) SELECT @p0, 0, @p1, '1', MAX(SeqReg), @p2, GETDATE(), 250, 250 FROM StCliente WHERE CodCli = '1' " &
+    Private Function mFunPedido(ByVal vCodMov As Integer, Optional ByVal vCodCli As String = "1") As Integer
+        mBase.gSubGrava("INSERT INTO StMovPedVenda (SeqEmp, CodLoj, CodMov, COD_CLI, SeqCli, CodNF, DtaEnt, VlrTotal, VlrTotPed) SELECT @p0, 0, @p1, @p3, MAX(SeqReg), @p2, GETDATE(), 250, 250 FROM StCliente WHERE CodCli = @p3 " &
                         "INSERT INTO StMovItemPed (TipMov, SeqEmp, CodLoj, CodMov, CodMovSeq, CodMat, Descricao, UN, Qtde, VlrUnit, VlrTotal, SitTrib) " &
-                        "VALUES ('VEND', @p0, 0, @p1, 1, 'P1', 'Parafuso sextavado', 'UN', 10, 25, 250, '000')", mnSeqEmp, vCodMov, Format(vCodMov, "000000"))
+                        "VALUES ('VEND', @p0, 0, @p1, 1, 'P1', 'Parafuso sextavado', 'UN', 10, 25, 250, '000')", mnSeqEmp, vCodMov, Format(vCodMov, "000000"), vCodCli)
         Return CInt(mBase.gFunLeValor("SELECT MAX(SeqReg) FROM StMovPedVenda"))
     End Function
 
@@ -145,6 +145,71 @@ Public Class tstNorreRen
         Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunInutilizaNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, "4.00", Format(Now, "yy"), "65", "1", "500", "510", "Falha no sistema ao emitir os cupons", lcMsg, mnSeqEmp)), lcMsg)
         Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StMovInutilizaNFe WHERE ModNFe = '65'")))
         Assert.NotEmpty(IO.Directory.GetFiles(IO.Path.Combine(lcPasta, "Autorizados"), "*-procInutNFe.xml"))
+    End Sub
+
+    ''' <summary>A sale to customer vCodCli authorised as NFC-e by the stand-in: a note it holds for that customer. Returns its key.</summary>
+    Private Function mFunNotaAutorizada(ByVal vCodMov As Integer, Optional ByVal vCodCli As String = "1") As String
+        Dim lcMsg As String = ""
+        Dim lnSeqPed As Integer = mFunPedido(vCodMov, vCodCli)
+        mFunRegistroNFCe()
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunTransmiteNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqPed, "4.00", "1", lcMsg, True, mnSeqEmp, 0, True)), lcMsg)
+        Return mBase.gFunLeValor("SELECT ChaveAcesso FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed)
+    End Function
+
+    ''' <summary>The NF-e settings of company vSeqEmp: its folder (made, as a company's NF-e folder is), the national services, the certificate of company 1.</summary>
+    Private Function mFunRegistroNFe(ByVal vSeqEmp As Integer) As String
+        Dim lcUrl As String = "http://127.0.0.1:" & Environment.GetEnvironmentVariable("SEFAZ_PORT") & "/ws/"
+        Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-nfe" & vSeqEmp)
+        For Each lcSub As String In {"Temporario", "Autorizados", "Recebido"}
+            IO.Directory.CreateDirectory(IO.Path.Combine(lcPasta, lcSub))
+        Next
+        NorreRen.modGL.gFunGravaRegistro("Path", lcPasta, vSeqEmp)
+        NorreRen.modGL.gFunGravaRegistro("cert", NorreRen.modGL.gFunPegaRegistro("cert", "", mnSeqEmp), vSeqEmp)
+        For Each lcPar As String() In {({"RecepcaoEvento_AN", lcUrl & "NFeRecepcaoEvento4.asmx"}), ({"RecepcaoEvento_AN_Hom", lcUrl & "NFeRecepcaoEvento4.asmx"}),
+                                     ({"NFeDistribuicaoDFe", lcUrl & "NFeDistribuicaoDFe.asmx"}), ({"TipAmb", "2"}), ({"Versao", "4.00"}), ({"UF", "SP"})}
+            NorreRen.modGL.gFunGravaRegistro(lcPar(0), lcPar(1), 1)
+        Next
+        Return lcPasta
+    End Function
+
+    ''' <summary>The recipient's manifest: confirmation of the operation (210200) of a note the stand-in holds, accepted and filed as procEventoNFe.</summary>
+    <Fact>
+    Public Sub Manifesto_ConfirmacaoDaOperacao()
+        Dim lcChave As String = mFunNotaAutorizada(301)
+        Dim lcPasta As String = mFunRegistroNFe(mnSeqEmp)
+        Dim lcMsg As String = ""
+
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunTransmiteManifesto(lcChave, 1, "", "35", "33444555000172", "4.00", lcMsg, mnSeqEmp)), lcMsg)
+
+        Dim lcProc As New Xml.XmlDocument
+        lcProc.Load(IO.Path.Combine(lcPasta, "Autorizados", lcChave & "01-procCCeNFe.xml"))
+        Assert.Equal("210200", lcProc.GetElementsByTagName("tpEvento")(0).InnerText)
+        Assert.Equal("135", lcProc.GetElementsByTagName("cStat")(0).InnerText)
+    End Sub
+
+    ''' <summary>
+    ''' DF-e distribution for the company's CNPJ (a second company, the recipient of a note the
+    ''' stand-in holds): the summary filed under Recebido\CNPJ_x, imported as a purchase note, and the
+    ''' last NSU kept; then the single download by access key gets the whole note.
+    ''' </summary>
+    <Fact>
+    Public Sub DistribuicaoDFe_ArquivaNotasEBaixaPorChave()
+        mBase.gSubGrava("IF NOT EXISTS (SELECT * FROM StCliente WHERE CodCli = '2') INSERT INTO StCliente (CodCli, NomCli, RazSoc, CodCgcCpf) VALUES ('2', 'Loja Destino', 'Loja Destino Ltda', '55666777000108') " &
+                        "IF NOT EXISTS (SELECT * FROM SysEmpresa WHERE DocCGC = '55666777000108') INSERT INTO SysEmpresa (CodEmp, SeqGrp, NomEmp, RazSoc, DocCGC, EndUFE) VALUES ('0002', 1, 'Loja Destino', 'Loja Destino Ltda', '55666777000108', 'SP')")
+        Dim lnSeqDest As Integer = CInt(mBase.gFunLeValor("SELECT SeqReg FROM SysEmpresa WHERE DocCGC = '55666777000108'"))
+        Dim lcChave As String = mFunNotaAutorizada(401, "2")
+        Dim lcPasta As String = mFunRegistroNFe(lnSeqDest)
+        Dim lcMsg As String = ""
+
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunDistribuicaoNFe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, "4.00", lcMsg, lnSeqDest)), lcMsg)
+        Assert.True(IO.File.Exists(IO.Path.Combine(lcPasta, "Recebido", "CNPJ_55666777000108", lcChave & "-nfe-res.xml")))
+        Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM stMovNotaCpa WHERE ChaveAcesso = '" & lcChave & "'")))
+        Assert.NotNull(mBase.gFunLeValor("SELECT MAX(ultNSU) FROM StDisNFe_NSU WHERE SeqEmp = " & lnSeqDest))
+
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunSolNFe("35", "55666777000108", lcChave, "4.00", lcMsg, lnSeqDest)), lcMsg)
+        Dim lcNFe As New Xml.XmlDocument
+        lcNFe.Load(IO.Path.Combine(lcPasta, "Recebido", lcChave & "-nfe.xml"))
+        Assert.Equal("100", lcNFe.GetElementsByTagName("cStat")(0).InnerText)
     End Sub
 
     ''' <summary>mSubAssinaECF: the two CNPJs signed (RSA-SHA256) with a PFX made by openssl; the signature verifies with its certificate.</summary>
