@@ -117,6 +117,8 @@ Public Class tstNorreRen
         Dim lcChave As String = mBase.gFunLeValor("SELECT ChaveAcesso FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed)
         Assert.Matches("^35\d{4}1122233300018165\d{22}$", lcChave)
         Assert.NotNull(mBase.gFunLeValor("SELECT vnProt FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed))
+        ' The licence call after the authorisation is refused (its answer is not checked): the NFC-e goes on.
+        Assert.Contains("verificaCNPJ4 vCNPJ=11222333000181", IO.File.ReadAllText(Environment.GetEnvironmentVariable("LICSTUB_LOG")))
         Dim lcProc As New Xml.XmlDocument
         lcProc.Load(IO.Path.Combine(lcPasta, "Autorizados", lcChave & "-nfe.xml"))
         Assert.Equal("100", lcProc.GetElementsByTagName("cStat")(0).InnerText)
