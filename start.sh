@@ -2,7 +2,7 @@
 # Starts the program under Mono with its stand-ins: builds if needed, starts the SQL Server stand-in,
 # writes the settings that point at this machine when they are missing, then runs the exe.
 #   SQL_PORT (default 14330), SA_PASSWORD (default: the password the login screen proposes at the first run),
-#   DATA_DIR (default ./data: the stand-in's databases)
+#   DATA_DIR (default ./data: the stand-in's databases), SEFAZ_PORT (default 14350: the NF-e services' stand-in)
 set -e
 cd "$(dirname "$0")"
 ROOT=$PWD
@@ -20,6 +20,15 @@ if ! (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null; then
   SQLPID=$!
   trap 'kill $SQLPID 2>/dev/null' EXIT
   for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null && break; sleep 0.2; done
+fi
+# The tax authority's NF-e services (stubs/Sefaz): any path on SEFAZ_PORT answers; its state in DATA_DIR/sefaz.
+SEFAZ_PORT=${SEFAZ_PORT:-14350}
+[ -f stubs/Sefaz/bin/Sefaz.dll ] || dotnet build stubs/Sefaz/Sefaz.vbproj -c Release -nologo -v:q
+if ! (echo > /dev/tcp/127.0.0.1/$SEFAZ_PORT) 2>/dev/null; then
+  dotnet stubs/Sefaz/bin/Sefaz.dll --port $SEFAZ_PORT --data "$DATA_DIR/sefaz" --log "$DATA_DIR/sefaz.log" >> "$DATA_DIR/sefaz.out" 2>&1 &
+  SEFAZPID=$!
+  trap 'kill $SQLPID $SEFAZPID 2>/dev/null' EXIT
+  for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$SEFAZ_PORT) 2>/dev/null && break; sleep 0.2; done
 fi
 # The printer of the jobs that print: CUPS with a cups-pdf queue PDF (the default when none is set), started when not running.
 if [ -x /usr/sbin/cupsd ]; then

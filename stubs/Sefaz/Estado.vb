@@ -1,6 +1,7 @@
 ' Stand-in for the tax authority's (SEFAZ) web services: what it holds (authorised notes and their
 ' events, voided number ranges, receipts of batches, documents for DF-e distribution, counters),
-' loaded from a JSON file at start and saved after each change.
+' loaded from a JSON file at start and saved after each change. A file changed by someone else (a
+' test putting its input, e.g. a note held as authorised) is read again before the next request.
 Imports System.Text.Json
 
 Public Class Nota
@@ -62,15 +63,25 @@ Public Class Estado
 
    Public Shared Atual As New Estado
    Private Shared mArquivo As String
+   Private Shared mLido As DateTime
+   Private Shared ReadOnly mOpcoes As New JsonSerializerOptions With {.WriteIndented = True, .PropertyNameCaseInsensitive = True, .Encoder = Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping}
 
    Public Shared Sub Carrega(vArquivo As String)
       mArquivo = vArquivo
-      If IO.File.Exists(vArquivo) Then Atual = JsonSerializer.Deserialize(Of Estado)(IO.File.ReadAllText(vArquivo))
+      If IO.File.Exists(vArquivo) Then
+         Atual = JsonSerializer.Deserialize(Of Estado)(IO.File.ReadAllText(vArquivo), mOpcoes)
+         mLido = IO.File.GetLastWriteTimeUtc(vArquivo)
+      End If
+   End Sub
+
+   Public Shared Sub Atualiza()
+      If IO.File.Exists(mArquivo) AndAlso IO.File.GetLastWriteTimeUtc(mArquivo) <> mLido Then Carrega(mArquivo)
    End Sub
 
    Public Shared Sub Grava()
-      IO.File.WriteAllText(mArquivo & ".tmp", JsonSerializer.Serialize(Atual))
+      IO.File.WriteAllText(mArquivo & ".tmp", JsonSerializer.Serialize(Atual, mOpcoes))
       IO.File.Move(mArquivo & ".tmp", mArquivo, True)
+      mLido = IO.File.GetLastWriteTimeUtc(mArquivo)
    End Sub
 
    ' Protocol numbers: 1 + cUF + year (2) + sequence (10), 15 digits.

@@ -10,6 +10,7 @@ Public Module Servicos
    Const VER_APLIC = "STANDIN_NFE_4.00"
 
    Function Executa(vMsg As XmlElement) As String
+      Estado.Atualiza()
       If vMsg.NamespaceURI <> NFE Then Throw New Exception("Rejeição: Usar somente o namespace padrão da NF-e")
       Select Case vMsg.LocalName
          Case "enviNFe" : Return Autorizacao(vMsg)
