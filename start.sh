@@ -21,6 +21,12 @@ if ! (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null; then
   trap 'kill $SQLPID 2>/dev/null' EXIT
   for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null && break; sleep 0.2; done
 fi
+# NF-e: the signing certificate, the e-mail server (SMTP_PORT default 14325, its messages in DATA_DIR/mail) and the
+# company's NF-e settings when missing (files in DATA_DIR/NFe)
+SMTP_PORT=${SMTP_PORT:-14325} SMTP_DIR="$DATA_DIR/mail"
+. .ci/nfe.sh
+trap 'kill $SQLPID $SMTPPID 2>/dev/null' EXIT
+nfe_registro "$ROOT/$BIN" "$DATA_DIR/NFe"
 # The printer of the jobs that print: CUPS with a cups-pdf queue PDF (the default when none is set), started when not running.
 if [ -x /usr/sbin/cupsd ]; then
   cupsup() { LC_ALL=C lpstat -r 2>/dev/null | grep -q 'scheduler is running'; }

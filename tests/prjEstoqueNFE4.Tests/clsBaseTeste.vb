@@ -22,6 +22,10 @@ Public Class clsBaseTeste
     Public mLogins As Integer
     ' Texts of the MsgBoxes shown, in order.
     Public mMensagens As New List(Of String)
+    ' True: a question box (Yes/No) is answered Yes instead of being closed.
+    Public mSim As Boolean
+    ' The answer (OK) to the next InputBox; Nothing leaves it open.
+    Public mEntrada As String
 
     Private mThread As Thread
     Private mTela As Control
@@ -178,7 +182,13 @@ Public Class clsBaseTeste
             For Each lcForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                 If lcForm.GetType.Name = "MessageBoxForm" Then
                     mMensagens.Add(CStr(lcForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lcForm)))
-                    lcForm.Close()
+                    Dim lcBotoes As Object = lcForm.GetType.GetField("msgbox_buttons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lcForm)
+                    If mSim AndAlso (lcBotoes.Equals(MessageBoxButtons.YesNo) Or lcBotoes.Equals(MessageBoxButtons.YesNoCancel)) Then lcForm.DialogResult = DialogResult.Yes Else lcForm.Close()
+                ElseIf mEntrada IsNot Nothing AndAlso lcForm.GetType Is GetType(Form) AndAlso lcForm.Visible AndAlso lcForm.Modal AndAlso TypeOf lcForm.AcceptButton Is Button Then
+                    ' Microsoft.VisualBasic's InputBox: a plain form with one text box and OK
+                    lcForm.Controls.OfType(Of TextBox).Single().Text = mEntrada
+                    mEntrada = Nothing
+                    DirectCast(lcForm.AcceptButton, Button).PerformClick()
                 ElseIf TypeOf lcForm Is frmUSULogin AndAlso lcForm.Visible AndAlso lcForm.Modal Then
                     Dim lcLogin As frmUSULogin = DirectCast(lcForm, frmUSULogin)
                     mLogins += 1
