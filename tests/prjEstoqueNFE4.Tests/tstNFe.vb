@@ -194,7 +194,7 @@ Public Class tstNFe
                                                 End Function)
 
         Assert.True(lfOk, lcMsg)
-        Assert.StartsWith("102", lcMsg)
+        Assert.Contains("102-", lcMsg)
         Assert.Equal(CStr(lnIni) & "-" & CStr(lnIni + 2), mBase.gFunLeValor("SELECT nNFIni + '-' + nNFFin FROM StMovInutilizaNFe WHERE CNPJ = '" & mcCNPJ & "'"))
         Dim lcArq As String = IO.Directory.GetFiles(IO.Path.Combine(mPasta, "Autorizados"), "*-procInutNFe.xml").Single()
         Dim lcProc As New Xml.XmlDocument
