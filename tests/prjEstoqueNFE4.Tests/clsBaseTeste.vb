@@ -24,11 +24,28 @@ Public Class clsBaseTeste
     Public mMensagens As New List(Of String)
     ' True: a question box (Yes/No) is answered Yes instead of being closed.
     Public mSim As Boolean
+    ' The answer (OK) to the next InputBox; Nothing leaves it open.
+    Public mEntrada As String
 
     Private mThread As Thread
     Private mTela As Control
     Private mTimer As Windows.Forms.Timer
     Private mfResponde As Boolean
+
+    ''' <summary>
+    ''' Once a process: both parts' settings (the licence service's address, pointed by .ci/test at
+    ''' its stand-in) from this test's .config, as Mono's settings provider reads only the entry
+    ''' assembly's .config and a test process has none.
+    ''' </summary>
+    Shared Sub New()
+        For Each lcAsm As Reflection.Assembly In {GetType(prjEstoqueNFE4.frmMainNFE).Assembly, GetType(NorreRen.modEnvia).Assembly}
+            Dim lcNome As String = lcAsm.GetName.Name & ".My.MySettings"
+            Dim lcSettings As Configuration.ApplicationSettingsBase = lcAsm.GetType(lcNome).GetProperty("Default").GetValue(Nothing)
+            For Each lcSet As Configuration.SettingElement In CType(Configuration.ConfigurationManager.GetSection("applicationSettings/" & lcNome), Configuration.ClientSettingsSection).Settings
+                lcSettings(lcSet.Name) = lcSet.Value.ValueXml.InnerText
+            Next
+        Next
+    End Sub
 
     Public Sub New()
         Dim lcPronto As New ManualResetEvent(False)
@@ -44,16 +61,6 @@ Public Class clsBaseTeste
         For Each lcArq As String In {"SysCidades.csv", "paises.txt"}
             Dim lcCarregado As String = IO.Path.Combine(lcDir, IO.Path.GetFileNameWithoutExtension(lcArq) & Left(IO.Path.GetExtension(lcArq), 3) & "1")
             If IO.File.Exists(lcCarregado) And Not IO.File.Exists(IO.Path.Combine(lcDir, lcArq)) Then IO.File.Move(lcCarregado, IO.Path.Combine(lcDir, lcArq))
-        Next
-
-        ' Both parts' settings (the licence service's address, pointed by .ci/test at its stand-in) from
-        ' this test's .config: Mono's settings provider reads only the entry assembly's, and here there is none.
-        For Each lcAsm As Reflection.Assembly In {GetType(prjEstoqueNFE4.frmMainNFE).Assembly, GetType(NorreRen.modEnvia).Assembly}
-            Dim lcNome As String = lcAsm.GetName.Name & ".My.MySettings"
-            Dim lcSettings As Configuration.ApplicationSettingsBase = lcAsm.GetType(lcNome).GetProperty("Default").GetValue(Nothing)
-            For Each lcSet As Configuration.SettingElement In CType(Configuration.ConfigurationManager.GetSection("applicationSettings/" & lcNome), Configuration.ClientSettingsSection).Settings
-                lcSettings(lcSet.Name) = lcSet.Value.ValueXml.InnerText
-            Next
         Next
 
         mThread = New Thread(Sub()
@@ -192,6 +199,11 @@ Public Class clsBaseTeste
                     mMensagens.Add(CStr(lcForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lcForm)))
                     Dim lcBotoes As Object = lcForm.GetType.GetField("msgbox_buttons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lcForm)
                     If mSim AndAlso (lcBotoes.Equals(MessageBoxButtons.YesNo) Or lcBotoes.Equals(MessageBoxButtons.YesNoCancel)) Then lcForm.DialogResult = DialogResult.Yes Else lcForm.Close()
+                ElseIf mEntrada IsNot Nothing AndAlso lcForm.GetType Is GetType(Form) AndAlso lcForm.Visible AndAlso lcForm.Modal AndAlso TypeOf lcForm.AcceptButton Is Button Then
+                    ' Microsoft.VisualBasic's InputBox: a plain form with one text box and OK
+                    lcForm.Controls.OfType(Of TextBox).Single().Text = mEntrada
+                    mEntrada = Nothing
+                    DirectCast(lcForm.AcceptButton, Button).PerformClick()
                 ElseIf TypeOf lcForm Is frmUSULogin AndAlso lcForm.Visible AndAlso lcForm.Modal Then
                     Dim lcLogin As frmUSULogin = DirectCast(lcForm, frmUSULogin)
                     mLogins += 1
