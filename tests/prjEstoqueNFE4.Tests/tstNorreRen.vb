@@ -91,7 +91,7 @@ Public Class tstNorreRen
         For Each lcPar As String() In {({"NFCeRecepcao", lcUrl & "NFeAutorizacao4.asmx"}), ({"NFCeRetRecepcao", lcUrl & "NFeRetAutorizacao4.asmx"}),
                                      ({"NFCeRecepcaoEvento", lcUrl & "NFeRecepcaoEvento4.asmx"}), ({"NFCeInutilizacao", lcUrl & "NFeInutilizacao4.asmx"}),
                                      ({"NFCe_Path", lcPasta}), ({"NFCeTipAmb", "2"}), ({"NFCeVersao", "4.00"}), ({"NFCeUF", "SP"}),
-                                     ({"IdToken", "000001"}), ({"CSC", "0123456789ABCDEF0123456789ABCDEF"}), ({"cert_NFCe", NorreRen.modGL.gFunPegaRegistro("cert", "", mnSeqEmp)})}
+                                     ({"IdToken", "000001"}), ({"CSC", "0123456789ABCDEF0123456789ABCDEF"}), ({"cert_NFCe", Environment.GetEnvironmentVariable("NFE_CERT")})}
             NorreRen.modGL.gFunGravaRegistro(lcPar(0), lcPar(1), mnSeqEmp)
         Next
         mBase.mSim = True
@@ -158,7 +158,7 @@ Public Class tstNorreRen
         Return mBase.gFunLeValor("SELECT ChaveAcesso FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed)
     End Function
 
-    ''' <summary>The NF-e settings of company vSeqEmp: its folder (made, as a company's NF-e folder is), the national services, the certificate of company 1.</summary>
+    ''' <summary>The NF-e settings of company vSeqEmp: its folder (made, as a company's NF-e folder is), the national services, the test certificate, the e-mail server.</summary>
     Private Function mFunRegistroNFe(ByVal vSeqEmp As Integer) As String
         Dim lcUrl As String = "http://127.0.0.1:" & Environment.GetEnvironmentVariable("SEFAZ_PORT") & "/ws/"
         Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-nfe" & vSeqEmp)
@@ -166,7 +166,10 @@ Public Class tstNorreRen
             IO.Directory.CreateDirectory(IO.Path.Combine(lcPasta, lcSub))
         Next
         NorreRen.modGL.gFunGravaRegistro("Path", lcPasta, vSeqEmp)
-        NorreRen.modGL.gFunGravaRegistro("cert", NorreRen.modGL.gFunPegaRegistro("cert", "", mnSeqEmp), vSeqEmp)
+        For Each lcPar As String() In {({"cert", Environment.GetEnvironmentVariable("NFE_CERT")}), ({"SMTP_SERVER", "127.0.0.1"}), ({"SMTP_PORT", Environment.GetEnvironmentVariable("SMTP_PORT")}),
+                                     ({"SMTP_LOGIN", "nfe"}), ({"SMTP_SENHA", "nfe"}), ({"EMAIL_FROM", "nfe@empresa.teste"})}
+            NorreRen.modGL.gFunGravaRegistro(lcPar(0), lcPar(1), vSeqEmp)
+        Next
         For Each lcPar As String() In {({"RecepcaoEvento_AN", lcUrl & "NFeRecepcaoEvento4.asmx"}), ({"RecepcaoEvento_AN_Hom", lcUrl & "NFeRecepcaoEvento4.asmx"}),
                                      ({"NFeDistribuicaoDFe", lcUrl & "NFeDistribuicaoDFe.asmx"}), ({"TipAmb", "2"}), ({"Versao", "4.00"}), ({"UF", "SP"})}
             NorreRen.modGL.gFunGravaRegistro(lcPar(0), lcPar(1), 1)
@@ -212,6 +215,28 @@ Public Class tstNorreRen
         Dim lcNFe As New Xml.XmlDocument
         lcNFe.Load(IO.Path.Combine(lcPasta, "Recebido", lcChave & "-nfe.xml"))
         Assert.Equal("100", lcNFe.GetElementsByTagName("cStat")(0).InnerText)
+    End Sub
+
+    ''' <summary>
+    ''' The CC-e e-mail: for a note's correction (its StMovNotaVdaEvento row and the procCCeNFe file the
+    ''' CC-e left under Autorizados, as test input) the message with that file reaches the e-mail server.
+    ''' </summary>
+    <Fact>
+    Public Sub EnviaEmailCCe_ChegaComXmlDaCarta()
+        Dim lcPasta As String = mFunRegistroNFe(mnSeqEmp)
+        Dim lcChave As String = "35240311222333000181550010000007771123456781"
+        Dim lcCaixa As String = IO.Path.Combine(Environment.GetEnvironmentVariable("SMTP_DIR"), "new")
+        mBase.gSubGrava("INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, SeqAlt, CodNot, CodSerie, ChaveAcesso, FlaCanc, StatusNFE) VALUES (@p0, 0, 777, 0, '000000777', '1', @p1, 0, 99) " &
+                        "INSERT INTO StMovNotaVdaEvento (SeqRegNFe, nSeqEvento, tpEvento, descEvento, xCorrecao, cStat, FlaOK) SELECT MAX(SeqReg), 1, '110110', 'Carta de Correcao', 'Peso bruto 12 kg', '135', 1 FROM stMovNotaVda",
+                        mnSeqEmp, lcChave)
+        IO.File.WriteAllText(IO.Path.Combine(lcPasta, "Autorizados", lcChave & "01-procCCeNFe.xml"), "<procEventoNFe xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""1.00""><evento><infEvento><chNFe>" & lcChave & "</chNFe><tpEvento>110110</tpEvento></infEvento></evento></procEventoNFe>")
+        Dim lnSeqEvento As Integer = CInt(mBase.gFunLeValor("SELECT MAX(SeqReg) FROM StMovNotaVdaEvento"))
+
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().mSubEnviaEmailCCe("compras@cliente.teste", mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqEvento, mnSeqEmp)), String.Join(vbLf, mBase.mMensagens))
+
+        Dim lcMsg As String = IO.Directory.GetFiles(lcCaixa).Select(Function(f) IO.File.ReadAllText(f)).Single(Function(t) t.Contains(lcChave & "01-procCCeNFe.xml"))
+        Assert.Contains("To: compras@cliente.teste", lcMsg)
+        Assert.Contains("NFe. 000000777", lcMsg)
     End Sub
 
     ''' <summary>mSubAssinaECF: the two CNPJs signed (RSA-SHA256) with a PFX made by openssl; the signature verifies with its certificate.</summary>
