@@ -43,6 +43,8 @@ nfe_registro() {
   /usr/bin/python3 - "$D/values.xml" "Path=$2" "PathPDF=$2/PDF" TipAmb=2 Versao=4.00 UF=SP "cert=$NFE_CERT" \
     NfeRecepcao=$U/NFeAutorizacao4 NfeRetRecepcao=$U/NFeRetAutorizacao4 NfeConsulta=$U/NFeConsultaProtocolo4 \
     NfeInutilizacao=$U/NFeInutilizacao4 RecepcaoEvento=$U/NFeRecepcaoEvento4 SMTP_SERVER=127.0.0.1 SMTP_PORT=$SMTP_PORT \
+    RecepcaoEvento_AN=$U/NFeRecepcaoEvento4 RecepcaoEvento_AN_Hom=$U/NFeRecepcaoEvento4 NFeDistribuicaoDFe=$U/NFeDistribuicaoDFe \
+    NFCeRecepcao=$U/NFeAutorizacao4 NFCeRetRecepcao=$U/NFeRetAutorizacao4 NFCeRecepcaoEvento=$U/NFeRecepcaoEvento4 NFCeInutilizacao=$U/NFeInutilizacao4 \
     SMTP_LOGIN=nfe SMTP_SENHA=nfe EMAIL_FROM=nfe@empresa.teste <<'EOF'
 import os, sys, xml.etree.ElementTree as ET
 f = sys.argv[1]
