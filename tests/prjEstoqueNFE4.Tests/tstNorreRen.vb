@@ -30,10 +30,10 @@ Public Class tstNorreRen
     End Sub
 
     ''' <summary>A sale (order) of 10 screws at 25.00 to customer 1; returns its SeqReg.</summary>
-    Private Function mFunPedido(ByVal vCodMov As Integer, Optional ByVal vCodCli As String = "1") As Integer
+    Private Function mFunPedido(ByVal vCodMov As Integer, Optional ByVal vCodCli As String = "1", Optional ByVal vSeqEmp As Integer = 0) As Integer
         mBase.gSubGrava("INSERT INTO StMovPedVenda (SeqEmp, CodLoj, CodMov, COD_CLI, SeqCli, CodNF, DtaEnt, VlrTotal, VlrTotPed) SELECT @p0, 0, @p1, @p3, MAX(SeqReg), @p2, GETDATE(), 250, 250 FROM StCliente WHERE CodCli = @p3 " &
                         "INSERT INTO StMovItemPed (TipMov, SeqEmp, CodLoj, CodMov, CodMovSeq, CodMat, Descricao, UN, Qtde, VlrUnit, VlrTotal, SitTrib) " &
-                        "VALUES ('VEND', @p0, 0, @p1, 1, 'P1', 'Parafuso sextavado', 'UN', 10, 25, 250, '000')", mnSeqEmp, vCodMov, Format(vCodMov, "000000"), vCodCli)
+                        "VALUES ('VEND', @p0, 0, @p1, 1, 'P1', 'Parafuso sextavado', 'UN', 10, 25, 250, '000')", If(vSeqEmp = 0, mnSeqEmp, vSeqEmp), vCodMov, Format(vCodMov, "000000"), vCodCli)
         Return CInt(mBase.gFunLeValor("SELECT MAX(SeqReg) FROM StMovPedVenda"))
     End Function
 
@@ -79,6 +79,21 @@ Public Class tstNorreRen
         Assert.Contains("Parafuso sextavado", lcCupom)
         Assert.Contains(Mid(lcChave, 4), lcCupom)
         Assert.Equal(lnErros, mBase.gFunErrosSQL().Count)
+    End Sub
+
+    ''' <summary>SAT: a sale the device refuses (its shop has no CNPJ yet): the refusal code and reason reach the caller and the order keeps status 4 for a new try.</summary>
+    <Fact>
+    Public Sub SAT_VendaRecusadaPeloSAT_Status4()
+        Dim lcMsg As String = ""
+        mBase.gSubGrava("INSERT INTO SysEmpresa (CodEmp, SeqGrp, NomEmp, EndUFE, CodCRT) VALUES ('0003', 1, 'Filial sem CNPJ', 'SP', 3)")
+        Dim lnSeqPed As Integer = mFunPedido(102, "1", CInt(mBase.gFunLeValor("SELECT MAX(SeqReg) FROM SysEmpresa")))
+        mSubRegistroSAT("Path", Environment.GetEnvironmentVariable("SATSTUB_DIR"))
+        mSubRegistroSAT("Modelo_SAT", "1")
+
+        Assert.False(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunTransmiteSAT(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqPed, lcMsg, mnSeqEmp)))
+        Assert.StartsWith("SAT: Erro de validação do conteúdo" & Environment.NewLine & "(1999)Rejeição: Erro não catalogado", lcMsg)
+        Assert.Equal(4, CInt(mBase.gFunLeValor("SELECT SAT_Status FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed)))
+        Assert.Null(mBase.gFunLeValor("SELECT SAT_chaveConsulta FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed))
     End Sub
 
     ''' <summary>
