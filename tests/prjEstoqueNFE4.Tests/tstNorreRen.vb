@@ -11,19 +11,23 @@ Public Class tstNorreRen
     Private mBase As clsBaseTeste
     Private mServidor As String
     Private mnSeqEmp As Integer
+    ' The coupons' numbering of this test database starts here: a series of its own at the stand-ins,
+    ' which keep the numbers of earlier runs.
+    Private mnNumero As Integer
 
     Public Sub New(ByVal vBase As clsBaseTeste)
         mBase = vBase
         mServidor = "127.0.0.1," & mBase.mPorta
+        mnNumero = CInt(Convert.ToInt64(Right(mBase.mDatabase, 6), 16) Mod 9000000) * 100
         ' The database made and upgraded by the first sa login, and its company as a shop.
         If mBase.mLogins = 0 Then
-            Assert.True(mBase.gFunEntra("sa", mBase.mSenhaSa))
+            mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
             mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', RazSoc = 'Comercio Teste Ltda', NomEmp = 'Comercio Teste', EndNom = 'Rua das Flores', " &
-                            "EndNum = '100', EndBai = 'Centro', EndCid = 'Campinas', EndUFE = 'SP', EndCEP = '13010000', NumTelEmp = '1932320000', DocIES = '244000000111', CodCRT = 3, CodUltCupFis = '000000', CodSerCupFis = '001' " &
+                            "EndNum = '100', EndBai = 'Centro', EndCid = 'Campinas', EndUFE = 'SP', EndCEP = '13010000', NumTelEmp = '1932320000', DocIES = '244000000111', CodCRT = 3, CodUltCupFis = @p0, CodSerCupFis = '001' " &
                             "INSERT INTO StCliente (CodCli, NomCli, RazSoc, CodCgcCpf, EMail) VALUES ('1', 'Cliente Teste', 'Cliente Teste S/A', '33444555000172', 'cliente@teste.example') " &
                             "INSERT INTO SysClasFiscal (CodClas, CodClasExt, IndIBPT_NAC, IndIBPT_EST, IndIBPT_IMP) VALUES ('C1', '7318.15.00', 13.45, 18, 15) " &
                             "INSERT INTO SysNatOperacao (CodCfo, NomCfo, CST, AliICMS, FlaECF) VALUES ('5102', 'Venda', '00', 18, 1) " &
-                            "INSERT INTO StCadPro (CodPrd, CodInt, Descricao, UN, SitTrib, ClasFis) VALUES ('P1', 'P1', 'Parafuso sextavado', 'UN', '000', 'C1')")
+                            "INSERT INTO StCadPro (CodPrd, CodInt, Descricao, UN, SitTrib, ClasFis) VALUES ('P1', 'P1', 'Parafuso sextavado', 'UN', '000', 'C1')", Format(mnNumero, "000000000"))
         End If
         mnSeqEmp = CInt(mBase.gFunLeValor("SELECT MIN(SeqReg) FROM SysEmpresa"))
         mBase.mMensagens.Clear()
@@ -159,7 +163,7 @@ Public Class tstNorreRen
         Dim lcPasta As String = mFunRegistroNFCe()
         Dim lcMsg As String = ""
 
-        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunInutilizaNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, "4.00", Format(Now, "yy"), "65", "1", "500", "510", "Falha no sistema ao emitir os cupons", lcMsg, mnSeqEmp)), lcMsg)
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunInutilizaNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, "4.00", Format(Now, "yy"), "65", "1", CStr(mnNumero + 50), CStr(mnNumero + 60), "Falha no sistema ao emitir os cupons", lcMsg, mnSeqEmp)), lcMsg)
         Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StMovInutilizaNFe WHERE ModNFe = '65'")))
         Assert.NotEmpty(IO.Directory.GetFiles(IO.Path.Combine(lcPasta, "Autorizados"), "*-procInutNFe.xml"))
     End Sub
@@ -239,7 +243,8 @@ Public Class tstNorreRen
     <Fact>
     Public Sub EnviaEmailCCe_ChegaComXmlDaCarta()
         Dim lcPasta As String = mFunRegistroNFe(mnSeqEmp)
-        Dim lcChave As String = "35240311222333000181550010000007771123456781"
+        Dim lcChave As String = "3524031122233300018155001" & Format(mnNumero + 77, "000000000") & "112345678"
+        lcChave &= New NorreRen.modEnvia().mFunDigVerMod11(lcChave)
         Dim lcCaixa As String = IO.Path.Combine(Environment.GetEnvironmentVariable("SMTP_DIR"), "new")
         mBase.gSubGrava("INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, SeqAlt, CodNot, CodSerie, ChaveAcesso, FlaCanc, StatusNFE) VALUES (@p0, 0, 777, 0, '000000777', '1', @p1, 0, 99) " &
                         "INSERT INTO StMovNotaVdaEvento (SeqRegNFe, nSeqEvento, tpEvento, descEvento, xCorrecao, cStat, FlaOK) SELECT MAX(SeqReg), 1, '110110', 'Carta de Correcao', 'Peso bruto 12 kg', '135', 1 FROM stMovNotaVda",
