@@ -18,7 +18,7 @@ Partial Public Class frmMatCadNotaVenda
 
     ''' <summary>
     ''' NF-e commands of the invoice shown, through NorreRen: transmit, status query, cancel
-    ''' (reason asked), CC-e (correction asked and kept as the note's next event); the message of
+    ''' (reason asked), CC-e (correction asked, kept as the note's next event, e-mailed); the message of
     ''' the library is shown, then the note again with its buttons.
     ''' </summary>
     Private Sub cmdTransmite_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdTransmite.Click, cmdStatusNFe.Click, cmdExcluir.Click, cmdCCe.Click
@@ -33,11 +33,11 @@ Partial Public Class frmMatCadNotaVenda
         ElseIf sender Is cmdStatusNFe Then
             objNFe.gFunConsultaNFE(gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, mnSeqReg, gVersaoApp, vtpEmis, vMsg, mnSeqEmp, 0)
         ElseIf sender Is cmdExcluir Then
-            vTexto = InputBox("Motivo do cancelamento da NF-e " & txtCodNot.Text & " (mínimo 15 caracteres)", "Cancelamento de NF-e")
+            vTexto = InputBox("Motivo do cancelamento (mínimo 15 caracteres)", "Cancelamento da NF-e " & txtCodNot.Text)
             If Trim(vTexto) = "" Then Exit Sub
             objNFe.gFunCancelaNFeEve(gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, mnSeqReg, Trim(vTexto), gVersaoApp, vMsg, mnSeqEmp, 0)
         Else
-            vTexto = InputBox("Correção da NF-e " & txtCodNot.Text & " (mínimo 15 caracteres)", "Carta de Correção Eletrônica")
+            vTexto = InputBox("Texto da correção (mínimo 15 caracteres)", "Carta de Correção da NF-e " & txtCodNot.Text)
             If Trim(vTexto) = "" Then Exit Sub
             Dim cn As New SqlConnection(gConnectSys)
             Dim cmd As New SqlCommand("INSERT INTO StMovNotaVdaEvento (SeqRegNFe, nSeqEvento, dhEvento, tpEvento, descEvento, xCorrecao, xCondUso) " &
@@ -49,7 +49,10 @@ Partial Public Class frmMatCadNotaVenda
             cn.Open()
             Dim vSeqEvento As Integer = CInt(cmd.ExecuteScalar())
             cn.Close()
-            objNFe.gFunTransmiteCCe(gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, vSeqEvento, gVersaoApp, vMsg, mnSeqEmp, 0)
+            ' An accepted correction goes to the customer by e-mail (its procCCeNFe file).
+            If objNFe.gFunTransmiteCCe(gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, vSeqEvento, gVersaoApp, vMsg, mnSeqEmp, 0) Then
+                objNFe.mSubEnviaEmailCCe(txtEMail.Text, gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, vSeqEvento, mnSeqEmp, 0)
+            End If
         End If
         objNFe = Nothing
         If vMsg <> "" Then MsgBox(vMsg)

@@ -77,7 +77,7 @@ Public Class tstNFe
         Assert.Equal(lcNProt, lcProc.GetElementsByTagName("nProt")(0).InnerText)
     End Sub
 
-    ''' <summary>CC-e: the typed correction is kept as the note's event, accepted, and its procCCeNFe written.</summary>
+    ''' <summary>CC-e: the typed correction is kept as the note's event, accepted, its procCCeNFe written and e-mailed.</summary>
     <Fact>
     Public Sub CCe_Aceita_GravaEventoEArquivo()
         Dim lcChave As String = mFunAutoriza(True)
@@ -92,6 +92,9 @@ Public Class tstNFe
         lcProc.Load(IO.Path.Combine(mPasta, "Autorizados", lcChave & "01-procCCeNFe.xml"))
         Assert.Equal("Peso bruto correto: 12,5 kg", lcProc.GetElementsByTagName("xCorrecao")(0).InnerText)
         Assert.Equal("135", lcProc.GetElementsByTagName("cStat")(0).InnerText)
+        ' and sent to the customer
+        Assert.Contains(IO.Directory.GetFiles(IO.Path.Combine(Environment.GetEnvironmentVariable("SMTP_DIR"), "new")).Select(Function(f) IO.File.ReadAllText(f)),
+                        Function(t) t.Contains("To: compras@cliente.teste") And t.Contains(lcChave & "01-procCCeNFe.xml"))
     End Sub
 
     ''' <summary>
