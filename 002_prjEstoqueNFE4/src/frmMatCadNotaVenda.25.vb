@@ -77,8 +77,11 @@ Partial Public Class frmMatCadNotaVenda
             vArq = objNFe.gFunPegaPathPDF(gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, mnSeqReg, mnSeqEmp, 0)
         End If
         objNFe = Nothing
-        ' The library's paths are built with "\"; the folder is handed on in this system's form.
-        If vArq <> "" Then Process.Start(IO.Path.GetDirectoryName(Replace(vArq, "\", IO.Path.DirectorySeparatorChar)))
+        If vArq = "" Then Exit Sub
+        ' The library's paths are built with "\"; the folder is handed on in this system's form, to
+        ' its file manager (Mono's shell execute opens no folder: xdg-open does it on Linux).
+        vArq = IO.Path.GetDirectoryName(Replace(vArq, "\", IO.Path.DirectorySeparatorChar))
+        If IO.Path.DirectorySeparatorChar = "\"c Then Process.Start(vArq) Else Process.Start("xdg-open", """" & vArq & """")
     End Sub
 
     ''' <summary>
