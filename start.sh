@@ -2,7 +2,8 @@
 # Starts the program under Mono with its stand-ins: builds if needed, starts the SQL Server stand-in,
 # writes the settings that point at this machine when they are missing, then runs the exe.
 #   SQL_PORT (default 14330), SA_PASSWORD (default: the password the login screen proposes at the first run),
-#   DATA_DIR (default ./data: the stand-in's databases), LIC_PORT (default 14340: the licence service stand-in)
+#   DATA_DIR (default ./data: the stand-in's databases), LIC_PORT (default 14340: the licence service stand-in),
+#   SEFAZ_PORT (default 14350: the NF-e services' stand-in)
 set -e
 cd "$(dirname "$0")"
 ROOT=$PWD
@@ -21,6 +22,15 @@ if ! (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null; then
   SQLPID=$!
   trap 'kill $SQLPID 2>/dev/null' EXIT
   for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null && break; sleep 0.2; done
+fi
+# The tax authority's NF-e services (stubs/Sefaz): any path on SEFAZ_PORT answers; its state in DATA_DIR/sefaz.
+SEFAZ_PORT=${SEFAZ_PORT:-14350}
+[ -f stubs/Sefaz/bin/Sefaz.dll ] || dotnet build stubs/Sefaz/Sefaz.vbproj -c Release -nologo -v:q
+if ! (echo > /dev/tcp/127.0.0.1/$SEFAZ_PORT) 2>/dev/null; then
+  dotnet stubs/Sefaz/bin/Sefaz.dll --port $SEFAZ_PORT --data "$DATA_DIR/sefaz" --log "$DATA_DIR/sefaz.log" >> "$DATA_DIR/sefaz.out" 2>&1 &
+  SEFAZPID=$!
+  trap 'kill $SQLPID $SEFAZPID 2>/dev/null' EXIT
+  for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$SEFAZ_PORT) 2>/dev/null && break; sleep 0.2; done
 fi
 # NF-e: the signing certificate, the e-mail server (SMTP_PORT default 14325, its messages in DATA_DIR/mail) and the
 # company's NF-e settings when missing (files in DATA_DIR/NFe)
@@ -41,7 +51,7 @@ LIC_PORT=${LIC_PORT:-14340}
 if ! (echo > /dev/tcp/127.0.0.1/$LIC_PORT) 2>/dev/null; then
   dotnet stubs/Licenca/bin/Licenca.dll --port $LIC_PORT --log "$DATA_DIR/licenca.log" >> "$DATA_DIR/licenca.out" 2>&1 &
   LICPID=$!
-  trap 'kill $SQLPID $LICPID 2>/dev/null' EXIT
+  trap 'kill $SQLPID $SEFAZPID $LICPID 2>/dev/null' EXIT
   for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$LIC_PORT) 2>/dev/null && break; sleep 0.2; done
 fi
 LIC_URL=http://127.0.0.1:$LIC_PORT/webservice/validaempresa.asmx
@@ -58,6 +68,6 @@ fi
 # an existing .config (e.g. one of an earlier start) is pointed at the stand-in's port
 sed -i "s#<value>[^<]*validaempresa.asmx</value>#<value>$LIC_URL</value>#g" $CFG
 # the stand-ins started here end with the program
-trap 'kill $SQLPID $LICPID $SMTPPID 2>/dev/null' EXIT
+trap 'kill $SQLPID $SEFAZPID $LICPID $SMTPPID 2>/dev/null' EXIT
 cd $BIN
 mono prjEstoqueNFE4.exe "$@"
