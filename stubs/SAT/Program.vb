@@ -1,15 +1,19 @@
 ' Stand-in for the SAT fiscal device (CF-e SAT, model 59) and the program that drives it: it watches
 ' <dir>\REQ for the SATnnnnnn.REQ files that NorreRen's gFunTransmiteSAT drops (lines: EnviarDadosVenda,
 ' session, path of the sale's CF-e XML) and answers each in <dir>\RESP\SATnnnnnn.RES with the
-' EnviarDadosVenda fields: session|06000|0000|message|||CF-e (base64)|timeStamp|CFe<key>|total|CPF/CNPJ|QR signature,
+' EnviarDadosVenda fields: session|06000|0000|message|||CF-e (base64, signed by the device)|timeStamp|CFe<key>|total|CPF/CNPJ|QR signature,
 ' or session|06010|1999|reason for a sale it can't take. The key, numbers, totals and the signature are
 ' computed from the request; the coupon counter is kept in <dir>\sat-estado.txt.
 ' dotnet SAT.dll --dir <folder> [--serie <9 digits>] [--uf <IBGE code>]
 Imports System.Security.Cryptography
+Imports System.Security.Cryptography.X509Certificates
+Imports System.Security.Cryptography.Xml
 
 Module Program
    Private mDir As String, mSerie As String = "900000001", mUF As String = "35"
    Private mChave As RSA = RSA.Create(2048)
+   ' The device's own certificate (a real SAT gets one at its activation): it signs each CF-e.
+   Private mCert As X509Certificate2 = New CertificateRequest("CN=SAT CF-e", mChave, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1).CreateSelfSigned(Now.AddDays(-1), Now.AddYears(5))
    Private mInv As CultureInfo = CultureInfo.InvariantCulture
 
    Function Main(args As String()) As Integer
@@ -103,6 +107,16 @@ Module Program
          lcIde.InsertBefore(lcEl, lcPrimeiro)
       Next
       mSubAcrescenta(lcIde, "assinaturaQRCODE", lcAssQR, "numeroCaixa")
+      ' The CF-e signed by the device (XML-DSig of infCFe, RSA-SHA256, its certificate in KeyInfo).
+      Dim lcAss As New SignedXml(lcXml) With {.SigningKey = mChave}
+      Dim lcRef As New Reference("#" & lcInf.GetAttribute("Id")) With {.DigestMethod = SignedXml.XmlDsigSHA256Url}
+      lcRef.AddTransform(New XmlDsigEnvelopedSignatureTransform())
+      lcRef.AddTransform(New XmlDsigC14NTransform())
+      lcAss.AddReference(lcRef)
+      lcAss.SignedInfo.SignatureMethod = SignedXml.XmlDsigRSASHA256Url
+      lcAss.KeyInfo.AddClause(New KeyInfoX509Data(mCert))
+      lcAss.ComputeSignature()
+      lcXml.DocumentElement.AppendChild(lcXml.ImportNode(lcAss.GetXml(), True))
       Dim lcCFe As String = Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(lcXml.OuterXml))
       Return String.Join("|", {lcSessao, "06000", "0000", "Emitido com sucesso + conteudo notas.", "", "", lcCFe, lcTimeStamp, "CFe" & lcChave, mFunValor(lnProd), lcDest, lcAssQR})
    End Function
