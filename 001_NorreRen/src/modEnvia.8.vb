@@ -92,6 +92,9 @@ Partial Public Class modEnvia
         If Not Directory.Exists(vPath & "\Temporario") Then
             My.Computer.FileSystem.CreateDirectory(vPath & "\Temporario")
         End If
+        If Not Directory.Exists(vPath & "\Autorizados") Then
+            My.Computer.FileSystem.CreateDirectory(vPath & "\Autorizados")
+        End If
 
         'Configuracoes do XML
         Dim xmlSettings As New System.Xml.XmlWriterSettings()
@@ -287,9 +290,6 @@ Partial Public Class modEnvia
                     ' dropped.
                     vEnvioCartaCorrecao = gFunPegaXML(vEnvioCartaCorrecao, "evento")
 
-                    ' Only vPath and Temporario are created above, so Autorizados must already
-                    ' exist. Otherwise CreateText throws and the Catch returns False even though
-                    ' the event was registered.
                     sw = File.CreateText(vPath & "\Autorizados\" & vXmlFinal)
                     sw.Write("<?xml version=""1.0"" encoding=""UTF-8"" ?>")
                     sw.Write("<procEventoNFe xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""1.00"">")

@@ -177,13 +177,10 @@ Public Class tstNorreRen
         Return mBase.gFunLeValor("SELECT ChaveAcesso FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed)
     End Function
 
-    ''' <summary>The NF-e settings of company vSeqEmp: its folder (made, as a company's NF-e folder is), the national services, the test certificate, the e-mail server.</summary>
+    ''' <summary>The NF-e settings of company vSeqEmp: its folder, the national services, the test certificate, the e-mail server.</summary>
     Private Function mFunRegistroNFe(ByVal vSeqEmp As Integer) As String
         Dim lcUrl As String = "http://127.0.0.1:" & Environment.GetEnvironmentVariable("SEFAZ_PORT") & "/ws/"
         Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-nfe" & vSeqEmp)
-        For Each lcSub As String In {"Temporario", "Autorizados", "Recebido"}
-            IO.Directory.CreateDirectory(IO.Path.Combine(lcPasta, lcSub))
-        Next
         NorreRen.modGL.gFunGravaRegistro("Path", lcPasta, vSeqEmp)
         For Each lcPar As String() In {({"cert", Environment.GetEnvironmentVariable("NFE_CERT")}), ({"SMTP_SERVER", "127.0.0.1"}), ({"SMTP_PORT", Environment.GetEnvironmentVariable("SMTP_PORT")}),
                                      ({"SMTP_LOGIN", "nfe"}), ({"SMTP_SENHA", "nfe"}), ({"EMAIL_FROM", "nfe@empresa.teste"})}
@@ -196,7 +193,7 @@ Public Class tstNorreRen
         Return lcPasta
     End Function
 
-    ''' <summary>The recipient's manifest: confirmation of the operation (210200) of a note the stand-in holds, accepted and filed as procEventoNFe.</summary>
+    ''' <summary>The recipient's manifest: confirmation of the operation (210200) of a note the stand-in holds, accepted and filed as procEventoNFe (in a new NF-e folder).</summary>
     <Fact>
     Public Sub Manifesto_ConfirmacaoDaOperacao()
         Dim lcChave As String = mFunNotaAutorizada(301)
@@ -249,6 +246,7 @@ Public Class tstNorreRen
         mBase.gSubGrava("INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, SeqAlt, CodNot, CodSerie, ChaveAcesso, FlaCanc, StatusNFE) VALUES (@p0, 0, 777, 0, '000000777', '1', @p1, 0, 99) " &
                         "INSERT INTO StMovNotaVdaEvento (SeqRegNFe, nSeqEvento, tpEvento, descEvento, xCorrecao, cStat, FlaOK) SELECT MAX(SeqReg), 1, '110110', 'Carta de Correcao', 'Peso bruto 12 kg', '135', 1 FROM stMovNotaVda",
                         mnSeqEmp, lcChave)
+        IO.Directory.CreateDirectory(IO.Path.Combine(lcPasta, "Autorizados"))
         IO.File.WriteAllText(IO.Path.Combine(lcPasta, "Autorizados", lcChave & "01-procCCeNFe.xml"), "<procEventoNFe xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""1.00""><evento><infEvento><chNFe>" & lcChave & "</chNFe><tpEvento>110110</tpEvento></infEvento></evento></procEventoNFe>")
         Dim lnSeqEvento As Integer = CInt(mBase.gFunLeValor("SELECT MAX(SeqReg) FROM StMovNotaVdaEvento"))
 
