@@ -16,7 +16,7 @@ BIN=002_prjEstoqueNFE4/src/bin/Debug/net48
 mkdir -p "$DATA_DIR"
 if ! (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null; then
   dotnet stubs/SqlServer/bin/SqlServer.dll --port $SQL_PORT --data "$DATA_DIR" --script "$ROOT/$BIN/Banco/CriaBase.sql" \
-    --sa-password "$SA_PASSWORD" --log "$DATA_DIR/sqlserver.log" --no-create CEP >> "$DATA_DIR/sqlserver.out" 2>&1 &
+    --sa-password "$SA_PASSWORD" --log "$DATA_DIR/sqlserver.log" --script-db CEP="$ROOT/stubs/Cep/CriaCep.sql" >> "$DATA_DIR/sqlserver.out" 2>&1 &
   SQLPID=$!
   trap 'kill $SQLPID 2>/dev/null' EXIT
   for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null && break; sleep 0.2; done

@@ -149,6 +149,7 @@ Partial Public Class frmCLICadastraMDI
         '
         If gFlaCep Then
             txtEndUF.Connect = gConnectCep
+            txtEndUF.SQL = "SELECT DISTINCT UF_LOCAL FROM CEP_LOC ORDER BY UF_LOCAL"
             txtEndCid.Connect = gConnectCep
             txtEndBai.Connect = gConnectCep
             txtEndNom.Connect = gConnectCep

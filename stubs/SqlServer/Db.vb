@@ -244,6 +244,8 @@ Public Class Server
    Public Port As Integer, DataDir As String, ScriptPath As String, SaPassword As String, LogPath As String
    ' Databases that are not made at login (--no-create): opening one that isn't there fails with 4060, as on SQL Server.
    Public NoCreate As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+   ' Databases made from a script of their own (--script-db) instead of ScriptPath.
+   Public DbScripts As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
    Public Name As String = "SQLSTANDIN"
    Dim Dbs As New Dictionary(Of String, DbInfo)(StringComparer.OrdinalIgnoreCase)
    Dim NextSpid As Integer = 51
@@ -334,7 +336,7 @@ Public Class Server
             l.Conn.Close()
             Dbs(name) = d
             Dim sys = {"master", "tempdb", "model", "msdb"}.Contains(name.ToLowerInvariant())
-            If withScript AndAlso Not sys AndAlso ScriptPath IsNot Nothing Then RunScript(d)
+            If withScript AndAlso Not sys AndAlso (ScriptPath IsNot Nothing OrElse DbScripts.ContainsKey(name)) Then RunScript(d)
          Else
             Dim l As New Lite(f)
             Fn.Register(l, Nothing)
@@ -347,6 +349,7 @@ Public Class Server
    End Function
 
    Sub RunScript(d As DbInfo)
+      Dim ScriptPath = If(DbScripts.ContainsKey(d.Name), DbScripts(d.Name), Me.ScriptPath)
       If Not IO.File.Exists(ScriptPath) Then
          Log("create database " & d.Name & ": script not found: " & ScriptPath)
          Return

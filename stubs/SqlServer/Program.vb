@@ -1,5 +1,6 @@
 ' Stand-in for SQL Server for this project: command line and start-up.
 ' dotnet SqlServer.dll --port <n> --data <folder> --script <create-database.sql> [--sa-password <pw>] [--log <file>] [--no-create <db>[,<db>]]
+'   [--script-db <db>=<file>] (the script that makes that one database, e.g. CEP=stubs/Cep/CriaCep.sql)
 Module Program
    Function Main(args As String()) As Integer
       Encoding.RegisterProvider(CodePagesEncodingProvider.Instance)
@@ -13,6 +14,7 @@ Module Program
             Case "--sa-password" : srv.SaPassword = args(i + 1)
             Case "--log" : srv.LogPath = IO.Path.GetFullPath(args(i + 1))
             Case "--no-create" : srv.NoCreate.UnionWith(args(i + 1).Split(","c))
+            Case "--script-db" : srv.DbScripts(args(i + 1).Split("="c)(0)) = IO.Path.GetFullPath(args(i + 1).Substring(args(i + 1).IndexOf("="c) + 1))
          End Select
       Next
       srv.DataDir = IO.Path.GetFullPath(srv.DataDir)

@@ -451,7 +451,12 @@ CREATE TABLE StContato (
    Telefone2 varchar(255) NULL,
    Telefone3 varchar(255) NULL,
    Telefone4 varchar(255) NULL,
-   Telefone5 varchar(255) NULL
+   Telefone5 varchar(255) NULL,
+   Cargo varchar(255) NULL,
+   Depto varchar(255) NULL,
+   Fax varchar(255) NULL,
+   EMail varchar(255) NULL,
+   Obs varchar(8000) NULL
 )
 GO
 
@@ -1235,7 +1240,7 @@ CREATE TABLE SysDadosAdic (
    NomTab varchar(255) NULL,
    Seq int NULL,
    SQL varchar(8000) NULL,
-   Tipo int NULL
+   Tipo varchar(20) NULL
 )
 GO
 
@@ -1316,7 +1321,7 @@ CREATE TABLE SysFiltro (
    SQLEve varchar(8000) NULL,
    SQLOrc varchar(8000) NULL,
    SQLVen varchar(8000) NULL,
-   Tipo int NULL,
+   Tipo varchar(3) NULL,
    CONSTRAINT PK_SysFiltro PRIMARY KEY (SeqReg)
 )
 GO
