@@ -176,8 +176,10 @@ Partial Public Class frmMatCadNotaVenda
         txtEndPai.Connect = gConnectSys
 
         txtNomCli.Connect = gConnectSys
+        txtNomCli.SQL = "SELECT SeqReg, NomCli FROM StCliente ORDER BY NomCli"
 
         txtFreNom.Connect = gConnectSys
+        txtFreNom.SQL = "SELECT CodFre, FreNom FROM SysFrete ORDER BY FreNom"
 
         txtColCFO.Connect = gConnectSys
 

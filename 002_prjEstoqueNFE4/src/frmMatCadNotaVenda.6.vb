@@ -424,7 +424,18 @@ Partial Public Class frmMatCadNotaVenda
 
     End Sub
     Private Sub txtCodPed_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtCodPed.Validating
-
+        If Not mHabEdi Or Trim(txtCodPed.Text) = "" Or txtCodPed.Text = mValorOld & "" Then Exit Sub
+        If UCase(Mid(txtCodPed.Text, 1, 1)) = "N" Then
+            ' N + invoice number: a complementary invoice of that invoice.
+            cboTipoEmissao.SelectedIndex = 1
+            cboTipoEmissao_SelectionChangeCommitted(cboTipoEmissao, EventArgs.Empty)
+            mValorOld = ""
+            txtCodPedCli.Text = Mid(txtCodPed.Text, 2)
+            txtCodPedCli_Validating(txtCodPedCli, e)
+        Else
+            ' The sales order (M + number: only its contents, as a model).
+            mSubMostraTelaOrc(mnSeqEmp, mnCodLoj, UCase(Trim(txtCodPed.Text)))
+        End If
     End Sub
     Private Sub txtCodPedCli_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCodPedCli.GotFocus
         ' mValorOld holds the value on entry. Validating compares against it to skip unchanged

@@ -200,7 +200,7 @@ Module modCliTela
                 If vCtl IsNot Nothing Then
                     vOld = gFunMostra(rs, mCamposCliente(i, 1), "")
                     ' Stored numbers are written as Str writes the control's, with a point.
-                    vOld = Trim(IIf(IsNumeric(vOld) And Not TypeOf vOld Is String, Str(vOld), vOld & ""))
+                    vOld = Trim(If(IsNumeric(vOld) And Not TypeOf vOld Is String, Str(vOld), vOld & ""))
                     vNew = mFunPegaValor(vCtl)
                     ' Numbers compare by value, so 10 and 10.00 are the same.
                     If IIf(IsNumeric(vOld) And IsNumeric(vNew) And (TypeOf vCtl Is NumericUpDown Or TypeOf vCtl Is ComboBox Or TypeOf vCtl Is CheckBox), Val(vOld) <> Val(vNew), vOld <> vNew) Then

@@ -1104,6 +1104,7 @@ CREATE TABLE StPreco (
    CodPrd varchar(20) NULL,
    DtaVal datetime NULL,
    FatorMult decimal(12,4) NULL CONSTRAINT DF_StPreco_FatorMult_1__10 DEFAULT (1),
+   PerNeg money NULL CONSTRAINT DF_StPreco_PerNeg DEFAULT (0),
    SeqPre int NULL
 )
 GO
