@@ -229,6 +229,9 @@ Partial Public Class frmCLICadastraMDI
         ' Aba de NF's( Emitidas)
         '-----------------------------------------------------------------------------
         TabExt_4.Text = "NFe Emitidos"
+        ' Mono shows no page when the pages before the selected one are removed: it is selected again.
+        TabExtend.SelectedIndex = -1
+        TabExtend.SelectedIndex = 0
         '-----------------------------------------------------------------------------
         ' espaço para informações adicionais de cada cliente
         '----------------------------------------------------------------------------

@@ -1,0 +1,230 @@
+''' <summary>
+''' Issue 16: the customer screen frmCLICadastraMDI (Tabelas → Clientes) driven as a user does:
+''' its buttons pressed, its fields filled, the address picked through the combos over the CEP
+''' database (made by the SQL Server stand-in from stubs/Cep/CriaCep.sql), then the database read.
+''' Finding by part of the name and deleting are in tstCombo / the program's delete as it was.
+''' </summary>
+Public Class tstCliente
+    Implements IClassFixture(Of clsBaseTeste)
+
+    Private mBase As clsBaseTeste
+    Private mCli As frmCLICadastraMDI
+
+    Public Sub New(ByVal vBase As clsBaseTeste)
+        mBase = vBase
+        mBase.mMensagens.Clear()
+        mBase.mAoLogin = Nothing
+    End Sub
+
+    ''' <summary>Adiciona, name, CNPJ, IE, state → city → street picked in the combos (the CEP comes from the CEP database), Salvar.</summary>
+    <Fact>
+    Public Sub Adiciona_EnderecoPelosCombosDoCep_GravaOCliente()
+        mSubAbreTela()
+        mBase.gSubExecuta(Sub()
+                              mCli.cmdAdiciona.PerformClick()
+                              Assert.True(mCli.cmdOk.Visible And Not mCli.txtNomCli.ReadOnly)
+                              mCli.txtNomCli.Text = "ACME FERRAGENS LTDA"
+                              mCli.txtCodCli.Text = "11222333000181"
+                              mCli.txtCodReg.Text = "110042490114"
+                          End Sub)
+
+        mSubEscolhe(mCli.txtEndUF, "S")
+        mSubEscolhe(mCli.txtEndCid, "CAMP")
+        mSubEscolhe(mCli.txtEndNom, "BAR")
+        mBase.gSubExecuta(Sub()
+                              Assert.Equal("13010111", gFunGetValor_masked(mCli.txtEndCEP))
+                              Assert.Equal("Centro", mCli.txtEndBai.Text)
+                              mCli.txtEndNum.Text = "100"
+                              mCli.cmdOk.PerformClick()
+                              Assert.False(mCli.cmdOk.Visible Or mCli.mnModoEdt)
+                          End Sub)
+
+        Assert.Empty(mBase.mMensagens)
+        Assert.Equal("11222333000181|110042490114|Rua|Barao de Jaguara|100|Centro|Campinas|SP|13010111", _
+                     mBase.gFunLeValor("SELECT CodCgcCpf + '|' + CodReg + '|' + EndLog + '|' + EndNom + '|' + EndNum + '|' + EndBai + '|' + EndCid + '|' + EndUF + '|' + EndCEP FROM StCliente WHERE NomCli = 'ACME FERRAGENS LTDA'"))
+        Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM LogOperacao WHERE CodTab = 'StCliente' AND CodOpr = 'INS' AND SeqReg = " & mCli.mnCodCli)))
+    End Sub
+
+    ''' <summary>Altera, a new phone, Salvar: the change is saved and logged, and the log button lists it.</summary>
+    <Fact>
+    Public Sub Altera_GravaARegistraNoLogQueOBotaoMostra()
+        Dim lnCli As Integer = mFunGravaCliente("BETA COMERCIO", "Campinas")
+        mSubAbreTela()
+        mBase.gSubExecuta(Sub()
+                              mCli.gSubMostraTela(lnCli)
+                              mCli.cmdAltera.PerformClick()
+                              mCli.txtNumTel.Text = "1933334444"
+                              mCli.cmdOk.PerformClick()
+                              mCli.cmdLogOper.PerformClick()
+                              Dim lcLog As DataGridView = prjEstoqueNFE4.My.MyProject.Forms.frmCarregaSpread.sprQuery
+                              Assert.Contains(lcLog.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells(1).Value) = "ALT")
+                          End Sub)
+
+        Assert.Empty(mBase.mMensagens)
+        Assert.Equal("1933334444", mBase.gFunLeValor("SELECT NumTel FROM StCliente WHERE SeqReg = " & lnCli))
+        Assert.Equal("1933334444", mBase.gFunLeValor("SELECT ValorNew FROM LogOperacao WHERE CodOpr = 'ALT' AND Campo = 'NumTel' AND SeqReg = " & lnCli))
+    End Sub
+
+    ''' <summary>Cancel after Altera: edit mode ends, the typed name goes, nothing is saved.</summary>
+    <Fact>
+    Public Sub Cancela_SaiDaEdicaoSemGravar()
+        Dim lnCli As Integer = mFunGravaCliente("GAMA SERVICOS", "Santos")
+        mSubAbreTela()
+        mBase.gSubExecuta(Sub()
+                              mCli.gSubMostraTela(lnCli)
+                              mCli.cmdAltera.PerformClick()
+                              mCli.txtNomCli.Text = "OUTRO NOME"
+                              mCli.cmdCancela.PerformClick()
+                              Assert.False(mCli.mnModoEdt Or mCli.cmdOk.Visible)
+                              Assert.True(mCli.txtNomCli.ReadOnly And mCli.cmdAltera.Visible)
+                              Assert.Equal("GAMA SERVICOS", mCli.txtNomCli.Text)
+                          End Sub)
+        Assert.Equal("GAMA SERVICOS", mBase.gFunLeValor("SELECT NomCli FROM StCliente WHERE SeqReg = " & lnCli))
+    End Sub
+
+    ''' <summary>Consulta by city: only that city's customers, in name order; the cursor buttons move through them; Lista lists them.</summary>
+    <Fact>
+    Public Sub Filtro_PorCidade_CursoresPercorremELista()
+        mFunGravaCliente("ZETA MAQUINAS", "Niteroi")
+        mFunGravaCliente("DELTA PAPEIS", "Niteroi")
+        mFunGravaCliente("EPSILON TINTAS", "Santos")
+        mSubAbreTela()
+        mBase.gSubExecuta(Sub()
+                              mCli.cmdConsulta.PerformClick()
+                              mCli.txtEndCid.Text = "Niteroi"
+                              mCli.cmdOk.PerformClick()
+                              Assert.Equal("2", mCli.lblRecSel.Text)
+                              Assert.Equal("DELTA PAPEIS", mCli.txtNomCli.Text)
+                              mCli.cmdCursor_1.PerformClick()
+                              Assert.Equal("ZETA MAQUINAS", mCli.txtNomCli.Text)
+                              mCli.cmdCursor_1.PerformClick()
+                              Assert.Equal("ZETA MAQUINAS", mCli.txtNomCli.Text)
+                              mCli.cmdCursor_0.PerformClick()
+                              Assert.Equal("DELTA PAPEIS", mCli.txtNomCli.Text)
+
+                              mCli.cmdSaidaMat.PerformClick()
+                              Dim lcLista As frmCLIListaMDI = prjEstoqueNFE4.My.MyProject.Forms.frmCLIListaMDI
+                              Assert.True(lcLista.Visible)
+                              Assert.Equal({"DELTA PAPEIS", "ZETA MAQUINAS"}, lcLista.Grid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)))
+
+                              mCli.cmdCancProc.PerformClick()
+                              Assert.Equal("", gsFiltroCli)
+                          End Sub)
+        Assert.Empty(mBase.mMensagens)
+    End Sub
+
+    ''' <summary>The NF-e tab's refresh reads the customer's invoices again.</summary>
+    <Fact>
+    Public Sub AbaNFe_AtualizarLeAsNotasNovas()
+        Dim lnCli As Integer = mFunGravaCliente("TETA COMERCIAL", "Santos")
+        mSubAbreTela()
+        mBase.gSubExecuta(Sub()
+                              mCli.gSubMostraTela(lnCli)
+                              mCli.TabExtend.SelectedTab = mCli.TabExt_4
+                              Assert.Equal(0, mCli.sprItens.RowCount)
+                          End Sub)
+        mBase.gSubGrava("INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, CodNot, DtaEnt, SeqCli) VALUES (1, 1, 77, '000077', getdate(), @p0)", lnCli)
+        mBase.gSubGrava("INSERT INTO StMovItemVda (TipMov, SeqEmp, CodLoj, CodMov, SeqOrdDoc, CodMat, Descricao, UN, Qtde, VlrUnit, VlrTotal) VALUES ('VEND', 1, 1, 77, 1, 'P1', 'PARAFUSO', 'UN', 2, 5, 10)")
+        mBase.gSubExecuta(Sub()
+                              mCli.cmdRefaz_0.PerformClick()
+                              Assert.Equal("PARAFUSO", CStr(Assert.Single(mCli.sprItens.Rows.Cast(Of DataGridViewRow)).Cells(7).Value))
+                          End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Refused with the code's messages, nothing saved: an empty name, an invalid CNPJ or CPF in the
+    ''' code box (the CNPJ/CPF is the customer's code by default) on Salvar, an IE that does not fit
+    ''' the state on leaving its box.
+    ''' </summary>
+    <Fact>
+    Public Sub Validacoes_NomeVazioCnpjCpfEIEInvalidosRecusados()
+        mSubAbreTela()
+        mBase.gSubExecuta(Sub()
+                              mCli.cmdAdiciona.PerformClick()
+                              mCli.cmdOk.PerformClick()
+                              mCli.txtNomCli.Text = "OMEGA LTDA"
+                              For Each lcDoc As String In {"11222333000182", "12345678900"}
+                                  mCli.txtCodCli.Text = lcDoc
+                                  mCli.cmdOk.PerformClick()
+                              Next
+                              mCli.txtCodCli.Text = "11222333000181"
+                              mCli.txtEndUF.Text = "RJ"
+                              mCli.txtCodReg.Text = "110042490114"
+                              mCli.txtCodReg.Focus()
+                              mCli.txtNomCli.Focus()
+                              Assert.True(mCli.txtCodReg.Focused And mCli.mnModoEdt)
+                          End Sub)
+        Assert.Equal({"Nome do cliente inválido", "CGC inválido!", "CPF inválido!"}, mBase.mMensagens.Take(3))
+        Assert.Contains("RJ", Assert.Single(mBase.mMensagens.Skip(3)))
+        Assert.Equal(0, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StCliente")))
+    End Sub
+
+    ''' <summary>Imprimir lists the customer listings of SysListagem (and the Ficha Cadastral when relCliente.PRT ships).</summary>
+    <Fact>
+    Public Sub Imprimir_ListaAsListagensDeClientes()
+        Dim lnCli As Integer = mFunGravaCliente("KAPA METAIS", "Santos")
+        mBase.gSubGrava("INSERT INTO SysListagem (Descricao, Hab, Seq) VALUES ('Clientes por cidade', 'CLI', '1')")
+        mSubAbreTela()
+        mBase.gSubExecuta(Sub()
+                              mCli.gSubMostraTela(lnCli)
+                              mCli.BeginInvoke(New Action(Sub() mCli.cmdImprime.PerformClick()))
+                          End Sub)
+        Dim lcSel As frmPRTSeleciona = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcSel = prjEstoqueNFE4.My.MyProject.Forms.frmPRTSeleciona
+                                         Return lcSel.Visible
+                                     End Function))
+        mBase.gSubExecuta(Sub()
+                              Dim lcItens As List(Of String) = lcSel.lstListagem.Items.Cast(Of Object).Select(Function(i) CStr(i)).ToList
+                              Assert.Contains("Clientes por cidade", lcItens)
+                              If IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(frmMainNFE).Assembly.Location), "relCliente.PRT")) Then Assert.Equal("Ficha Cadastral", lcItens(0))
+                              lcSel.BotCancela.PerformClick()
+                          End Sub)
+        mSubReabilita()
+    End Sub
+
+    ' The customer screen opened from its menu (Tabelas → Clientes) of a fresh start.
+    Private Sub mSubAbreTela()
+        Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.mMensagens.Clear()
+        mBase.gSubExecuta(Sub()
+                              lcMain.mnuTabCliente.PerformClick()
+                              mCli = prjEstoqueNFE4.My.MyProject.Forms.frmCLICadastraMDI
+                          End Sub)
+        mSubReabilita()
+    End Sub
+
+    ' Mono leaves the forms disabled after a hidden dialog (the login, the print selection); the
+    ' program's Application.Idle handler (My/ApplicationEvents.vb) enables them again, as here.
+    Private Sub mSubReabilita()
+        mBase.gSubExecuta(Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) Not f.Modal).ToList.ForEach(Sub(f) f.Enabled = True))
+    End Sub
+
+    ' A customer as the screen's save inserts it; returns its SeqReg.
+    Private Function mFunGravaCliente(ByVal vNome As String, ByVal vCidade As String) As Integer
+        mBase.gSubGrava("INSERT INTO stCliente (CodCgcCpf, NomCli, EndCid, EndUF, FlaRest, SeqVend, SeqVend1, SeqVend2, DtaAdt, UserIDAdd) VALUES ('', @p0, @p1, 'SP', 0, 0, 0, 0, getdate(), 'sa')", vNome, vCidade)
+        Return CInt(mBase.gFunLeValor("SELECT MAX(SeqReg) FROM stCliente"))
+    End Function
+
+    ' Types the start of a value into a lookup combo and takes the first row of its list with Enter.
+    Private Sub mSubEscolhe(ByVal vCombo As ixdeZa.LansavanCombo30, ByVal vDigitado As String)
+        Dim lcTexto As TextBox = vCombo.Controls.OfType(Of TextBox).Single
+        mBase.gSubExecuta(Sub() lcTexto.Focus())
+        For Each lcLetra As Char In vDigitado & ChrW(Keys.Enter)
+            mSubTecla(lcTexto, CType(Asc(Char.ToUpper(lcLetra)), Keys))
+        Next
+    End Sub
+
+    ' A key as the keyboard gives it under Mono: WM_KEYDOWN/WM_KEYUP posted to the focused window (as in tstCombo).
+    Private Sub mSubTecla(ByVal vControle As Control, ByVal vTecla As Keys)
+        Dim lcXplat As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
+        Dim lcMsg As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.Msg")
+        Dim lcPost As Reflection.MethodInfo = lcXplat.GetMethod("PostMessage", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(IntPtr), lcMsg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
+        mBase.gSubExecuta(Sub()
+                              lcPost.Invoke(Nothing, {vControle.Handle, [Enum].ToObject(lcMsg, &H100), New IntPtr(vTecla), New IntPtr(1)})
+                              lcPost.Invoke(Nothing, {vControle.Handle, [Enum].ToObject(lcMsg, &H101), New IntPtr(vTecla), New IntPtr(&HC0000001L)})
+                              Application.DoEvents()
+                          End Sub)
+    End Sub
+
+End Class
