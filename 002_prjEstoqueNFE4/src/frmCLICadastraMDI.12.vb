@@ -11,7 +11,7 @@ Partial Public Class frmCLICadastraMDI
     ''' While one of these fields has focus, Enter and Esc must not press OK or Cancel, so the
     ''' default buttons are cleared. The Leave handler below restores them.
     ''' </summary>
-    Private Sub txtPesquisa_GotFocus(sender As Object, e As System.EventArgs) Handles txtEndBai.GotFocus, txtEndUF.GotFocus, txtEndNom.GotFocus, txtEndPai.GotFocus, txtEndCid_ent.GotFocus, txtEndBai_ent.GotFocus, txtEndUF_ent.GotFocus, txtEndNom_ent.GotFocus, cboFilial.GotFocus, txtNomFreCli.GotFocus, txtColHisDesc.GotFocus, txtPesquisa.GotFocus
+    Private Sub txtPesquisa_GotFocus(sender As Object, e As System.EventArgs) Handles txtEndBai.GotFocus, txtEndUF.GotFocus, txtEndCid.GotFocus, txtEndNom.GotFocus, txtEndPai.GotFocus, txtEndCid_ent.GotFocus, txtEndBai_ent.GotFocus, txtEndUF_ent.GotFocus, txtEndNom_ent.GotFocus, cboFilial.GotFocus, txtNomFreCli.GotFocus, txtColHisDesc.GotFocus, txtPesquisa.GotFocus
         AcceptButton = Nothing
         CancelButton = Nothing
 
@@ -21,7 +21,7 @@ Partial Public Class frmCLICadastraMDI
     ''' This Handles list must mirror the GotFocus list above. A control listed there but not here
     ''' leaves the form without its default buttons after it loses focus.
     ''' </summary>
-    Private Sub txtPesquisa_Leave(sender As Object, e As System.EventArgs) Handles txtEndBai.Leave, txtEndUF.Leave, txtEndNom.Leave, txtEndPai.Leave, txtEndCid_ent.Leave, txtEndBai_ent.Leave, txtEndUF_ent.Leave, txtEndNom_ent.Leave, cboFilial.Leave, txtNomFreCli.Leave, txtColHisDesc.Leave, txtPesquisa.Leave
+    Private Sub txtPesquisa_Leave(sender As Object, e As System.EventArgs) Handles txtEndBai.Leave, txtEndUF.Leave, txtEndCid.Leave, txtEndNom.Leave, txtEndPai.Leave, txtEndCid_ent.Leave, txtEndBai_ent.Leave, txtEndUF_ent.Leave, txtEndNom_ent.Leave, cboFilial.Leave, txtNomFreCli.Leave, txtColHisDesc.Leave, txtPesquisa.Leave
         AcceptButton = cmdOk
         CancelButton = cmdCancela
 

@@ -40,6 +40,7 @@ Partial Public Class frmCLICadastraMDI
         Next
         cboUsuAdt.SelectedIndex = 0
         cboUsuEdt.SelectedIndex = 0
+        mSubFormaTxtFiltro_Data()
         mSubHabTela(True)
         EXT_HabFiltro(True)
         mSubMostraCamposFiltro(True)
@@ -125,10 +126,9 @@ Partial Public Class frmCLICadastraMDI
         End If
     End Sub
 
-    ''' <summary>State registration (IE) checked against the state, as the invoice screen does.</summary>
+    ''' <summary>State registration (IE) checked against the state on leaving it, as the invoice screen does.</summary>
     Private Sub txtCodReg_Validating(ByVal sender As Object, ByVal e As CancelEventArgs) Handles txtCodReg.Validating
-        If Not mnModoEdt Or mnProcura Then Exit Sub
-        e.Cancel = Not mFunVerificaIE()
+        If mnModoEdt And Not mnProcura Then mFunVerificaIE()
     End Sub
 
     ''' <summary>

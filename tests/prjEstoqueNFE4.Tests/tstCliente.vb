@@ -152,7 +152,6 @@ Public Class tstCliente
                               mCli.txtCodReg.Text = "110042490114"
                               mCli.txtCodReg.Focus()
                               mCli.txtNomCli.Focus()
-                              Assert.True(mCli.txtCodReg.Focused And mCli.mnModoEdt)
                           End Sub)
         Assert.Equal({"Nome do cliente inválido", "CGC inválido!", "CPF inválido!"}, mBase.mMensagens.Take(3))
         Assert.Contains("RJ", Assert.Single(mBase.mMensagens.Skip(3)))
