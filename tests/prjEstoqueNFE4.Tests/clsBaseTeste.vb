@@ -22,6 +22,8 @@ Public Class clsBaseTeste
     Public mLogins As Integer
     ' Texts of the MsgBoxes shown, in order.
     Public mMensagens As New List(Of String)
+    ' True: a MsgBox that asks is answered Yes (else each MsgBox is closed).
+    Public mSim As Boolean
 
     Private mThread As Thread
     Private mTela As Control
@@ -178,7 +180,8 @@ Public Class clsBaseTeste
             For Each lcForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                 If lcForm.GetType.Name = "MessageBoxForm" Then
                     mMensagens.Add(CStr(lcForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lcForm)))
-                    lcForm.Close()
+                    Dim lcSim As Button = lcForm.Controls.OfType(Of Button).FirstOrDefault(Function(b) mSim And b.Text = "Yes")
+                    If lcSim IsNot Nothing Then lcSim.PerformClick() Else lcForm.Close()
                 ElseIf TypeOf lcForm Is frmUSULogin AndAlso lcForm.Visible AndAlso lcForm.Modal Then
                     Dim lcLogin As frmUSULogin = DirectCast(lcForm, frmUSULogin)
                     mLogins += 1

@@ -2,7 +2,7 @@
 ''' Issue 16: the customer screen frmCLICadastraMDI (Tabelas → Clientes) driven as a user does:
 ''' its buttons pressed, its fields filled, the address picked through the combos over the CEP
 ''' database (made by the SQL Server stand-in from stubs/Cep/CriaCep.sql), then the database read.
-''' Finding by part of the name and deleting are in tstCombo / the program's delete as it was.
+''' Finding by part of the name is in tstCombo.
 ''' </summary>
 Public Class tstCliente
     Implements IClassFixture(Of clsBaseTeste)
@@ -63,6 +63,28 @@ Public Class tstCliente
         Assert.Empty(mBase.mMensagens)
         Assert.Equal("1933334444", mBase.gFunLeValor("SELECT NumTel FROM StCliente WHERE SeqReg = " & lnCli))
         Assert.Equal("1933334444", mBase.gFunLeValor("SELECT ValorNew FROM LogOperacao WHERE CodOpr = 'ALT' AND Campo = 'NumTel' AND SeqReg = " & lnCli))
+    End Sub
+
+    ''' <summary>Excluir, confirmed: the customer and its addresses are deleted and the screen is emptied.</summary>
+    <Fact>
+    Public Sub Exclui_ConfirmadoApagaOCliente()
+        Dim lnCli As Integer = mFunGravaCliente("IOTA DISTRIBUIDORA", "Santos")
+        mBase.gSubGrava("INSERT INTO StClienteEnd (SeqCli, TipEnd, EndCid) VALUES (@p0, 'EN', 'Santos')", lnCli)
+        mSubAbreTela()
+        mBase.mSim = True
+        Try
+            mBase.gSubExecuta(Sub()
+                                  mCli.gSubMostraTela(lnCli)
+                                  mCli.cmdExcluir.PerformClick()
+                                  Assert.Equal(0, mCli.mnCodCli)
+                                  Assert.Equal("", mCli.txtNomCli.Text)
+                              End Sub)
+        Finally
+            mBase.mSim = False
+        End Try
+        Assert.Equal({"Confirma a exclusão"}, mBase.mMensagens)
+        Assert.Equal(0, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StCliente WHERE SeqReg = " & lnCli)))
+        Assert.Equal(0, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StClienteEnd WHERE SeqCli = " & lnCli)))
     End Sub
 
     ''' <summary>Cancel after Altera: edit mode ends, the typed name goes, nothing is saved.</summary>
