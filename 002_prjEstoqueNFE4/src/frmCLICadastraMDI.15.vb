@@ -225,14 +225,16 @@ Partial Public Class frmCLICadastraMDI
     End Sub
 
     ''' <summary>
-    ''' Add buttons of the tabs: a new contact of the customer shown (name asked), listed at once.
-    ''' The event, opportunity and quotation ones have no editor form.
+    ''' Add buttons of the tabs: the contact ones (_0, _5 and cmdContato, with the contact image) add a
+    ''' contact to the customer shown (name asked), listed at once. Events, opportunities, quotations
+    ''' and e-mail have no editor form.
     ''' </summary>
-    Private Sub cmdAddIt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAddIt_0.Click, cmdAddIt_1.Click, cmdAddIt_2.Click, cmdAddIt_3.Click, cmdAddIt_4.Click, cmdAddIt_5.Click
-        Select Case Val(Strings.Right(sender.name, 1))
-            Case 0
+    Private Sub cmdAddIt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAddIt_0.Click, cmdAddIt_1.Click, cmdAddIt_2.Click, cmdAddIt_3.Click, cmdAddIt_4.Click, cmdAddIt_5.Click, cmdContato.Click
+        Select Case IIf(sender Is cmdContato, 0, Val(Strings.Right(sender.name, 1)))
+            Case 0, 5
+                If mnCodCli = 0 Then Exit Sub
                 Dim vNome As String = Trim(InputBox("Nome do contato", "Contato"))
-                If vNome = "" Or mnCodCli = 0 Then Exit Sub
+                If vNome = "" Then Exit Sub
                 Using cn As New SqlConnection(gConnectSys)
                     cn.Open()
                     Dim cmd As New SqlCommand("INSERT INTO StContato (SeqCli, SeqCon, Nome) SELECT @SeqCli, COALESCE(MAX(SeqCon), 0) + 1, @Nome FROM StContato WHERE SeqCli = @SeqCli", cn)

@@ -180,6 +180,30 @@ Public Class tstCliente
         Assert.Equal(0, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StCliente")))
     End Sub
 
+    ''' <summary>With the code apart from the CNPJ/CPF (gParCodigoClienteCGC 0) the CNPJ/CPF box refuses an invalid one on leaving it, with cmdOk's messages.</summary>
+    <Fact>
+    Public Sub Validacoes_CaixaCnpjCpfRecusaAoSair()
+        mBase.gSubGrava("DELETE SysParametro WHERE Parametro = 'gParCodigoClienteCGC' INSERT INTO SysParametro (Parametro, Valor, Descricao) VALUES ('gParCodigoClienteCGC', '0', '')")
+        Try
+            mSubAbreTela()
+            mBase.gSubExecuta(Sub()
+                                  mCli.cmdAdiciona.PerformClick()
+                                  For Each lcDoc As String In {"11222333000182", "12345678900"}
+                                      mCli.txtCodCgcCpf.Text = lcDoc
+                                      mCli.txtCodCgcCpf.Focus()
+                                      mCli.txtNomCli.Focus()
+                                      Assert.True(mCli.txtCodCgcCpf.Focused)
+                                  Next
+                                  mCli.txtCodCgcCpf.Text = "12345678909"
+                                  mCli.txtNomCli.Focus()
+                                  Assert.True(mCli.txtNomCli.Focused)
+                              End Sub)
+        Finally
+            mBase.gSubGrava("UPDATE SysParametro SET Valor = '-1' WHERE Parametro = 'gParCodigoClienteCGC'")
+        End Try
+        Assert.Equal({"CGC inválido!", "CPF inválido!"}, mBase.mMensagens)
+    End Sub
+
     ''' <summary>Imprimir lists the customer listings of SysListagem (and the Ficha Cadastral when relCliente.PRT ships).</summary>
     <Fact>
     Public Sub Imprimir_ListaAsListagensDeClientes()
