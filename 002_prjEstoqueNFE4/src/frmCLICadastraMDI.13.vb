@@ -480,7 +480,7 @@ Partial Public Class frmCLICadastraMDI
         txtDtaEdt.Text = Filtro
 
     End Sub
-    Private Sub cmdRefaz_2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRefaz_2.Click
+    Private Sub cmdRefaz_2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRefaz_2.Click, cmdRecalc.Click
         gSubCarregaExtrato()
     End Sub
 
