@@ -41,6 +41,8 @@ if [ -x /usr/sbin/cupsd ]; then
 fi
 INI=$BIN/prjEstoqueNFE4.ini
 [ -f $INI ] || printf '[DataBase]\r\nServer=127.0.0.1,%s\r\nCatalogo=127.0.0.1,%s\r\n' $SQL_PORT $SQL_PORT > $INI
+# The program writes TemCEP=0 when it finds no CEP database (as before the stand-in made one): it is tried again.
+sed -i "/^TemCEP=0/d" $INI
 # The licence/update web service: its stand-in (always refuses) on this machine, LIC_PORT.
 LIC_PORT=${LIC_PORT:-14340}
 if ! (echo > /dev/tcp/127.0.0.1/$LIC_PORT) 2>/dev/null; then
