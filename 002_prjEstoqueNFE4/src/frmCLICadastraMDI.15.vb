@@ -30,7 +30,6 @@ Partial Public Class frmCLICadastraMDI
     ''' </summary>
     Private Sub cmdConsulta_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdConsulta.Click, cmdEditaFiltro.Click
         mnProcura = True
-        mnModoEdt = True
         vCodFiltro = IIf(sender Is cmdEditaFiltro, 0, -1)
         gSubLimpaTela()
         ' The dates that the search branch treats as empty, and no user.

@@ -126,7 +126,7 @@ Public Class tstCliente
 
                               mCli.cmdSaidaMat.PerformClick()
                               Dim lcLista As frmCLIListaMDI = prjEstoqueNFE4.My.MyProject.Forms.frmCLIListaMDI
-                              Assert.True(lcLista.Visible)
+                              Assert.True(lcLista.Visible And Not mCli.mnModoEdt)
                               Assert.Equal({"DELTA PAPEIS", "ZETA MAQUINAS"}, lcLista.Grid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)))
 
                               mCli.cmdCancProc.PerformClick()
