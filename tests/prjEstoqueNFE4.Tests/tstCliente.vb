@@ -204,13 +204,18 @@ Public Class tstCliente
         Assert.Equal({"CGC inválido!", "CPF inválido!"}, mBase.mMensagens)
     End Sub
 
-    ''' <summary>Imprimir lists the customer listings of SysListagem (and the Ficha Cadastral when relCliente.PRT ships).</summary>
+    ''' <summary>
+    ''' Imprimir lists the Ficha Cadastral (relCliente.PRT beside the exe) and the customer listings
+    ''' of SysListagem; the Ficha prints the customer shown (its layout's recordset is that customer).
+    ''' </summary>
     <Fact>
-    Public Sub Imprimir_ListaAsListagensDeClientes()
+    Public Sub Imprimir_ListaEImprimeAFichaDoClienteMostrado()
         Dim lnCli As Integer = mFunGravaCliente("KAPA METAIS", "Santos")
+        mFunGravaCliente("LAMBDA VIDROS", "Santos")
         mBase.gSubGrava("INSERT INTO SysListagem (Descricao, Hab, Seq) VALUES ('Clientes por cidade', 'CLI', '1')")
         mSubAbreTela()
         mBase.gSubExecuta(Sub()
+                              gPrtQuery = New DataTable
                               mCli.gSubMostraTela(lnCli)
                               mCli.BeginInvoke(New Action(Sub() mCli.cmdImprime.PerformClick()))
                           End Sub)
@@ -221,11 +226,15 @@ Public Class tstCliente
                                      End Function))
         mBase.gSubExecuta(Sub()
                               Dim lcItens As List(Of String) = lcSel.lstListagem.Items.Cast(Of Object).Select(Function(i) CStr(i)).ToList
+                              Assert.Equal("Ficha Cadastral", lcItens(0))
                               Assert.Contains("Clientes por cidade", lcItens)
-                              If IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(frmMainNFE).Assembly.Location), "relCliente.PRT")) Then Assert.Equal("Ficha Cadastral", lcItens(0))
-                              lcSel.BotCancela.PerformClick()
+                              lcSel.lstListagem.SelectedIndex = 0
+                              lcSel.BotOK.PerformClick()
                           End Sub)
+        Assert.True(mBase.gFunEspera(Function() gPrtQuery.Columns.Contains("NomCli") AndAlso Not prjEstoqueNFE4.My.MyProject.Forms.frmGENStatus.Visible))
+        mBase.gSubExecuta(Sub() Assert.Equal("KAPA METAIS", CStr(Assert.Single(gPrtQuery.Rows.Cast(Of DataRow))("NomCli"))))
         mSubReabilita()
+        Assert.Empty(mBase.mMensagens)
     End Sub
 
     ' The customer screen opened from its menu (Tabelas → Clientes) of a fresh start.
