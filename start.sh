@@ -18,7 +18,7 @@ BIN=002_prjEstoqueNFE4/src/bin/Debug/net48
 mkdir -p "$DATA_DIR"
 if ! (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null; then
   dotnet stubs/SqlServer/bin/SqlServer.dll --port $SQL_PORT --data "$DATA_DIR" --script "$ROOT/$BIN/Banco/CriaBase.sql" \
-    --sa-password "$SA_PASSWORD" --log "$DATA_DIR/sqlserver.log" --no-create CEP >> "$DATA_DIR/sqlserver.out" 2>&1 &
+    --sa-password "$SA_PASSWORD" --log "$DATA_DIR/sqlserver.log" --script-db CEP="$ROOT/stubs/Cep/CriaCep.sql" >> "$DATA_DIR/sqlserver.out" 2>&1 &
   SQLPID=$!
   trap 'kill $SQLPID $SATPID $LICPID $SEFAZPID $SMTPPID 2>/dev/null' EXIT
   for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/$SQL_PORT) 2>/dev/null && break; sleep 0.2; done
@@ -53,6 +53,8 @@ if [ -x /usr/sbin/cupsd ]; then
 fi
 INI=$BIN/prjEstoqueNFE4.ini
 [ -f $INI ] || printf '[DataBase]\r\nServer=127.0.0.1,%s\r\nCatalogo=127.0.0.1,%s\r\n' $SQL_PORT $SQL_PORT > $INI
+# The program writes TemCEP=0 when it finds no CEP database (as before the stand-in made one): it is tried again.
+sed -i "/^TemCEP=0/d" $INI
 # The licence/update web service: its stand-in (always refuses) on this machine, LIC_PORT.
 LIC_PORT=${LIC_PORT:-14340}
 if ! (echo > /dev/tcp/127.0.0.1/$LIC_PORT) 2>/dev/null; then

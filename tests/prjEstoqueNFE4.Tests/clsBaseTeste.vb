@@ -22,7 +22,7 @@ Public Class clsBaseTeste
     Public mLogins As Integer
     ' Texts of the MsgBoxes shown, in order.
     Public mMensagens As New List(Of String)
-    ' True: a question box (Yes/No) is answered Yes instead of being closed.
+    ' True: a MsgBox that asks is answered Yes (else each MsgBox is closed).
     Public mSim As Boolean
     ' The answer (OK) to the next InputBox; Nothing leaves it open.
     Public mEntrada As String
@@ -58,7 +58,7 @@ Public Class clsBaseTeste
         ' The program folder as shipped: the INI that points at this machine and the data files
         ' that the first sa login loads (the loaders rename them once loaded).
         IO.File.WriteAllText(IO.Path.Combine(lcDir, "prjEstoqueNFE4.ini"), "[DataBase]" & vbCrLf & "Server=127.0.0.1," & mPorta & vbCrLf & "Catalogo=127.0.0.1," & mPorta & vbCrLf)
-        For Each lcArq As String In {"SysCidades.csv", "paises.txt"}
+        For Each lcArq As String In {"SysCidades.csv", "paises.txt", "Clientes.LST"}
             Dim lcCarregado As String = IO.Path.Combine(lcDir, IO.Path.GetFileNameWithoutExtension(lcArq) & Left(IO.Path.GetExtension(lcArq), 3) & "1")
             If IO.File.Exists(lcCarregado) And Not IO.File.Exists(IO.Path.Combine(lcDir, lcArq)) Then IO.File.Move(lcCarregado, IO.Path.Combine(lcDir, lcArq))
         Next
@@ -197,8 +197,8 @@ Public Class clsBaseTeste
             For Each lcForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                 If lcForm.GetType.Name = "MessageBoxForm" Then
                     mMensagens.Add(CStr(lcForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lcForm)))
-                    Dim lcBotoes As Object = lcForm.GetType.GetField("msgbox_buttons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lcForm)
-                    If mSim AndAlso (lcBotoes.Equals(MessageBoxButtons.YesNo) Or lcBotoes.Equals(MessageBoxButtons.YesNoCancel)) Then lcForm.DialogResult = DialogResult.Yes Else lcForm.Close()
+                    Dim lcSim As Button = lcForm.Controls.OfType(Of Button).FirstOrDefault(Function(b) mSim And b.Text = "Yes")
+                    If lcSim IsNot Nothing Then lcSim.PerformClick() Else lcForm.Close()
                 ElseIf mEntrada IsNot Nothing AndAlso lcForm.GetType Is GetType(Form) AndAlso lcForm.Visible AndAlso lcForm.Modal AndAlso TypeOf lcForm.AcceptButton Is Button Then
                     ' Microsoft.VisualBasic's InputBox: a plain form with one text box and OK
                     lcForm.Controls.OfType(Of TextBox).Single().Text = mEntrada
