@@ -410,7 +410,7 @@ Public Module Fn
       Reg(l, "_arith", 3, Function(a) Arith(CStr(a(0)), a(1), a(2)))
       Reg(l, "_div", 3, Function(a)
                            If IsNull(a(0)) OrElse IsNull(a(1)) Then Return Nothing
-                           If CLng(a(2)) = 1 OrElse (TypeOf Num(a(0)) Is Long AndAlso TypeOf Num(a(1)) Is Long) Then Return Arith("/", a(0), a(1))
+                           If CLng(a(2)) = 1 OrElse (CLng(a(2)) = 2 AndAlso TypeOf Num(a(0)) Is Long AndAlso TypeOf Num(a(1)) Is Long) Then Return Arith("/", a(0), a(1))
                            Return Arith("/", ToDbl(Num(a(0))), ToDbl(Num(a(1))))
                         End Function)
       Reg(l, "_dtadd", 3, Function(a)

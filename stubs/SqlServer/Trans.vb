@@ -284,7 +284,7 @@ Public Class Tr
             End If
             Return New TExp("(" & NumOp(a) & " - " & NumOp(c) & ")", ArithT(a.T, c.T, "-"))
          Case BinaryExpressionType.Multiply : Return New TExp("(" & NumOp(a) & " * " & NumOp(c) & ")", ArithT(a.T, c.T, "*"))
-         Case BinaryExpressionType.Divide : Return New TExp("_div(" & a.Sql & ", " & c.Sql & ", " & If(a.T IsNot Nothing AndAlso c.T IsNot Nothing AndAlso a.T.IsInt AndAlso c.T.IsInt, "1", "0") & ")", ArithT(a.T, c.T, "/"))
+         Case BinaryExpressionType.Divide : Return New TExp("_div(" & a.Sql & ", " & c.Sql & ", " & If(a.T Is Nothing OrElse c.T Is Nothing, "2", If(a.T.IsInt AndAlso c.T.IsInt, "1", "0")) & ")", ArithT(a.T, c.T, "/"))
          Case BinaryExpressionType.Modulo : Return New TExp("(" & NumOp(a) & " % " & NumOp(c) & ")", ArithT(a.T, c.T, "%"))
          Case BinaryExpressionType.BitwiseAnd : Return New TExp("(" & a.Sql & " & " & c.Sql & ")", t)
          Case BinaryExpressionType.BitwiseOr : Return New TExp("(" & a.Sql & " | " & c.Sql & ")", t)
