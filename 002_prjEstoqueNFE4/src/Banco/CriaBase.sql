@@ -1389,7 +1389,7 @@ CREATE TABLE SysIndIBPT (
 GO
 
 CREATE TABLE SysListagem (
-   SeqReg int IDENTITY(1,1) NOT NULL,
+   SeqReg int IDENTITY(8101,1) NOT NULL, -- a listing's right is the SegAtividade row of its SeqReg, 8101-8499 (gSubCarregaArqImpressao)
    Descricao varchar(255) NULL,
    DtaFile datetime NULL,
    Hab varchar(50) NULL,
