@@ -149,6 +149,7 @@ Partial Public Class frmCLICadastraMDI
         '
         If gFlaCep Then
             txtEndUF.Connect = gConnectCep
+            txtEndUF.SQL = "SELECT DISTINCT UF_LOCAL FROM CEP_LOC ORDER BY UF_LOCAL"
             txtEndCid.Connect = gConnectCep
             txtEndBai.Connect = gConnectCep
             txtEndNom.Connect = gConnectCep
@@ -228,6 +229,9 @@ Partial Public Class frmCLICadastraMDI
         ' Aba de NF's( Emitidas)
         '-----------------------------------------------------------------------------
         TabExt_4.Text = "NFe Emitidos"
+        ' Mono shows no page when the pages before the selected one are removed: it is selected again.
+        TabExtend.SelectedIndex = -1
+        TabExtend.SelectedIndex = 0
         '-----------------------------------------------------------------------------
         ' espaço para informações adicionais de cada cliente
         '----------------------------------------------------------------------------
