@@ -91,6 +91,8 @@ Public Class tstRelatorio
                               lcSalvar.PerformClick()
                           End Sub)
         Assert.True(lcTarefa.Wait(30000))
+        ' The hidden period dialog is let go here (its finalizer at the process's end would lay out a disposed font).
+        mBase.gSubExecuta(Sub() prjEstoqueNFE4.My.MyProject.Forms.frmGENPeriodo.Dispose())
         Assert.Equal({"Exportação efetuada com sucesso"}, mBase.mMensagens)
 
         Dim lcLinhas() As String = IO.File.ReadAllText(lcArq).Split({vbCrLf}, StringSplitOptions.None)
@@ -159,6 +161,7 @@ Public Class tstRelatorio
         Assert.Empty(mBase.gFunErrosSQL().Skip(lnErros))
         mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "Button1").PerformClick())
         Assert.True(lcTela.Wait(10000))
+        mBase.gSubExecuta(Sub() lcForm.Dispose())
         IO.Directory.Delete(lcPasta, True)
     End Sub
 
@@ -204,6 +207,7 @@ Public Class tstRelatorio
                               lcForm.BotCancela.PerformClick()
                           End Sub)
         Assert.True(lcTela.Wait(10000))
+        mBase.gSubExecuta(Sub() lcForm.Dispose())
     End Sub
 
     ''' <summary>
