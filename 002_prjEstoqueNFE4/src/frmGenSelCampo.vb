@@ -291,7 +291,7 @@ Public Class frmGenSelCampo
         mSubMostraTela()
 
     End Sub
-    Private Sub sprCampos_DblClick(ByVal Col As Long, ByVal Row As Long)
+    Private Sub sprCampos_DblClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles sprCampos.CellDoubleClick
         BotOK_Click()
     End Sub
     Private Sub sprCampos_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) _

@@ -22,6 +22,8 @@ Public Class clsBaseTeste
     Public mLogins As Integer
     ' Texts of the MsgBoxes shown, in order.
     Public mMensagens As New List(Of String)
+    ' The button a MsgBox is answered with (None: it is closed).
+    Public mResposta As DialogResult = DialogResult.None
 
     Private mThread As Thread
     Private mTela As Control
@@ -51,6 +53,15 @@ Public Class clsBaseTeste
                                  mTimer = New Windows.Forms.Timer With {.Interval = 50}
                                  AddHandler mTimer.Tick, AddressOf mSubResponde
                                  mTimer.Start()
+                                 ' The program's Idle handler, which My.Application's Startup adds (no application framework runs here), on
+                                 ' this thread; an idle pass during which Mono's finalizer drops a form from OpenForms is skipped.
+                                 Dim lcReabilita As Reflection.MethodInfo = GetType(prjEstoqueNFE4.My.MyApplication).GetMethod("mSubReabilitaForms", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                 AddHandler Application.Idle, Sub(s, e)
+                                                                  Try
+                                                                      If Thread.CurrentThread Is mThread Then lcReabilita.Invoke(prjEstoqueNFE4.My.MyProject.Application, {s, e})
+                                                                  Catch ex As Reflection.TargetInvocationException
+                                                                  End Try
+                                                              End Sub
                                  lcPronto.Set()
                                  ' Mono's message loop can throw from its own painting (Hwnd.AddInvalidArea) while
                                  ' a fixture ends; the loop goes on then instead of ending the test process.
@@ -98,7 +109,8 @@ Public Class clsBaseTeste
         Return gFunExecuta(Function()
                                ' A new start: no window of an earlier start stays open.
                                mSubFechaTelas()
-                               Dim lcMain As New frmMainNFE
+                               ' The program's main form is the default instance (MainForm), which the code names (e.g. MdiParent = frmMainNFE).
+                               Dim lcMain As frmMainNFE = prjEstoqueNFE4.My.MyProject.Forms.frmMainNFE
                                lcMain.Show()
                                Return lcMain
                            End Function)
@@ -178,7 +190,7 @@ Public Class clsBaseTeste
             For Each lcForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                 If lcForm.GetType.Name = "MessageBoxForm" Then
                     mMensagens.Add(CStr(lcForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lcForm)))
-                    lcForm.Close()
+                    If mResposta = DialogResult.None Then lcForm.Close() Else lcForm.DialogResult = mResposta
                 ElseIf TypeOf lcForm Is frmUSULogin AndAlso lcForm.Visible AndAlso lcForm.Modal Then
                     Dim lcLogin As frmUSULogin = DirectCast(lcForm, frmUSULogin)
                     mLogins += 1
