@@ -244,8 +244,8 @@ Partial Public Class frmMainNFE
         ' "X.XX-X", e.g. "5102" gives "5.10-2".
         lcSQL += "      WHEN DATALENGTH (RTRIM(CodCfo)) = 6 THEN substring(CodCfo,1,1)+'.'+substring(CodCfo,2,3)+'-'+substring(CodCfo,5,2) "
         lcSQL += "      ELSE substring(CodCfo,1,1)+'.'+substring(CodCfo,2,2)+'-'+substring(CodCfo,4,1) "
-        lcSQL += "   END , "
-        lcSQL += "   RTRIM(COALESCE(NomCfo ,'')) + '-' + RTRIM(COALESCE(ComNat , '')), "
+        lcSQL += "   END AS CodCfoExt, "
+        lcSQL += "   RTRIM(COALESCE(NomCfo ,'')) + '-' + RTRIM(COALESCE(ComNat , '')) AS NomNat, "
         lcSQL += "   AliICMS, "
         lcSQL += "   CST, "
         lcSQL += "   RedICMS, "

@@ -93,12 +93,13 @@ Partial Public Class frmTABNatureza
 
     ''' <summary>
     ''' Every input of vObj (searched through its panels) records its value in mValorOld and its
-    ''' name in ActiveControl_name on entry.
+    ''' name in ActiveControl_name on entry, and selects its text.
     ''' </summary>
     Sub mSub_AddHandlerGotFocus(ByVal vObj As Control)
         For Each vCtl As Control In vObj.Controls
             If TypeOf vCtl Is TextBox Or TypeOf vCtl Is MaskedTextBox Or TypeOf vCtl Is NumericUpDown Or TypeOf vCtl Is ComboBox Then
                 AddHandler vCtl.Enter, AddressOf mSubControlEnter
+                If Not TypeOf vCtl Is ComboBox Then AddHandler vCtl.MouseUp, AddressOf mSubControlMouseUP
             Else
                 mSub_AddHandlerGotFocus(vCtl)
             End If
@@ -121,5 +122,20 @@ Partial Public Class frmTABNatureza
         End If
         ActiveControl_name = sender.Name
     End Sub
+
+    ''' <summary>
+    ''' Only the first click in a field selects its text (a typed code then starts at its first
+    ''' digit); later clicks place the caret.
+    ''' </summary>
+    Private Sub mSubControlMouseUP(ByVal sender As Object, ByVal e As MouseEventArgs)
+        If m_MenuOptionControl = sender.Name Then Exit Sub
+        If TypeOf sender Is NumericUpDown Then
+            sender.Select(0, sender.Text.Length)
+        ElseIf TypeOf sender Is MaskedTextBox OrElse Not sender.Multiline Then
+            sender.SelectAll()
+        End If
+        m_MenuOptionControl = sender.Name
+    End Sub
+    Dim m_MenuOptionControl As String
 
 End Class

@@ -86,7 +86,10 @@ Public Class tstNatureza
         Dim lnLin As Integer = mBase.gFunExecuta(Function() lcLista.Grid1.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "510299").Index)
         Dim lnRJ As Integer
 
-        mBase.gSubExecuta(Sub() lcLista.Grid1.CurrentCell = lcLista.Grid1.Item(1, lnLin))
+        mBase.gSubExecuta(Sub()
+                              Assert.Equal("Venda reduzida-", lcLista.Grid1.Item(2, lnLin).Value)
+                              lcLista.Grid1.CurrentCell = lcLista.Grid1.Item(1, lnLin)
+                          End Sub)
         Dim lcEditor As Task = mFunAbreDialogo(Sub() lcLista.cmdEdita.PerformClick(), Function() MyProject.Forms.frmTABNatureza)
         mBase.gSubExecuta(Sub()
                               lcNat = MyProject.Forms.frmTABNatureza
