@@ -22,13 +22,30 @@ Public Class clsBaseTeste
     Public mLogins As Integer
     ' Texts of the MsgBoxes shown, in order.
     Public mMensagens As New List(Of String)
-    ' The button a MsgBox is answered with (None: it is closed).
-    Public mResposta As DialogResult = DialogResult.None
+    ' True: a MsgBox that asks is answered Yes (else each MsgBox is closed).
+    Public mSim As Boolean
+    ' The answer (OK) to the next InputBox; Nothing leaves it open.
+    Public mEntrada As String
 
     Private mThread As Thread
     Private mTela As Control
     Private mTimer As Windows.Forms.Timer
     Private mfResponde As Boolean
+
+    ''' <summary>
+    ''' Once a process: both parts' settings (the licence service's address, pointed by .ci/test at
+    ''' its stand-in) from this test's .config, as Mono's settings provider reads only the entry
+    ''' assembly's .config and a test process has none.
+    ''' </summary>
+    Shared Sub New()
+        For Each lcAsm As Reflection.Assembly In {GetType(prjEstoqueNFE4.frmMainNFE).Assembly, GetType(NorreRen.modEnvia).Assembly}
+            Dim lcNome As String = lcAsm.GetName.Name & ".My.MySettings"
+            Dim lcSettings As Configuration.ApplicationSettingsBase = lcAsm.GetType(lcNome).GetProperty("Default").GetValue(Nothing)
+            For Each lcSet As Configuration.SettingElement In CType(Configuration.ConfigurationManager.GetSection("applicationSettings/" & lcNome), Configuration.ClientSettingsSection).Settings
+                lcSettings(lcSet.Name) = lcSet.Value.ValueXml.InnerText
+            Next
+        Next
+    End Sub
 
     Public Sub New()
         Dim lcPronto As New ManualResetEvent(False)
@@ -41,7 +58,7 @@ Public Class clsBaseTeste
         ' The program folder as shipped: the INI that points at this machine and the data files
         ' that the first sa login loads (the loaders rename them once loaded).
         IO.File.WriteAllText(IO.Path.Combine(lcDir, "prjEstoqueNFE4.ini"), "[DataBase]" & vbCrLf & "Server=127.0.0.1," & mPorta & vbCrLf & "Catalogo=127.0.0.1," & mPorta & vbCrLf)
-        For Each lcArq As String In {"SysCidades.csv", "paises.txt"}
+        For Each lcArq As String In {"SysCidades.csv", "paises.txt", "Clientes.LST"}
             Dim lcCarregado As String = IO.Path.Combine(lcDir, IO.Path.GetFileNameWithoutExtension(lcArq) & Left(IO.Path.GetExtension(lcArq), 3) & "1")
             If IO.File.Exists(lcCarregado) And Not IO.File.Exists(IO.Path.Combine(lcDir, lcArq)) Then IO.File.Move(lcCarregado, IO.Path.Combine(lcDir, lcArq))
         Next
@@ -190,7 +207,13 @@ Public Class clsBaseTeste
             For Each lcForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                 If lcForm.GetType.Name = "MessageBoxForm" Then
                     mMensagens.Add(CStr(lcForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lcForm)))
-                    If mResposta = DialogResult.None Then lcForm.Close() Else lcForm.DialogResult = mResposta
+                    Dim lcSim As Button = lcForm.Controls.OfType(Of Button).FirstOrDefault(Function(b) mSim And b.Text = "Yes")
+                    If lcSim IsNot Nothing Then lcSim.PerformClick() Else lcForm.Close()
+                ElseIf mEntrada IsNot Nothing AndAlso lcForm.GetType Is GetType(Form) AndAlso lcForm.Visible AndAlso lcForm.Modal AndAlso TypeOf lcForm.AcceptButton Is Button Then
+                    ' Microsoft.VisualBasic's InputBox: a plain form with one text box and OK
+                    lcForm.Controls.OfType(Of TextBox).Single().Text = mEntrada
+                    mEntrada = Nothing
+                    DirectCast(lcForm.AcceptButton, Button).PerformClick()
                 ElseIf TypeOf lcForm Is frmUSULogin AndAlso lcForm.Visible AndAlso lcForm.Modal Then
                     Dim lcLogin As frmUSULogin = DirectCast(lcForm, frmUSULogin)
                     mLogins += 1

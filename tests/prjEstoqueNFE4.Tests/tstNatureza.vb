@@ -14,7 +14,7 @@ Public Class tstNatureza
     Public Sub New(ByVal vBase As clsBaseTeste)
         mBase = vBase
         mBase.mAoLogin = Nothing
-        mBase.mResposta = DialogResult.None
+        mBase.mSim = False
     End Sub
 
     ''' <summary>A 6xxx code typed in, CST 51 with its hidden fields, SP's row and a field in the notes: all saved and listed.</summary>
@@ -52,24 +52,24 @@ Public Class tstNatureza
                           End Sub)
         Assert.True(lcUF.Wait(10000))
 
-        ' The field picker: a click on a field, then a double-click picks it.
+        ' The field picker: a click on a field (one in view: Mono's X11 driver can hang scrolling to one), then a double-click picks it.
         mBase.gSubGrava("IF NOT EXISTS (SELECT * FROM SysNatOperacao) INSERT INTO SysNatOperacao (CodCfo, NomCfo) VALUES ('510201', 'Venda')")
         Dim lcSel As Task = mFunAbreDialogo(Sub() lcNat.cmdInsField_0.PerformClick(), Function() MyProject.Forms.frmGenSelCampo)
         mBase.gSubExecuta(Sub()
                               Dim lcGrade As DataGridView = MyProject.Forms.frmGenSelCampo.sprCampos
-                              Dim lnLin As Integer = lcGrade.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "SysNatOperacao" And CStr(r.Cells(1).Value) = "NomCfo").Index
+                              Dim lnLin As Integer = lcGrade.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "SysNatOperacao" And CStr(r.Cells(1).Value) = "CodCfo").Index
                               lcGrade.CurrentCell = lcGrade.Item(1, lnLin)
                               mSubEvento(lcGrade, "OnCellClick", 1, lnLin)
                               mSubEvento(lcGrade, "OnCellDoubleClick", 1, lnLin)
                           End Sub)
         Assert.True(lcSel.Wait(10000))
         mBase.gSubExecuta(Sub()
-                              Assert.Equal("<<SysNatOperacao.NomCfo||NomCfo:|1>>", lcNat.txtObsNota.Text)
+                              Assert.Equal("<<SysNatOperacao.CodCfo||CodCfo:|1>>", lcNat.txtObsNota.Text)
                               lcNat.cmdOk.PerformClick()
                           End Sub)
         Assert.True(lcEditor.Wait(10000))
 
-        Assert.Equal("51|33.33|40|1|1|1|<<SysNatOperacao.NomCfo||NomCfo:|1>>", mBase.gFunLeValor("SELECT RTRIM(CST) + '|' + CONVERT(varchar, CONVERT(decimal(9,2), RedICMS)) + '|' + CONVERT(varchar, CONVERT(int, pDif)) + '|' + CONVERT(varchar, FlaNaoICMS) + '|' + CONVERT(varchar, FlaICMSUFDest) + '|' + CONVERT(varchar, FlaOutUF) + '|' + Observacao FROM SysNatOperacao WHERE CodCfo = '610899'"))
+        Assert.Equal("51|33.33|40|1|1|1|<<SysNatOperacao.CodCfo||CodCfo:|1>>", mBase.gFunLeValor("SELECT RTRIM(CST) + '|' + CONVERT(varchar, CONVERT(decimal(9,2), RedICMS)) + '|' + CONVERT(varchar, CONVERT(int, pDif)) + '|' + CONVERT(varchar, FlaNaoICMS) + '|' + CONVERT(varchar, FlaICMSUFDest) + '|' + CONVERT(varchar, FlaOutUF) + '|' + Observacao FROM SysNatOperacao WHERE CodCfo = '610899'"))
         Assert.Equal("Diferimento parcial SP|Corpo SP|12.50", mBase.gFunLeValor("SELECT Observacao + '|' + ObsCorNot + '|' + CONVERT(varchar, CONVERT(decimal(9,2), RedMVA)) FROM SysNatEst WHERE CodCfo = '610899' AND UF = 'SP'"))
         Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM SysNatEst WHERE CodCfo = '610899'")))
         mBase.gSubExecuta(Sub() Assert.Contains(lcLista.Grid1.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells(0).Value) = "610899" And CStr(r.Cells(2).Value) = "Venda diferida-"))
@@ -122,7 +122,7 @@ Public Class tstNatureza
         Assert.Equal("Venda com redução|20.00", mBase.gFunLeValor("SELECT NomCfo + '|' + CONVERT(varchar, CONVERT(decimal(9,2), RedICMS)) FROM SysNatOperacao WHERE CodCfo = '510299'"))
         Assert.Equal("Obs RJ|5.00", mBase.gFunLeValor("SELECT Observacao + '|' + CONVERT(varchar, CONVERT(decimal(9,2), RedMVA)) FROM SysNatEst WHERE CodCfo = '510299' AND UF = 'RJ'"))
 
-        mBase.mResposta = DialogResult.Yes
+        mBase.mSim = True
         mBase.gSubExecuta(Sub()
                               Assert.Equal("Venda com redução-", lcLista.Grid1.Item(2, lnLin).Value)
                               lcLista.Grid1.CurrentCell = lcLista.Grid1.Item(1, lnLin)

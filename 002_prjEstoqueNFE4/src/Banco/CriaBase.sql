@@ -451,7 +451,12 @@ CREATE TABLE StContato (
    Telefone2 varchar(255) NULL,
    Telefone3 varchar(255) NULL,
    Telefone4 varchar(255) NULL,
-   Telefone5 varchar(255) NULL
+   Telefone5 varchar(255) NULL,
+   Cargo varchar(255) NULL,
+   Depto varchar(255) NULL,
+   Fax varchar(255) NULL,
+   EMail varchar(255) NULL,
+   Obs varchar(8000) NULL
 )
 GO
 
@@ -1021,7 +1026,7 @@ CREATE TABLE StMovPedVenda (
    PerProp money NULL,
    QRCode varchar(255) NULL,
    RazSocPEnt varchar(255) NULL,
-   SAT_assinaturaQRCODE varchar(255) NULL,
+   SAT_assinaturaQRCODE varchar(500) NULL,
    SAT_chaveConsulta varchar(255) NULL,
    SAT_chaveConsulta_CANC varchar(255) NULL,
    SAT_CPFCNPJValue varchar(255) NULL,
@@ -1104,6 +1109,7 @@ CREATE TABLE StPreco (
    CodPrd varchar(20) NULL,
    DtaVal datetime NULL,
    FatorMult decimal(12,4) NULL CONSTRAINT DF_StPreco_FatorMult_1__10 DEFAULT (1),
+   PerNeg money NULL CONSTRAINT DF_StPreco_PerNeg DEFAULT (0),
    SeqPre int NULL
 )
 GO
@@ -1235,7 +1241,7 @@ CREATE TABLE SysDadosAdic (
    NomTab varchar(255) NULL,
    Seq int NULL,
    SQL varchar(8000) NULL,
-   Tipo int NULL
+   Tipo varchar(20) NULL
 )
 GO
 
@@ -1316,7 +1322,7 @@ CREATE TABLE SysFiltro (
    SQLEve varchar(8000) NULL,
    SQLOrc varchar(8000) NULL,
    SQLVen varchar(8000) NULL,
-   Tipo int NULL,
+   Tipo varchar(3) NULL,
    CONSTRAINT PK_SysFiltro PRIMARY KEY (SeqReg)
 )
 GO
@@ -1383,7 +1389,7 @@ CREATE TABLE SysIndIBPT (
 GO
 
 CREATE TABLE SysListagem (
-   SeqReg int IDENTITY(1,1) NOT NULL,
+   SeqReg int IDENTITY(8101,1) NOT NULL, -- a listing's right is the SegAtividade row of its SeqReg, 8101-8499 (gSubCarregaArqImpressao)
    Descricao varchar(255) NULL,
    DtaFile datetime NULL,
    Hab varchar(50) NULL,
