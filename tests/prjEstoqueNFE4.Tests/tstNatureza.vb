@@ -7,7 +7,7 @@ Imports prjEstoqueNFE4.My
 ''' field picker (frmGenSelCampo).
 ''' </summary>
 Public Class tstNatureza
-    Implements IClassFixture(Of clsBaseTeste)
+    Implements IClassFixture(Of clsBaseTeste), IDisposable
 
     Private mBase As clsBaseTeste
 
@@ -158,6 +158,18 @@ Public Class tstNatureza
                               Assert.Equal(-1, lcNat.mnCancel)
                           End Sub)
         Assert.Equal(0, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM SysNatOperacao WHERE CodCfo = '599901' OR NomCfo = 'Sem código'")))
+    End Sub
+
+    ''' <summary>
+    ''' The editor and its dialogs end hidden (default instances, owned by the form that showed
+    ''' them): disposed here while their owners live, not later by Mono's finalizer.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mBase.gSubExecuta(Sub()
+                              MyProject.Forms.frmTABNatUF.Dispose()
+                              MyProject.Forms.frmGenSelCampo.Dispose()
+                              MyProject.Forms.frmTABNatureza.Dispose()
+                          End Sub)
     End Sub
 
     ''' <summary>The main window as the program starts it (sa), then Tabelas → Natureza de operação.</summary>
