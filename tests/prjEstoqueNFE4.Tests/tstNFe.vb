@@ -192,8 +192,11 @@ Public Class tstNFe
 
         ' What the menu does after its licence check, with the dialog's values.
         Dim lfOk As Boolean = mBase.gFunExecuta(Function()
-                                                    Return New NorreRen.modEnvia().gFunInutilizaNFE(gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, gVersaoApp, lcDlg.txtAno.Text,
+                                                    Dim lfRet As Boolean = New NorreRen.modEnvia().gFunInutilizaNFE(gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, gVersaoApp, lcDlg.txtAno.Text,
                                                         Trim(Val(lcDlg.txtModelo.Text)), Trim(Val(lcDlg.txtSerie.Text)), Trim(Val(lcDlg.txtNFIni.Text)), Trim(Val(lcDlg.txtNFFim.Text)), lcDlg.txtMotivo.Text, lcMsg)
+                                                    ' the hidden dialog is let go here (its finaliser would run on no UI thread)
+                                                    lcDlg.Dispose()
+                                                    Return lfRet
                                                 End Function)
 
         Assert.True(lfOk, lcMsg)
