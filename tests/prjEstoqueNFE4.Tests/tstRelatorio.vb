@@ -1,0 +1,320 @@
+Imports System.Threading.Tasks
+
+''' <summary>
+''' Issue 17: the reports and files of the program — the shipped listing (Clientes.LST) on the
+''' Listagens menu and the customer sheet (relCliente.PRT) printed to the CUPS PDF queue, the
+''' Sintegra file, the NF-e XML import, the accountant ZIP behind the licence service and the
+''' invoice screen's print buttons.
+''' </summary>
+Public Class tstRelatorio
+    Implements IClassFixture(Of clsBaseTeste)
+
+    Private mBase As clsBaseTeste
+
+    Public Sub New(ByVal vBase As clsBaseTeste)
+        mBase = vBase
+        mBase.mMensagens.Clear()
+    End Sub
+
+    ''' <summary>Listagens → Listagem de Clientes, OK in the print dialog: a PDF (cups-pdf) listing every customer.</summary>
+    <Fact>
+    Public Sub Listagens_ListagemDeClientes_PdfComOsClientes()
+        Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubGrava("INSERT INTO StCliente (CodCli, NomCli, CodCgcCpf, EndCid, EndUF, NumTel) VALUES ('10', 'Padaria Aurora', '11222333000181', 'Campinas', 'SP', '1932320000') " &
+                        "INSERT INTO StCliente (CodCli, NomCli, CodCgcCpf, EndCid, EndUF, NumTel) VALUES ('11', 'Mercado Boa Vista', '33444555000172', 'Recife', 'PE', '8133330000')")
+        mBase.mMensagens.Clear()
+
+        Dim lcItem As ToolStripItem = mBase.gFunExecuta(Function() lcMain.mnuLista.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Listagem de Clientes"))
+        mBase.gSubExecuta(Sub() Assert.True(lcMain.mnuLista.Visible And lcItem.Enabled))
+        Dim lcTexto As String = mFunImprime(Sub() lcItem.PerformClick(), "Listagem")
+
+        Assert.Contains("Listagem de Clientes", lcTexto)
+        Assert.Matches("Mercado Boa Vista\s+33\.444\.555/0001-72\s+Recife\s+PE", lcTexto)
+        Assert.Matches("Padaria Aurora\s+11\.222\.333/0001-81\s+Campinas\s+SP", lcTexto)
+        Assert.Empty(mBase.mMensagens)
+    End Sub
+
+    ''' <summary>The customer screen's Ficha Cadastral (relCliente.PRT through gSubImprimeConf, with the "customer;contact" its Imprimir passes): the shown customer's data.</summary>
+    <Fact>
+    Public Sub FichaCadastral_ClienteMostrado_PdfComSeusDados()
+        mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubGrava("INSERT INTO StCliente (CodCli, NomCli, RazSoc, CodCgcCpf, CodReg, EndLog, EndNom, EndNum, EndBai, EndCid, EndUF, EndCEP, NumTel, Email) " &
+                        "VALUES ('21', 'Oficina Ze', 'Jose Reparos Ltda', '22333444000155', '110042490114', 'R.', 'Tiradentes', '45', 'Vila Nova', 'Santos', 'SP', '11010000', '1332220000', 'ze@oficina.example') " &
+                        "INSERT INTO StContato (SeqCli, SeqCon, Nome, Telefone) SELECT MAX(SeqReg), 3, 'Maria Souza', '1332221111' FROM StCliente " &
+                        "INSERT INTO StCliente (CodCli, NomCli) VALUES ('22', 'Outro Cliente')")
+        Dim lnSeqCli As Integer = CInt(mBase.gFunLeValor("SELECT SeqReg FROM StCliente WHERE CodCli = '21'"))
+        mBase.mMensagens.Clear()
+
+        Dim lcTexto As String = mFunImprime(Sub() gSubImprimeConf(gdbsys, prjEstoqueNFE4.My.Application.Info.DirectoryPath & "\relCliente.PRT", Trim(lnSeqCli) & ";3", "Printer"), "Ficha Cadastral")
+
+        Assert.Matches("Nome\s+Oficina Ze", lcTexto)
+        Assert.Matches("CNPJ/CPF\s+22\.333\.444/0001-55\s+Insc\. Estadual\s+110042490114", lcTexto)
+        Assert.Matches("R\.\s+Tiradentes\s+45", lcTexto)
+        Assert.Matches("Contato\s+Maria Souza", lcTexto)
+        Assert.DoesNotContain("Outro Cliente", lcTexto)
+        Assert.Empty(mBase.mMensagens)
+    End Sub
+
+    ''' <summary>Administrador → Exporta Sintegra for March 2024 with one saved NF-e: one record a line (10, 11, 50, 54, 75, 90), 126 characters each, and the totals of record 90.</summary>
+    <Fact>
+    Public Sub Sintegra_PeriodoComNota_UmRegistroPorLinha()
+        Dim lcArq As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-SINT.TXT")
+        Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', DocIES = '244000000111', RazSoc = 'Comercio Teste Ltda', EndCid = 'Campinas', EndUFE = 'SP', " &
+                        "EndNom = 'Rua das Flores', EndNum = '100', EndBai = 'Centro', EndCEP = '13010000', NumTelEmp = '1932320000' " &
+                        "INSERT INTO StCliente (CodCli, NomCli, CodCgcCpf, CodReg, EndUF) VALUES ('31', 'Cliente Sintegra', '33444555000172', '110042490114', 'SP') " &
+                        "INSERT INTO StCadPro (CodPrd, CodInt, Descricao, UN, SitTrib) VALUES ('P1', 'P1', 'Parafuso sextavado', 'UN', '000') " &
+                        "INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, CodNot, CodSerie, SeqCli, DtaEnt, CfoOpr, FlaNFe, FlaNFComp, VlrTotal, VlrBaseICM, VlrICMS, StatusNFE) " &
+                        "SELECT MIN(SeqReg), 0, 1, '000123', '1', (SELECT MAX(SeqReg) FROM StCliente), '20240310', '5102', 1, 0, 250, 250, 45, 99 FROM SysEmpresa " &
+                        "INSERT INTO stMovItemVda (TipMov, SeqEmp, CodLoj, CodMov, CodMovSeq, SeqOrdDoc, CodMat, Descricao, UN, Qtde, VlrUnit, VlrTotal, SitTrib, CodCfo, PerIcms, VlrIcms) " &
+                        "SELECT 'VEND', SeqEmp, 0, 1, 0, 1, 'P1', 'Parafuso sextavado', 'UN', 100, 2.5, 250, '000', '5102', 18, 45 FROM stMovNotaVda")
+        mBase.mMensagens.Clear()
+
+        Dim lcTarefa As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() lcMain.mnuAdmExpSint.PerformClick()))
+        Assert.True(mBase.gFunEspera(Function() prjEstoqueNFE4.My.MyProject.Forms.frmGENPeriodo.Visible))
+        mBase.gSubExecuta(Sub()
+                              Dim f As frmGENPeriodo = prjEstoqueNFE4.My.MyProject.Forms.frmGENPeriodo
+                              f.txtDtaInicial.Value = #3/1/2024#
+                              f.txtDtaFinal.Value = #3/31/2024#
+                              f.BotOK.PerformClick()
+                          End Sub)
+        ' The save dialog: the file name, then Save.
+        Dim lcSalvar As Button = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcSalvar = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).SelectMany(Function(f) mFunControles(f)).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
+                                         Return lcSalvar IsNot Nothing
+                                     End Function))
+        mBase.gSubExecuta(Sub()
+                              mFunControles(lcSalvar.FindForm()).OfType(Of ComboBox).First(Function(c) c.Text.StartsWith("SINT")).Text = lcArq
+                              lcSalvar.PerformClick()
+                          End Sub)
+        Assert.True(lcTarefa.Wait(30000))
+        Assert.Equal({"Exportação efetuada com sucesso"}, mBase.mMensagens)
+
+        Dim lcLinhas() As String = IO.File.ReadAllText(lcArq).Split({vbCrLf}, StringSplitOptions.None)
+        Assert.Equal("", lcLinhas.Last())
+        lcLinhas = lcLinhas.Take(lcLinhas.Length - 1).ToArray()
+        Assert.Equal({"10", "11", "50", "51", "54", "75", "90"}, lcLinhas.Select(Function(l) l.Substring(0, 2)).ToArray())
+        Assert.All(lcLinhas, Sub(l) Assert.Equal(126, l.Length))
+        Assert.StartsWith("10" & "11222333000181", lcLinhas(0))
+        ' Invoice 123 of the customer: total 250,00, ICMS base 250,00, ICMS 45,00 at 18%, not cancelled.
+        Assert.Equal("5033444555000172110042490114  20240310SP551  0001235102P" & "0000000025000" & "0000000025000" & "0000000004500" & New String("0"c, 26) & "1800N", lcLinhas(2))
+        ' Totals: one record each of 50, 51, 54 and 75, seven in all.
+        Assert.Equal("9011222333000181244000000111  " & "5000000001" & "5100000001" & "5400000001" & "7500000001" & "9900000007" & Space(45) & "1", lcLinhas(6))
+        IO.File.Delete(lcArq)
+    End Sub
+
+    ''' <summary>
+    ''' Administrador → Importa NFe, a folder with two authorised NF-e (nfeProc): the company's is
+    ''' offered and imported (invoice, item, customer, product, authorised XML); the other CNPJ's
+    ''' is rejected.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportaNFe_PastaComDuasNotas_ImportaADaEmpresaERecusaAOutra()
+        Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-xml")
+        Dim lcChave As String = mFunChave("11222333000181", "000000321")
+        IO.Directory.CreateDirectory(lcPasta)
+        IO.File.WriteAllText(IO.Path.Combine(lcPasta, lcChave & "-procNFe.xml"), mFunNFe("11222333000181", lcChave))
+        IO.File.WriteAllText(IO.Path.Combine(lcPasta, "outra-procNFe.xml"), mFunNFe("99888777000166", mFunChave("99888777000166", "000000321")))
+        Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', EndUFE = 'SP'")
+        mBase.mMensagens.Clear()
+
+        ' The screen, then Carrega XML: a file of the folder in the open dialog.
+        Dim lcTela As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() lcMain.mnuAdmImp.PerformClick()))
+        Dim lcForm As NorreRen.frmImportaXML = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcForm = Application.OpenForms.OfType(Of NorreRen.frmImportaXML).FirstOrDefault(Function(f) f.Visible)
+                                         Return lcForm IsNot Nothing
+                                     End Function))
+        Dim lcCarrega As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "cmdCarregaXML").PerformClick()))
+        Dim lcAbrir As Button = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcAbrir = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).SelectMany(Function(f) mFunControles(f)).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open")
+                                         Return lcAbrir IsNot Nothing
+                                     End Function))
+        mBase.gSubExecuta(Sub()
+                              mFunControles(lcAbrir.FindForm()).OfType(Of ComboBox).First(Function(c) c.Text = "*.xml").Text = IO.Path.Combine(lcPasta, lcChave & "-procNFe.xml")
+                              lcAbrir.PerformClick()
+                          End Sub)
+        Assert.True(lcCarrega.Wait(30000))
+        Assert.Equal({"Selecione as NFe's para efetuar a importação"}, mBase.mMensagens)
+        mBase.gSubExecuta(Sub()
+                              Assert.Equal({lcChave & "-procNFe.xml|Inclusão"}, mFunCtl(Of ListView)(lcForm, "lstArquivos").Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(1).Text & If(i.Checked, "", "|não marcado")))
+                              Assert.Equal({"outra-procNFe.xml|CNPJ Divergente do CNPJ do Emissor"}, mFunCtl(Of ListView)(lcForm, "lstArquivosInv").Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(1).Text))
+                          End Sub)
+
+        ' Importa para base.
+        mBase.mMensagens.Clear()
+        Dim lnErros As Integer = mBase.gFunErrosSQL().Count
+        mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "cmdImpBase").PerformClick())
+        Assert.Equal({"Importação efetuada com sucesso"}, mBase.mMensagens)
+        mBase.gSubExecuta(Sub() Assert.Equal("Incluido (OK)", mFunCtl(Of ListView)(lcForm, "lstArquivos").Items(0).SubItems(1).Text))
+        Assert.Equal("000321|001|99|135240000000001|250.00|Cliente Importado S/A", mBase.gFunLeValor("SELECT CodNot + '|' + CodSerie + '|' + CONVERT(varchar, StatusNFE) + '|' + vnProt + '|' + CONVERT(varchar, VlrTotal) + '|' + (SELECT RazSoc FROM StCliente WHERE StCliente.SeqReg = StMovNotaVda.SeqCli) FROM StMovNotaVda WHERE ChaveAcesso = '" & lcChave & "'"))
+        Assert.Equal("Arruela lisa|100|250.00", mBase.gFunLeValor("SELECT I.Descricao + '|' + CONVERT(varchar, CONVERT(int, I.Qtde)) + '|' + CONVERT(varchar, I.VlrTotal) FROM StMovItemVda I JOIN StMovNotaVda N ON N.SeqEmp = I.SeqEmp AND N.CodLoj = I.CodLoj AND N.CodMov = I.CodMov WHERE N.ChaveAcesso = '" & lcChave & "'"))
+        Assert.Contains(lcChave, CStr(mBase.gFunLeValor("SELECT ArqNFeAut FROM StMovNotaVdaNFe A JOIN StMovNotaVda N ON N.SeqReg = A.SeqReg WHERE N.ChaveAcesso = '" & lcChave & "'")))
+        Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StMovNotaVda")))
+        Assert.Empty(mBase.gFunErrosSQL().Skip(lnErros))
+        mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "Button1").PerformClick())
+        Assert.True(lcTela.Wait(10000))
+        IO.Directory.Delete(lcPasta, True)
+    End Sub
+
+    ''' <summary>
+    ''' Gera arquivo Contador behind the menu's licence check (the screen the menu opens), a period
+    ''' and a ZIP name: mSubGeraLoteNFe asks the licence service, which refuses; no ZIP, the
+    ''' screen stays.
+    ''' </summary>
+    <Fact>
+    Public Sub GeraArquivoContador_ServicoDeLicencaRecusa()
+        Dim lcZip As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-LOTE.zip")
+        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', RazSoc = 'Comercio Teste Ltda'")
+        mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.mMensagens.Clear()
+
+        Dim lcTela As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() prjEstoqueNFE4.My.MyProject.Forms.frmGerRemessa.ShowDialog()))
+        Dim lcForm As frmGerRemessa = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcForm = Application.OpenForms.OfType(Of frmGerRemessa).FirstOrDefault(Function(f) f.Visible)
+                                         Return lcForm IsNot Nothing
+                                     End Function))
+        Dim lcGera As Task = Task.Run(Sub() mBase.gSubExecuta(Sub()
+                                                                   lcForm.txtDtaInicial.Value = #3/1/2024#
+                                                                   lcForm.txtDtaFinal.Value = #3/31/2024#
+                                                                   lcForm.cmdSalvar.PerformClick()
+                                                               End Sub))
+        Dim lcSalvar As Button = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcSalvar = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).SelectMany(Function(f) mFunControles(f)).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
+                                         Return lcSalvar IsNot Nothing
+                                     End Function))
+        mBase.gSubExecuta(Sub()
+                              mFunControles(lcSalvar.FindForm()).OfType(Of ComboBox).First(Function(c) c.Text = "LOTE_0103_3103.zip").Text = lcZip
+                              lcSalvar.PerformClick()
+                          End Sub)
+        Assert.True(lcGera.Wait(30000))
+
+        Assert.Equal({"Licença do Software vencida, entre em contato com a Fornecedor Exemplo Ltda. www.fornecedor.example"}, mBase.mMensagens)
+        Assert.Contains("verificaCNPJ4 vCNPJ=11222333000181", IO.File.ReadAllText(Environment.GetEnvironmentVariable("LICSTUB_LOG")))
+        Assert.False(IO.File.Exists(lcZip))
+        mBase.gSubExecuta(Sub()
+                              Assert.True(lcForm.Visible)
+                              lcForm.BotCancela.PerformClick()
+                          End Sub)
+        Assert.True(lcTela.Wait(10000))
+    End Sub
+
+    ''' <summary>
+    ''' The invoice screen's Fatura button with a RelFAT layout beside the exe (test data; the
+    ''' program ships none and its Load then hides the button): the shown invoice printed.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaFiscal_BotaoFatura_ImprimeANotaMostrada()
+        Dim lcLayout As String = IO.Path.Combine(prjEstoqueNFE4.My.Application.Info.DirectoryPath, "RelFAT99.PRT")
+        IO.File.WriteAllText(lcLayout, "#PARAMETRO" & vbLf & "{" & vbLf & "@SEQNOTA AS NUMERO" & vbLf & "}" & vbLf & "#RECORDSET" & vbLf & "{" & vbLf &
+                             "SELECT CodNot, VlrTotal, StCliente.NomCli FROM StMovNotaVda LEFT JOIN StCliente ON StCliente.SeqReg = StMovNotaVda.SeqCli WHERE StMovNotaVda.SeqReg = @SEQNOTA " & vbLf & "}" & vbLf &
+                             "#PRINT" & vbLf & "{" & vbLf & "PRINT(1, 1, 10, ""L"", ""Fatura da nota"")" & vbLf & "PRINT(1, 5, 5, ""L"", QUERY(""CodNot"", """"))" & vbLf &
+                             "PRINT(2, 1, 10, ""L"", QUERY(""NomCli"", """"))" & vbLf & "PRINT(3, 1, 5, ""R"", FORMAT(QUERY(""VlrTotal"", """"), ""#,##0.00""))" & vbLf & "}" & vbLf)
+        Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubGrava("INSERT INTO StCliente (CodCli, NomCli) VALUES ('41', 'Cliente da Fatura') " &
+                        "INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, SeqAlt, CodNot, CodSerie, SeqCli, DtaEnt, TipNot, CfoOpr, VlrTotal, StatusNFE) " &
+                        "SELECT SeqReg, COALESCE(SeqCtaPri, 0), 7, 0, '000000456', '1', (SELECT MAX(SeqReg) FROM StCliente), '20240310', '0', '5102', 1234.5, 0 FROM SysEmpresa WHERE SeqReg = (SELECT MIN(SeqReg) FROM SysEmpresa) " &
+                        "INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, SeqAlt, CodNot, CodSerie, SeqCli, DtaEnt, TipNot, CfoOpr, VlrTotal, StatusNFE) " &
+                        "SELECT SeqReg, COALESCE(SeqCtaPri, 0), 8, 0, '000000457', '1', (SELECT MAX(SeqReg) FROM StCliente), '20240310', '0', '5102', 99, 0 FROM SysEmpresa WHERE SeqReg = (SELECT MIN(SeqReg) FROM SysEmpresa)")
+        mBase.mMensagens.Clear()
+
+        Try
+            Dim lcTela As frmMatCadNotaVenda = mBase.gFunExecuta(Function()
+                                                                     lcMain.mnuMovNotVenda.PerformClick()
+                                                                     Dim f As frmMatCadNotaVenda = prjEstoqueNFE4.My.MyProject.Forms.frmMatCadNotaVenda
+                                                                     f.txtCodNotPes.Text = "000000456"
+                                                                     GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.txtCodNotPes, {New KeyEventArgs(Keys.Enter)})
+                                                                     Return f
+                                                                 End Function)
+            ' The button as a Load that found the layout leaves it; the windows enabled again after
+            ' the hidden login dialog, as the program's Idle handler (ApplicationEvents) does.
+            Dim lcTexto As String = mFunImprime(Sub()
+                                                    lcMain.Enabled = True
+                                                    lcTela.cmdImprimeFat.Visible = True
+                                                    lcTela.cmdImprimeFat.Enabled = True
+                                                    lcTela.cmdImprimeFat.PerformClick()
+                                                End Sub, "Fatura da nota")
+
+            Assert.Matches("Fatura da nota\s+000000456", lcTexto)
+            Assert.Contains("Cliente da Fatura", lcTexto)
+            Assert.Matches("1[.,]234[.,]50", lcTexto)
+            Assert.Empty(mBase.mMensagens)
+        Finally
+            IO.File.Delete(lcLayout)
+        End Try
+    End Sub
+
+    Private Function mFunChave(ByVal vCNPJ As String, ByVal vNumero As String) As String
+        Dim lcChave As String = "35" & "2403" & vCNPJ & "55" & "001" & vNumero & "1" & "12345678"
+        Return lcChave & New NorreRen.modEnvia().mFunDigVerMod11(lcChave)
+    End Function
+
+    ''' <summary>An authorised NF-e 4.00 (nfeProc with protNFe) of the emitter vCNPJ: one item, 250,00 with 18% ICMS.</summary>
+    Private Function mFunNFe(ByVal vCNPJ As String, ByVal vChave As String) As String
+        Return "<?xml version=""1.0"" encoding=""UTF-8""?><nfeProc versao=""4.00"" xmlns=""http://www.portalfiscal.inf.br/nfe""><NFe><infNFe Id=""NFe" & vChave & """ versao=""4.00"">" &
+            "<ide><cUF>35</cUF><cNF>12345678</cNF><natOp>Venda</natOp><mod>55</mod><serie>1</serie><nNF>321</nNF><dhEmi>2024-03-10T10:00:00-03:00</dhEmi><dhSaiEnt>2024-03-10T10:00:00-03:00</dhSaiEnt>" &
+            "<tpNF>1</tpNF><idDest>1</idDest><cMunFG>3509502</cMunFG><tpImp>1</tpImp><tpEmis>1</tpEmis><cDV>" & Right(vChave, 1) & "</cDV><tpAmb>1</tpAmb><finNFe>1</finNFe><indFinal>0</indFinal><indPres>1</indPres><procEmi>0</procEmi><verProc>1.0</verProc></ide>" &
+            "<emit><CNPJ>" & vCNPJ & "</CNPJ><xNome>Emitente</xNome><enderEmit><xLgr>Rua das Flores</xLgr><nro>100</nro><xBairro>Centro</xBairro><cMun>3509502</cMun><xMun>Campinas</xMun><UF>SP</UF><CEP>13010000</CEP><cPais>1058</cPais><xPais>Brasil</xPais></enderEmit><IE>244000000111</IE><CRT>3</CRT></emit>" &
+            "<dest><CNPJ>33444555000172</CNPJ><xNome>Cliente Importado S/A</xNome><enderDest><xLgr>Av. Brasil</xLgr><nro>500</nro><xBairro>Jardim</xBairro><cMun>3550308</cMun><xMun>Sao Paulo</xMun><UF>SP</UF><CEP>01430000</CEP><cPais>1058</cPais><xPais>Brasil</xPais><fone>1133330000</fone></enderDest><indIEDest>1</indIEDest><IE>110042490114</IE></dest>" &
+            "<det nItem=""1""><prod><cProd>P9</cProd><cEAN>SEM GTIN</cEAN><xProd>Arruela lisa</xProd><NCM>73182200</NCM><CFOP>5102</CFOP><uCom>UN</uCom><qCom>100.0000</qCom><vUnCom>2.50</vUnCom><vProd>250.00</vProd><cEANTrib>SEM GTIN</cEANTrib><uTrib>UN</uTrib><qTrib>100.0000</qTrib><vUnTrib>2.50</vUnTrib><indTot>1</indTot></prod>" &
+            "<imposto><ICMS><ICMS00><orig>0</orig><CST>00</CST><modBC>3</modBC><vBC>250.00</vBC><pICMS>18.00</pICMS><vICMS>45.00</vICMS></ICMS00></ICMS></imposto></det>" &
+            "<total><ICMSTot><vBC>250.00</vBC><vICMS>45.00</vICMS><vBCST>0.00</vBCST><vST>0.00</vST><vProd>250.00</vProd><vFrete>0.00</vFrete><vSeg>0.00</vSeg><vDesc>0.00</vDesc><vIPI>0.00</vIPI><vOutro>0.00</vOutro><vNF>250.00</vNF></ICMSTot></total>" &
+            "<transp><modFrete>9</modFrete></transp><pag><detPag><tPag>01</tPag><vPag>250.00</vPag></detPag></pag></infNFe>" &
+            "<Signature xmlns=""http://www.w3.org/2000/09/xmldsig#""><SignedInfo><Reference URI=""#NFe" & vChave & """><DigestValue>AAAA</DigestValue></Reference></SignedInfo><SignatureValue>AAAA</SignatureValue></Signature></NFe>" &
+            "<protNFe versao=""4.00""><infProt><tpAmb>1</tpAmb><verAplic>SP_NFE_PL009_V4</verAplic><chNFe>" & vChave & "</chNFe><dhRecbto>2024-03-10T10:05:00-03:00</dhRecbto><nProt>135240000000001</nProt><digVal>AAAA</digVal><cStat>100</cStat><xMotivo>Autorizado o uso da NF-e</xMotivo></infProt></protNFe></nfeProc>"
+    End Function
+
+    Private Function mFunCtl(Of T As Control)(ByVal vForm As Form, ByVal vNome As String) As T
+        Return DirectCast(vForm.Controls.Find(vNome, True)(0), T)
+    End Function
+
+    Private Function mFunControles(ByVal vPai As Control) As IEnumerable(Of Control)
+        Return vPai.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(mFunControles(c)))
+    End Function
+
+    ''' <summary>Runs vAcao on the program's thread, presses OK in the print dialog when one shows, and returns the text of the PDF that the CUPS queue wrote.</summary>
+    Private Function mFunImprime(ByVal vAcao As Action, ByVal vNome As String) As String
+        Dim lcPasta As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        IO.Directory.CreateDirectory(lcPasta)
+        Dim lcAntes As New HashSet(Of String)(IO.Directory.GetFiles(lcPasta, "*.pdf"))
+        Dim lcTarefa As Task = Task.Run(Sub() mBase.gSubExecuta(vAcao))
+        Dim lcTexto As String = Nothing
+
+        For lnI As Integer = 1 To 600
+            If lcTarefa.IsCompleted Then Exit For
+            mBase.gSubExecuta(Sub()
+                                  Dim lcDialogo As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = "Print" AndAlso f.Visible)
+                                  If lcDialogo IsNot Nothing Then lcDialogo.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                              End Sub)
+            Threading.Thread.Sleep(50)
+        Next
+        Assert.True(lcTarefa.Wait(30000))
+        ' cups-pdf names every job of Mono "Untitled": the new PDF that holds vNome.
+        For lnI As Integer = 1 To 300
+            Threading.Thread.Sleep(100)
+            For Each lcPdf As String In IO.Directory.GetFiles(lcPasta, "*.pdf").Where(Function(f) Not lcAntes.Contains(f))
+                Threading.Thread.Sleep(300)
+                lcTexto = mFunExecuta("pdftotext", "-layout """ & lcPdf & """ -")
+                If lcTexto.Contains(vNome) Then Return lcTexto
+                lcAntes.Add(lcPdf)
+            Next
+        Next
+        Assert.True(False, "PDF not printed: " & vNome)
+        Return Nothing
+    End Function
+
+    Private Function mFunExecuta(ByVal vPrograma As String, ByVal vArgs As String) As String
+        Using lcProc As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo(vPrograma, vArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim lcSaida As String = lcProc.StandardOutput.ReadToEnd()
+            lcProc.StandardError.ReadToEnd()
+            lcProc.WaitForExit()
+            Return lcSaida
+        End Using
+    End Function
+
+End Class
