@@ -376,8 +376,7 @@ Partial Public Class modEnvia
 
                         objReader.Close()
 
-                        ' File.CreateText needs the Autorizados folder to exist. Only the base and
-                        ' Temporario folders are created above.
+                        If Not Directory.Exists(vPathArq & "\Autorizados") Then My.Computer.FileSystem.CreateDirectory(vPathArq & "\Autorizados")
                         Dim objWriter As StreamWriter = File.CreateText(vPathArq & "\Autorizados\" & vArqResposta)
 
                         ' Writes the processed file: the signed request followed by a retInutNFe

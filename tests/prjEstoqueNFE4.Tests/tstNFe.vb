@@ -8,7 +8,7 @@ Imports System.Threading.Tasks
 ''' batch sent straight to it (the program's own transmission stays behind the licence).
 ''' </summary>
 Public Class tstNFe
-    Implements IClassFixture(Of clsBaseTeste)
+    Implements IClassFixture(Of clsBaseTeste), IDisposable
 
     Private Const mcCNPJ As String = "11222333000181"
     Private mBase As clsBaseTeste
@@ -206,6 +206,10 @@ Public Class tstNFe
         Dim lcProc As New Xml.XmlDocument
         lcProc.Load(lcArq)
         Assert.Equal("102", lcProc.GetElementsByTagName("cStat")(0).InnerText)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If IO.Directory.Exists(mPasta) Then IO.Directory.Delete(mPasta, True)
     End Sub
 
     ' ---- test inputs ----
