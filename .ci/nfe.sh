@@ -4,7 +4,8 @@
 #   is made with openssl and put there with its private key; NFE_CERT is its serial (the library's `cert` setting);
 # - the e-mail server: Debian's aiosmtpd on 127.0.0.1:SMTP_PORT keeps each message it receives in the Maildir SMTP_DIR
 #   (SMTPPID is its process when started here);
-# - nfe_registro <exe folder> <NF-e folder>: writes the NF-e settings of company 1 that are missing where Mono keeps the
+# - nfe_registro <exe folder> <NF-e folder>: writes the NF-e settings of company 1 that are missing (the addresses of this
+#   machine's stand-ins follow their ports) where Mono keeps the
 #   registry key the library reads (HKCU\Software\SMSNFe\<current folder>): folders, environment 2, version 4.00, UF, the
 #   tax authority's services on 127.0.0.1:SEFAZ_PORT, the certificate serial, the e-mail server.
 NFE_CNPJ=${NFE_CNPJ:-11222333000181}
@@ -48,10 +49,12 @@ import os, sys, xml.etree.ElementTree as ET
 f = sys.argv[1]
 r = ET.parse(f).getroot() if os.path.exists(f) else ET.Element("values")
 tem = {v.get("name"): v for v in r}
+val = lambda n: (tem[n].text or "") if n in tem else ""
 for a in sys.argv[2:]:
     n, v = a.split("=", 1)
-    if n not in tem or not (tem[n].text or ""):
-        e = tem.get(n) or ET.SubElement(r, "value", name=n, type="string")
+    # missing, or pointing at a stand-in of this machine on another port
+    if val(n) == "" or "127.0.0.1:" in val(n) or (n == "SMTP_PORT" and val("SMTP_SERVER") == "127.0.0.1"):
+        e = tem[n] if n in tem else ET.SubElement(r, "value", name=n, type="string")
         e.text = v
 ET.ElementTree(r).write(f)
 EOF
