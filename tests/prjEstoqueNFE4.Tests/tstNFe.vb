@@ -8,7 +8,7 @@ Imports System.Threading.Tasks
 ''' batch sent straight to it (the program's own transmission stays behind the licence).
 ''' </summary>
 Public Class tstNFe
-    Implements IClassFixture(Of clsBaseTeste)
+    Implements IClassFixture(Of clsBaseTeste), IDisposable
 
     Private Const mcCNPJ As String = "11222333000181"
     Private mBase As clsBaseTeste
@@ -192,8 +192,11 @@ Public Class tstNFe
 
         ' What the menu does after its licence check, with the dialog's values.
         Dim lfOk As Boolean = mBase.gFunExecuta(Function()
-                                                    Return New NorreRen.modEnvia().gFunInutilizaNFE(gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, gVersaoApp, lcDlg.txtAno.Text,
+                                                    Dim lfRet As Boolean = New NorreRen.modEnvia().gFunInutilizaNFE(gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, gVersaoApp, lcDlg.txtAno.Text,
                                                         Trim(Val(lcDlg.txtModelo.Text)), Trim(Val(lcDlg.txtSerie.Text)), Trim(Val(lcDlg.txtNFIni.Text)), Trim(Val(lcDlg.txtNFFim.Text)), lcDlg.txtMotivo.Text, lcMsg)
+                                                    ' the hidden dialog is let go here (its finaliser would run on no UI thread)
+                                                    lcDlg.Dispose()
+                                                    Return lfRet
                                                 End Function)
 
         Assert.True(lfOk, lcMsg)
@@ -203,6 +206,10 @@ Public Class tstNFe
         Dim lcProc As New Xml.XmlDocument
         lcProc.Load(lcArq)
         Assert.Equal("102", lcProc.GetElementsByTagName("cStat")(0).InnerText)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If IO.Directory.Exists(mPasta) Then IO.Directory.Delete(mPasta, True)
     End Sub
 
     ' ---- test inputs ----
