@@ -83,6 +83,8 @@ Partial Public Class frmMatCadNotaVenda
             End If
         End If
         ' New customer: its data is typed on the tabs and saved with the invoice.
+        ' A new customer already being typed keeps what is on its tabs.
+        If vCodCli = -1 Then Return True
         mSubMostraTelaCliente(0, vSeqAtv, False, True)
         vCodCli = -1
         cmdAltCad.Tag = 1

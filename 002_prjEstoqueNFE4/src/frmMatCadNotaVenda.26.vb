@@ -53,6 +53,9 @@ Partial Public Class frmMatCadNotaVenda
     End Sub
 
     Private Sub cmdSair_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSair.Click
+        ' Mono validates every field when a form closes; the line editors compare their value
+        ' with mValorOld, which may hold the text of the last text box.
+        mValorOld = Nothing
         Me.Close()
     End Sub
 

@@ -24,6 +24,7 @@ Public Class tstNotaVenda
     <Fact>
     Public Sub NovaNota_ClienteCadastrado_GravaItensTotaisFreteParcelas_EAltera()
         Dim f As frmMatCadNotaVenda = mFunAbreTela()
+        Dim lcNumero As String = Trim(mBase.gFunLeValor("SELECT CodUltNot FROM SysEmpresa"))
 
         mBase.gSubExecuta(Sub()
                               f.cmdAdiciona.PerformClick()
@@ -46,7 +47,7 @@ Public Class tstNotaVenda
 
         Assert.Empty(mBase.mMensagens)
         Dim lnSeq As Integer = mBase.gFunLeValor("SELECT MAX(SeqReg) FROM stMovNotaVda")
-        Assert.Equal("000101", Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
+        Assert.Equal(lcNumero, Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
         Assert.Equal(CInt(mBase.gFunLeValor("SELECT SeqReg FROM StCliente WHERE CodCgcCpf = '33444555000172'")), CInt(mBase.gFunLeValor("SELECT SeqCli FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
         Assert.Equal("510201", Trim(mBase.gFunLeValor("SELECT CfoOpr FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
         Assert.Equal("0001", Trim(mBase.gFunLeValor("SELECT CodFre FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
@@ -56,11 +57,11 @@ Public Class tstNotaVenda
         Assert.Equal("000001:2:90:180|000002:3:50:150", mFunItens(lnSeq))
         Assert.Equal("", String.Join(vbLf, mBase.gFunErrosSQL().Where(Function(x) Not x.Contains("ERROR 3701"))))
         Assert.Equal("2:350", mBase.gFunLeValor("SELECT CAST(COUNT(*) AS varchar(5)) + ':' + CAST(CAST(SUM(Valor) AS int) AS varchar(10)) FROM StMovFatura WHERE SeqNot = " & lnSeq))
-        Assert.Equal("000102", Trim(mBase.gFunLeValor("SELECT CodUltNot FROM SysEmpresa")))
+        Assert.Equal(Format(Val(lcNumero) + 1, "000000"), Trim(mBase.gFunLeValor("SELECT CodUltNot FROM SysEmpresa")))
 
         ' Found again by its number, changed (the second item's quantity) and saved.
         mBase.gSubExecuta(Sub()
-                              mSubProcura(f, "000101")
+                              mSubProcura(f, lcNumero)
                               Assert.Equal(2, f.sprItens.Rows.Count)
                               f.cmdAltera.PerformClick()
                               Assert.True(f.mHabEdi)
@@ -212,7 +213,7 @@ Public Class tstNotaVenda
                               Assert.False(f.cmdOk.Visible)
                               Assert.Equal(1, f.sprItens.Rows.Count)
                               f.cmdSair.PerformClick()
-                              Assert.False(Application.OpenForms.Cast(Of Form).Contains(f))
+                              Assert.True(f.IsDisposed, "aberta: " & f.Visible & " " & String.Join(";", mBase.mMensagens))
                           End Sub)
         Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM stMovItemVda WHERE CodMov = (SELECT CodMov FROM stMovNotaVda WHERE SeqReg = " & lnSeq & ")")))
     End Sub
