@@ -59,7 +59,7 @@ Partial Public Class frmMatCadNotaVenda
 
     Public Sub txtColBaseST_LostFocus()
         If sprItens.Rows.Count = 0 Then Exit Sub
-        If mValorOld <> txtColBaseST.Value Then
+        If Val(mValorOld & "") <> txtColBaseST.Value Then
             Dim tLinha As Integer = sprItens.CurrentCell.RowIndex
             ' The cell shows two decimals, while the item keeps the full editor value.
             sprItens.Item(mColBasST, tLinha).Value = Format(txtColBaseST.Value, "0.00")
@@ -129,7 +129,7 @@ Partial Public Class frmMatCadNotaVenda
 
     Public Sub txtColVlrST_LostFocus()
         If sprItens.Rows.Count = 0 Then Exit Sub
-        If mValorOld <> txtColVlrST.Value Then
+        If Val(mValorOld & "") <> txtColVlrST.Value Then
             Dim tLinha As Integer = sprItens.CurrentCell.RowIndex
             sprItens.Item(mColICMST, tLinha).Value = Format(txtColVlrST.Value, "0.00")
             mNotaItem(tLinha).VlrIcmsSub = txtColVlrST.Value
@@ -165,7 +165,7 @@ Partial Public Class frmMatCadNotaVenda
     Public Sub txtColICMSDeson_LostFocus()
         If sprItens.Rows.Count = 0 Then Exit Sub
 
-        If mValorOld <> txtColICMSDeson.Value Then
+        If Val(mValorOld & "") <> txtColICMSDeson.Value Then
             Dim tLinha As Integer = sprItens.CurrentCell.RowIndex
             sprItens.Item(mColIDS, tLinha).Value = Format(txtColICMSDeson.Value, "0.00")
             mNotaItem(tLinha).VlrICMSDeson = txtColICMSDeson.Value

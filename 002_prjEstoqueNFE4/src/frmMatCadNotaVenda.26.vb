@@ -53,9 +53,6 @@ Partial Public Class frmMatCadNotaVenda
     End Sub
 
     Private Sub cmdSair_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSair.Click
-        ' Mono validates every field when a form closes; the line editors compare their value
-        ' with mValorOld, which may hold the text of the last text box.
-        mValorOld = Nothing
         Me.Close()
     End Sub
 
@@ -816,11 +813,11 @@ Partial Public Class frmMatCadNotaVenda
     ''' </summary>
     Private Sub txtCGCCPF_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtCodCgcCpf.Validating, txtCodCgcCpf_cob.Validating, txtCodCgcCpf_ent.Validating, txtCNPJ_interm.Validating
         Dim vDoc As String = Trim(gFunGetValor_masked(sender))
-        If vDoc = "" Or vDoc = mValorOld & "" Then Exit Sub
+        If vDoc = "" Or vDoc = mValorOld & "" Or Not mHabEdi Then Exit Sub
         If Len(vDoc) <= 11 And sender IsNot txtCNPJ_interm Then
-            If Not gFunCheckCPF(vDoc, 0) Then mSubSetMessage(sender, "CPF inválido!") : e.Cancel = True : Exit Sub
+            If Not gFunCheckCPF(vDoc, 0) Then mSubSetMessage(sender, "CPF inválido!") : Exit Sub
         ElseIf Not gFunCheckCGCext(vDoc, 0) Then
-            mSubSetMessage(sender, "CGC inválido!") : e.Cancel = True : Exit Sub
+            mSubSetMessage(sender, "CGC inválido!") : Exit Sub
         End If
         ToolTip_alert.Hide(sender)
         If sender Is txtCodCgcCpf Then mSubVerificaModoVenda()

@@ -30,7 +30,7 @@ Public Class tstNotaVenda
                               f.cmdAdiciona.PerformClick()
                               Assert.True(f.mHabEdi)
                               Assert.Equal(1, f.sprItens.Rows.Count)
-                              mSubDigita(f.txtCodCli, "33444555000172")
+                              mSubDigita(f.txtCodCli, "11444777000161")
                               Assert.Equal("Cliente Cadastrado", f.txtNomCli.Text)
                               mSubItem(f, "000001", 2, 100, 10)
                               mSubItem(f, "000002", 3, 50, 0)
@@ -48,7 +48,7 @@ Public Class tstNotaVenda
         Assert.Empty(mBase.mMensagens)
         Dim lnSeq As Integer = mBase.gFunLeValor("SELECT MAX(SeqReg) FROM stMovNotaVda")
         Assert.Equal(lcNumero, Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
-        Assert.Equal(CInt(mBase.gFunLeValor("SELECT SeqReg FROM StCliente WHERE CodCgcCpf = '33444555000172'")), CInt(mBase.gFunLeValor("SELECT SeqCli FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
+        Assert.Equal(CInt(mBase.gFunLeValor("SELECT SeqReg FROM StCliente WHERE CodCgcCpf = '11444777000161'")), CInt(mBase.gFunLeValor("SELECT SeqCli FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
         Assert.Equal("510201", Trim(mBase.gFunLeValor("SELECT CfoOpr FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
         Assert.Equal("0001", Trim(mBase.gFunLeValor("SELECT CodFre FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
         Assert.Equal(20D, CDec(mBase.gFunLeValor("SELECT VlrFrete FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
@@ -119,7 +119,7 @@ Public Class tstNotaVenda
 
         mBase.gSubExecuta(Sub()
                               f.cmdAdiciona.PerformClick()
-                              mSubDigita(f.txtCodCli, "33444555000172")
+                              mSubDigita(f.txtCodCli, "11444777000161")
                               mSubItem(f, "000001", 1, 100, 0)
                               mSubItem(f, "000002", 1, 50, 0)
                               Assert.Equal(150D, f.sayVlrTotal.Value)
@@ -182,7 +182,7 @@ Public Class tstNotaVenda
         Dim lnSeqEmp As Integer
         mBase.gSubExecuta(Sub() lnSeqEmp = gnSeqEmp)
         mBase.gSubGrava("INSERT INTO StMovPedVenda (SeqEmp, CodLoj, CodMov, CodPed, SeqCli, DtaEnt, FlaModoVenda) " &
-                        "SELECT SeqReg, COALESCE(SeqCtaPri, 0), 55, 'P55', (SELECT SeqReg FROM StCliente WHERE CodCgcCpf = '33444555000172'), GETDATE(), 0 FROM SysEmpresa WHERE SeqReg = @p0 " &
+                        "SELECT SeqReg, COALESCE(SeqCtaPri, 0), 55, 'P55', (SELECT SeqReg FROM StCliente WHERE CodCgcCpf = '11444777000161'), GETDATE(), 0 FROM SysEmpresa WHERE SeqReg = @p0 " &
                         "INSERT INTO StMovItemPed (TipMov, SeqEmp, CodLoj, CodMov, CodMovSeq, SeqOrdDoc, CodMat, CodVar, CodSeqInc, Descricao, UN, Qtde, VlrUnit, VlrTotal, VlrTabela, SitTrib, CodCfo, PerDesc) " &
                         "SELECT 'VEND', SeqEmp, CodLoj, CodMov, 0, 1, '000002', '000', 1, 'Arruela lisa', 'UN', 4, 50, 200, 50, '000', '510201', 0 FROM StMovPedVenda WHERE CodMov = 55", lnSeqEmp)
 
@@ -213,7 +213,7 @@ Public Class tstNotaVenda
                               Assert.False(f.cmdOk.Visible)
                               Assert.Equal(1, f.sprItens.Rows.Count)
                               f.cmdSair.PerformClick()
-                              Assert.True(f.IsDisposed, "aberta: " & f.Visible & " " & String.Join(";", mBase.mMensagens))
+                              Assert.True(f.IsDisposed)
                           End Sub)
         Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM stMovItemVda WHERE CodMov = (SELECT CodMov FROM stMovNotaVda WHERE SeqReg = " & lnSeq & ")")))
     End Sub
@@ -240,7 +240,7 @@ Public Class tstNotaVenda
                               Assert.Equal(lcCfo, f.sprItens(4, 0).Value)
 
                               f.cmd_delete_item.PerformClick()
-                              mSubDigita(f.txtCodCli, "33444555000172")
+                              mSubDigita(f.txtCodCli, "11444777000161")
                               f.cmdOk.PerformClick()
                               Assert.True(f.mHabEdi)
                           End Sub)
@@ -269,7 +269,7 @@ Public Class tstNotaVenda
                             "INSERT INTO StCadPro (CodPrd, CodInt, Descricao, UN, SitTrib, Preco_vend) VALUES ('000001', '000001', 'Parafuso sextavado', 'UN', '000', 100) " &
                             "INSERT INTO StCadPro (CodPrd, CodInt, Descricao, UN, SitTrib, Preco_vend) VALUES ('000002', '000002', 'Arruela lisa', 'UN', '000', 50) " &
                             "INSERT INTO StCliente (CodCli, NomCli, RazSoc, CodCgcCpf, EndLog, EndNom, EndNum, EndBai, EndCid, EndUF) " &
-                            "VALUES ('1', 'Cliente Cadastrado', 'Cliente Cadastrado Ltda', '33444555000172', 'Rua', 'das Flores', '10', 'Centro', 'Campinas', 'SP') " &
+                            "VALUES ('1', 'Cliente Cadastrado', 'Cliente Cadastrado Ltda', '11444777000161', 'Rua', 'das Flores', '10', 'Centro', 'Campinas', 'SP') " &
                             "INSERT INTO SysFrete (CodFre, FreNom, FreRazSoc, FreEndUf) VALUES ('0001', 'Transporta', 'Transportadora Teste Ltda', 'SP')",
                             "000101", "510201")
         End If
@@ -284,7 +284,7 @@ Public Class tstNotaVenda
     Private Function mFunNotaGravada(ByVal f As frmMatCadNotaVenda) As Integer
         mBase.gSubExecuta(Sub()
                               f.cmdAdiciona.PerformClick()
-                              mSubDigita(f.txtCodCli, "33444555000172")
+                              mSubDigita(f.txtCodCli, "11444777000161")
                               mSubItem(f, "000001", 1, 100, 0)
                               f.cmdOk.PerformClick()
                           End Sub)
