@@ -235,6 +235,9 @@ Partial Public Class frmMatCadNotaVenda
 
         cmdOk.Visible = vHab
         cmdCancela.Visible = vHab
+        ' Salvar and Cancela take the places of Altera and Sair.
+        cmdAltera.Visible = Not vHab
+        cmdSair.Visible = Not vHab
         For Each vCmd As Control In New Control() {cmdAddPed, cmd_delete_item, cmdRecalc, cmdConsProd, cmdAltCad}
             vCmd.Enabled = vHab
         Next
