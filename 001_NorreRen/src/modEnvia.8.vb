@@ -74,9 +74,9 @@ Partial Public Class modEnvia
         ' tpAmb 1 selects the production endpoint, and any other value selects the homologation
         ' endpoint.
         If mnTipAmb = 1 Then
-            gURL_RecepcaoEvento = "https://www.nfe.fazenda.gov.br/NFeRecepcaoEvento4/NFeRecepcaoEvento4.asmx"
+            gURL_RecepcaoEvento = gFunPegaRegistro("RecepcaoEvento_AN", "https://www.nfe.fazenda.gov.br/NFeRecepcaoEvento4/NFeRecepcaoEvento4.asmx", 1)
         Else
-            gURL_RecepcaoEvento = "https://hom.nfe.fazenda.gov.br/NFeRecepcaoEvento4/NFeRecepcaoEvento4.asmx"
+            gURL_RecepcaoEvento = gFunPegaRegistro("RecepcaoEvento_AN_Hom", "https://hom.nfe.fazenda.gov.br/NFeRecepcaoEvento4/NFeRecepcaoEvento4.asmx", 1)
         End If
 
         Dim vDirectoryPath As String = My.Application.Info.DirectoryPath
@@ -91,6 +91,9 @@ Partial Public Class modEnvia
         End If
         If Not Directory.Exists(vPath & "\Temporario") Then
             My.Computer.FileSystem.CreateDirectory(vPath & "\Temporario")
+        End If
+        If Not Directory.Exists(vPath & "\Autorizados") Then
+            My.Computer.FileSystem.CreateDirectory(vPath & "\Autorizados")
         End If
 
         'Configuracoes do XML
@@ -287,9 +290,6 @@ Partial Public Class modEnvia
                     ' dropped.
                     vEnvioCartaCorrecao = gFunPegaXML(vEnvioCartaCorrecao, "evento")
 
-                    ' Only vPath and Temporario are created above, so Autorizados must already
-                    ' exist. Otherwise CreateText throws and the Catch returns False even though
-                    ' the event was registered.
                     sw = File.CreateText(vPath & "\Autorizados\" & vXmlFinal)
                     sw.Write("<?xml version=""1.0"" encoding=""UTF-8"" ?>")
                     sw.Write("<procEventoNFe xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""1.00"">")
