@@ -83,6 +83,8 @@ Partial Public Class frmMatCadNotaVenda
             End If
         End If
         ' New customer: its data is typed on the tabs and saved with the invoice.
+        ' A new customer already being typed keeps what is on its tabs.
+        If vCodCli = -1 Then Return True
         mSubMostraTelaCliente(0, vSeqAtv, False, True)
         vCodCli = -1
         cmdAltCad.Tag = 1
@@ -233,6 +235,9 @@ Partial Public Class frmMatCadNotaVenda
 
         cmdOk.Visible = vHab
         cmdCancela.Visible = vHab
+        ' Salvar and Cancela take the places of Altera and Sair.
+        cmdAltera.Visible = Not vHab
+        cmdSair.Visible = Not vHab
         For Each vCmd As Control In New Control() {cmdAddPed, cmd_delete_item, cmdRecalc, cmdConsProd, cmdAltCad}
             vCmd.Enabled = vHab
         Next
