@@ -342,8 +342,7 @@ Partial Public Class modEnvia
                         sBuffer = objReadArq.ReadToEnd()
                         objReadArq.Close()
 
-                        ' Only sPathNFe and Temporario are created at the start, so the
-                        ' Autorizados folder must already exist under sPathNFe.
+                        If Not Directory.Exists(sPathNFe + "\Autorizados") Then My.Computer.FileSystem.CreateDirectory(sPathNFe + "\Autorizados")
                         Dim objGravarXML2 As StreamWriter = File.CreateText(sPathNFe + "\Autorizados\" + arquivoNome)
 
                         ' The wrapper is assembled as plain strings. It embeds the request as
