@@ -116,11 +116,11 @@ Partial Public Class frmCLICadastraMDI
         If Not mnModoEdt Or mnProcura Or vDoc = "" Then Exit Sub
         If Len(vDoc) <= 11 Then
             If Not gFunCheckCPF(vDoc, 0) Then
-                MsgBox("CPF inválido!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "SydeVik - Nota Fiscal Eletrônica")
+                MsgBox("CPF inválido!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, gcsTitSistema)
                 e.Cancel = True
             End If
         ElseIf Not gFunCheckCGCext(vDoc, 0) Then
-            MsgBox("CGC inválido!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "SydeVik - Nota Fiscal Eletrônica")
+            MsgBox("CGC inválido!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, gcsTitSistema)
             e.Cancel = True
         End If
     End Sub
