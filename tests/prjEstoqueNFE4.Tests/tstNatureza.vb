@@ -50,7 +50,8 @@ Public Class tstNatureza
                               MyProject.Forms.frmTABNatUF.txtRedMVA.Value = 12.5D
                               MyProject.Forms.frmTABNatUF.cmdOk.PerformClick()
                           End Sub)
-        Assert.True(lcUF.Wait(10000))
+        ' The dialog ends hidden, which leaves the editor disabled until the program's Idle handler enables it (as before a user's next click).
+        Assert.True(lcUF.Wait(10000) AndAlso mBase.gFunEspera(Function() lcNat.cmdOk.CanSelect))
 
         ' The field picker: a click on a field (one in view: Mono's X11 driver can hang scrolling to one), then a double-click picks it.
         mBase.gSubGrava("IF NOT EXISTS (SELECT * FROM SysNatOperacao) INSERT INTO SysNatOperacao (CodCfo, NomCfo) VALUES ('510201', 'Venda')")
@@ -62,7 +63,7 @@ Public Class tstNatureza
                               mSubEvento(lcGrade, "OnCellClick", 1, lnLin)
                               mSubEvento(lcGrade, "OnCellDoubleClick", 1, lnLin)
                           End Sub)
-        Assert.True(lcSel.Wait(10000))
+        Assert.True(lcSel.Wait(10000) AndAlso mBase.gFunEspera(Function() lcNat.cmdOk.CanSelect))
         mBase.gSubExecuta(Sub()
                               Assert.Equal("<<SysNatOperacao.CodCfo||CodCfo:|1>>", lcNat.txtObsNota.Text)
                               lcNat.cmdOk.PerformClick()
@@ -110,7 +111,8 @@ Public Class tstNatureza
                               MyProject.Forms.frmTABNatUF.txtObsNota.Text = "descartada"
                               MyProject.Forms.frmTABNatUF.cmdCancela.PerformClick()
                           End Sub)
-        Assert.True(lcUF.Wait(10000))
+        ' The dialog ends hidden, which leaves the editor disabled until the program's Idle handler enables it (as before a user's next click).
+        Assert.True(lcUF.Wait(10000) AndAlso mBase.gFunEspera(Function() lcNat.cmdOk.CanSelect))
 
         mBase.gSubExecuta(Sub()
                               Assert.Equal("Obs RJ", lcNat.sprCFO.Item(6, lnRJ).Value)
