@@ -250,4 +250,32 @@ Public Class clsBaseTeste
         mThread.Join(5000)
     End Sub
 
+    ''' <summary>Runs a program of this machine (pdftotext, openssl, …) and returns what it printed.</summary>
+    Public Shared Function gFunExecutaProcesso(ByVal vPrograma As String, ByVal vArgs As String) As String
+        Using lcProc As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo(vPrograma, vArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim lcSaida As String = lcProc.StandardOutput.ReadToEnd()
+            lcProc.StandardError.ReadToEnd()
+            lcProc.WaitForExit()
+            Return lcSaida
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' A key pressed on the keyboard: under Mono it reaches the program as WM_KEYDOWN/WM_KEYUP in the
+    ''' queue of the window with the focus; the message loop runs the form's dialog keys and the
+    ''' control's KeyDown and makes the WM_CHAR that types the letter. Posted to that queue here
+    ''' (XplatUI.PostMessage), then the loop runs until they are done.
+    ''' </summary>
+    Public Sub gSubTecla(ByVal vControle As Control, ByVal vTecla As Keys)
+        Dim lcXplat As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
+        Dim lcMsg As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.Msg")
+        Dim lcPost As Reflection.MethodInfo = lcXplat.GetMethod("PostMessage", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(IntPtr), lcMsg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
+
+        gSubExecuta(Sub()
+                        lcPost.Invoke(Nothing, {vControle.Handle, [Enum].ToObject(lcMsg, &H100), New IntPtr(vTecla), New IntPtr(1)})
+                        lcPost.Invoke(Nothing, {vControle.Handle, [Enum].ToObject(lcMsg, &H101), New IntPtr(vTecla), New IntPtr(&HC0000001L)})
+                        Application.DoEvents()
+                    End Sub)
+    End Sub
+
 End Class

@@ -265,20 +265,8 @@ Public Class tstCliente
         Dim lcTexto As TextBox = vCombo.Controls.OfType(Of TextBox).Single
         mBase.gSubExecuta(Sub() lcTexto.Focus())
         For Each lcLetra As Char In vDigitado & ChrW(Keys.Enter)
-            mSubTecla(lcTexto, CType(Asc(Char.ToUpper(lcLetra)), Keys))
+            mBase.gSubTecla(lcTexto, CType(Asc(Char.ToUpper(lcLetra)), Keys))
         Next
-    End Sub
-
-    ' A key as the keyboard gives it under Mono: WM_KEYDOWN/WM_KEYUP posted to the focused window (as in tstCombo).
-    Private Sub mSubTecla(ByVal vControle As Control, ByVal vTecla As Keys)
-        Dim lcXplat As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
-        Dim lcMsg As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.Msg")
-        Dim lcPost As Reflection.MethodInfo = lcXplat.GetMethod("PostMessage", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(IntPtr), lcMsg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
-        mBase.gSubExecuta(Sub()
-                              lcPost.Invoke(Nothing, {vControle.Handle, [Enum].ToObject(lcMsg, &H100), New IntPtr(vTecla), New IntPtr(1)})
-                              lcPost.Invoke(Nothing, {vControle.Handle, [Enum].ToObject(lcMsg, &H101), New IntPtr(vTecla), New IntPtr(&HC0000001L)})
-                              Application.DoEvents()
-                          End Sub)
     End Sub
 
 End Class

@@ -45,7 +45,7 @@ Public Class tstCombo
                               Assert.True(Math.Abs(lcNaTela.X) <= 2 And Math.Abs(lcNaTela.Y) <= 2, lcNaTela.ToString)
                           End Sub)
 
-        mSubTecla(lcTexto, Keys.Down)
+        mBase.gSubTecla(lcTexto, Keys.Down)
         mBase.gSubExecuta(Sub()
                               Dim lcGrid As DataGridView = mFunLista()
                               Dim lcImagem As New Drawing.Bitmap(lcGrid.Width, lcGrid.Height)
@@ -55,7 +55,7 @@ Public Class tstCombo
                               Assert.Equal(lcGrid.RowTemplate.DefaultCellStyle.SelectionBackColor.ToArgb, lcImagem.GetPixel(lcGrid.Width - 20, lcGrid.GetRowDisplayRectangle(1, False).Top + 8).ToArgb)
                           End Sub)
 
-        mSubTecla(lcTexto, Keys.Enter)
+        mBase.gSubTecla(lcTexto, Keys.Enter)
         Assert.Equal(CStr(lnJoao), CStr(Assert.Single(lcRetornos)(0)))
         Assert.False(lcRetornos(0)(1))
         Assert.Equal("1", CStr(lcRetornos(0)(2)))
@@ -87,7 +87,7 @@ Public Class tstCombo
 
         mSubDigita(lcTexto, "xyz")
         mBase.gSubExecuta(Sub() Assert.Equal(0, mFunLista().Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells(1).Value) <> "")))
-        mSubTecla(lcTexto, Keys.Enter)
+        mBase.gSubTecla(lcTexto, Keys.Enter)
 
         Assert.Equal(0, lnChange)
         mBase.gSubExecuta(Sub()
@@ -138,7 +138,7 @@ Public Class tstCombo
                               Assert.Equal("periCLES SANTOS", lcTexto.Text)
                               Assert.Equal("CLES SANTOS", lcTexto.SelectedText)
                           End Sub)
-        mSubTecla(lcTexto, Keys.Enter)
+        mBase.gSubTecla(lcTexto, Keys.Enter)
         Assert.Equal(CStr(lnPericles), CStr(Assert.Single(lcRetornos)(0)))
         Assert.False(lcRetornos(0)(1))
         Assert.Equal("SOROCABA", CStr(lcRetornos(0)(2)))
@@ -146,7 +146,7 @@ Public Class tstCombo
 
         mBase.gSubExecuta(Sub() lcTexto.SelectAll())
         mSubDigita(lcTexto, "pex")
-        mSubTecla(lcTexto, Keys.Enter)
+        mBase.gSubTecla(lcTexto, Keys.Enter)
         Assert.Equal(2, lcRetornos.Count)
         Assert.Equal("", CStr(lcRetornos(1)(0)))
         Assert.True(lcRetornos(1)(1))
@@ -169,26 +169,8 @@ Public Class tstCombo
 
     Private Sub mSubDigita(ByVal vTexto As TextBox, ByVal vDigitado As String)
         For Each lcLetra As Char In vDigitado
-            mSubTecla(vTexto, CType(Asc(Char.ToUpper(lcLetra)), Keys))
+            mBase.gSubTecla(vTexto, CType(Asc(Char.ToUpper(lcLetra)), Keys))
         Next
-    End Sub
-
-    ''' <summary>
-    ''' A key pressed on the keyboard: under Mono it reaches the program as WM_KEYDOWN/WM_KEYUP in the
-    ''' queue of the window with the focus; the message loop runs the form's dialog keys and the
-    ''' control's KeyDown and makes the WM_CHAR that types the letter. Posted to that queue here
-    ''' (XplatUI.PostMessage), then the loop runs until they are done.
-    ''' </summary>
-    Private Sub mSubTecla(ByVal vControle As Control, ByVal vTecla As Keys)
-        Dim lcXplat As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
-        Dim lcMsg As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.Msg")
-        Dim lcPost As Reflection.MethodInfo = lcXplat.GetMethod("PostMessage", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(IntPtr), lcMsg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
-
-        mBase.gSubExecuta(Sub()
-                              lcPost.Invoke(Nothing, {vControle.Handle, [Enum].ToObject(lcMsg, &H100), New IntPtr(vTecla), New IntPtr(1)})
-                              lcPost.Invoke(Nothing, {vControle.Handle, [Enum].ToObject(lcMsg, &H101), New IntPtr(vTecla), New IntPtr(&HC0000001L)})
-                              Application.DoEvents()
-                          End Sub)
     End Sub
 
 End Class

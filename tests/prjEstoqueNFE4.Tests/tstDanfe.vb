@@ -71,11 +71,11 @@ Public Class tstDanfe
         Assert.Empty(mBase.mMensagens)
 
         ' A PDF of one A4 page with the protocol (24-hour time) whose bars read as the key.
-        Assert.Matches("Pages:\s+1\s", mFunExecuta("pdfinfo", """" & lcPdf & """"))
-        Assert.Matches("Page size:\s+595(\.\d+)? x 842(\.\d+)? pts \(A4\)", mFunExecuta("pdfinfo", """" & lcPdf & """"))
-        Assert.Contains("135240000000001 10/03/2024 15:05", mFunExecuta("pdftotext", """" & lcPdf & """ -"))
-        mFunExecuta("pdftoppm", "-r 300 -gray -png """ & lcPdf & """ """ & IO.Path.Combine(lcPasta, "danfe") & """")
-        Assert.Equal("CODE-128:" & lcChave, mFunExecuta("zbarimg", "-q -Sdisable -Scode128.enable """ & IO.Path.Combine(lcPasta, "danfe-1.png") & """").Trim())
+        Assert.Matches("Pages:\s+1\s", clsBaseTeste.gFunExecutaProcesso("pdfinfo", """" & lcPdf & """"))
+        Assert.Matches("Page size:\s+595(\.\d+)? x 842(\.\d+)? pts \(A4\)", clsBaseTeste.gFunExecutaProcesso("pdfinfo", """" & lcPdf & """"))
+        Assert.Contains("135240000000001 10/03/2024 15:05", clsBaseTeste.gFunExecutaProcesso("pdftotext", """" & lcPdf & """ -"))
+        clsBaseTeste.gFunExecutaProcesso("pdftoppm", "-r 300 -gray -png """ & lcPdf & """ """ & IO.Path.Combine(lcPasta, "danfe") & """")
+        Assert.Equal("CODE-128:" & lcChave, clsBaseTeste.gFunExecutaProcesso("zbarimg", "-q -Sdisable -Scode128.enable """ & IO.Path.Combine(lcPasta, "danfe-1.png") & """").Trim())
         IO.Directory.Delete(lcPasta, True)
     End Sub
 
@@ -119,15 +119,6 @@ Public Class tstDanfe
                         "INSERT INTO StMovNotaVdaNFe (SeqReg, ArqNFeAut) SELECT MAX(SeqReg), '<nfeProc versao=""4.00""><protNFe><infProt><chNFe>' + @p1 + '</chNFe></infProt></protNFe></nfeProc>' FROM stMovNotaVda",
                         lnSeqEmp, lcChave)
         Return lcChave
-    End Function
-
-    Private Function mFunExecuta(ByVal vPrograma As String, ByVal vArgs As String) As String
-        Using lcProc As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo(vPrograma, vArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-            Dim lcSaida As String = lcProc.StandardOutput.ReadToEnd()
-            lcProc.StandardError.ReadToEnd()
-            lcProc.WaitForExit()
-            Return lcSaida
-        End Using
     End Function
 
 End Class

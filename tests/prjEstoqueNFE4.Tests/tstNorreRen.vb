@@ -262,8 +262,8 @@ Public Class tstNorreRen
     Public Sub AssinaECF_ComPFX_AssinaturaConfereComCertificado()
         Dim lcDir As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-ecf")
         IO.Directory.CreateDirectory(lcDir)
-        mFunExecuta("openssl", "req -x509 -newkey rsa:2048 -nodes -days 30 -subj /CN=ECF -keyout " & lcDir & "/chave.pem -out " & lcDir & "/cert.pem")
-        mFunExecuta("openssl", "pkcs12 -export -legacy -inkey " & lcDir & "/chave.pem -in " & lcDir & "/cert.pem -out " & lcDir & "/ecf.pfx -passout pass:senha1")
+        clsBaseTeste.gFunExecutaProcesso("openssl", "req -x509 -newkey rsa:2048 -nodes -days 30 -subj /CN=ECF -keyout " & lcDir & "/chave.pem -out " & lcDir & "/cert.pem")
+        clsBaseTeste.gFunExecutaProcesso("openssl", "pkcs12 -export -legacy -inkey " & lcDir & "/chave.pem -in " & lcDir & "/cert.pem -out " & lcDir & "/ecf.pfx -passout pass:senha1")
 
         Dim lcAssinatura As String = New NorreRen.modEnvia().mSubAssinaECF("11222333000181", "33444555000172", lcDir & "/ecf.pfx", "senha1")
 
@@ -272,14 +272,5 @@ Public Class tstNorreRen
         Assert.True(lcRsa.VerifyData(Text.Encoding.UTF8.GetBytes("1122233300018133444555000172"), "SHA256", Convert.FromBase64String(lcAssinatura)))
         IO.Directory.Delete(lcDir, True)
     End Sub
-
-    Private Function mFunExecuta(ByVal vPrograma As String, ByVal vArgs As String) As String
-        Using lcProc As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo(vPrograma, vArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-            Dim lcSaida As String = lcProc.StandardOutput.ReadToEnd()
-            lcProc.StandardError.ReadToEnd()
-            lcProc.WaitForExit()
-            Return lcSaida
-        End Using
-    End Function
 
 End Class

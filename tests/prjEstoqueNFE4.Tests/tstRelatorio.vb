@@ -305,22 +305,13 @@ Public Class tstRelatorio
             Threading.Thread.Sleep(100)
             For Each lcPdf As String In IO.Directory.GetFiles(lcPasta, "*.pdf").Where(Function(f) Not lcAntes.Contains(f))
                 Threading.Thread.Sleep(300)
-                lcTexto = mFunExecuta("pdftotext", "-layout """ & lcPdf & """ -")
+                lcTexto = clsBaseTeste.gFunExecutaProcesso("pdftotext", "-layout """ & lcPdf & """ -")
                 If lcTexto.Contains(vNome) Then Return lcTexto
                 lcAntes.Add(lcPdf)
             Next
         Next
         Assert.True(False, "PDF not printed: " & vNome)
         Return Nothing
-    End Function
-
-    Private Function mFunExecuta(ByVal vPrograma As String, ByVal vArgs As String) As String
-        Using lcProc As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo(vPrograma, vArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-            Dim lcSaida As String = lcProc.StandardOutput.ReadToEnd()
-            lcProc.StandardError.ReadToEnd()
-            lcProc.WaitForExit()
-            Return lcSaida
-        End Using
     End Function
 
 End Class
