@@ -390,7 +390,7 @@ Partial Public Class frmMatCadNotaVenda
     ''' <summary>
     ''' NF-e commands by the state of the invoice shown: a saved invoice not yet authorised (or
     ''' cancelled) can be transmitted; its status can always be queried; an authorised one can be
-    ''' printed (DANFE), e-mailed, corrected (CC-e) and its key copied. Nothing while editing.
+    ''' printed (DANFE), e-mailed, corrected (CC-e), cancelled and its key copied. Nothing while editing.
     ''' </summary>
     Private Sub mSubHabilitaBotaoNFE()
         Dim vGravada As Boolean = mnSeqReg > 0 And Not mHabEdi
@@ -401,6 +401,7 @@ Partial Public Class frmMatCadNotaVenda
         cmdImprimeDanfe.Enabled = vAutorizada
         cmdNFEmail.Enabled = vAutorizada
         cmdCCe.Enabled = vAutorizada
+        cmdExcluir.Enabled = vAutorizada
         cmdCopyChaveAcesso.Enabled = vGravada And sayChaveAcesso.Text <> ""
         cmdOpenFolder.Enabled = vGravada
         cmdOpenFolderPDF.Enabled = vAutorizada

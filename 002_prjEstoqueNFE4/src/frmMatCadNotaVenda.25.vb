@@ -18,7 +18,7 @@ Partial Public Class frmMatCadNotaVenda
 
     ''' <summary>
     ''' NF-e commands of the invoice shown, through NorreRen: transmit, status query, cancel
-    ''' (reason asked), CC-e (correction asked, kept as the note's next event, e-mailed); the message of
+    ''' (reason asked), CC-e (correction asked, kept as the note's next event when accepted, e-mailed); the message of
     ''' the library is shown, then the note again with its buttons.
     ''' </summary>
     Private Sub cmdTransmite_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdTransmite.Click, cmdStatusNFe.Click, cmdExcluir.Click, cmdCCe.Click
@@ -52,6 +52,14 @@ Partial Public Class frmMatCadNotaVenda
             ' An accepted correction goes to the customer by e-mail (its procCCeNFe file).
             If objNFe.gFunTransmiteCCe(gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, vSeqEvento, gVersaoApp, vMsg, mnSeqEmp, 0) Then
                 objNFe.mSubEnviaEmailCCe(txtEMail.Text, gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, vSeqEvento, mnSeqEmp, 0)
+            Else
+                ' A correction not accepted leaves no row to move the next one's sequence (a
+                ' duplicate, 573, is kept by the library as registered: FlaOK 1).
+                cmd = New SqlCommand("DELETE FROM StMovNotaVdaEvento WHERE SeqReg = @SeqReg AND FlaOK IS NULL", cn)
+                cmd.Parameters.AddWithValue("@SeqReg", vSeqEvento)
+                cn.Open()
+                cmd.ExecuteNonQuery()
+                cn.Close()
             End If
         End If
         objNFe = Nothing

@@ -44,6 +44,7 @@ Public Class tstNFe
                         mnSeqEmp, mcCNPJ)
         mBase.mMensagens.Clear()
         mBase.mSim = True
+        mBase.mEntrada = Nothing
     End Sub
 
     ''' <summary>Transmite: the licence service refuses, the program says so and nothing is sent.</summary>
@@ -77,11 +78,18 @@ Public Class tstNFe
         Assert.Equal(lcNProt, lcProc.GetElementsByTagName("nProt")(0).InnerText)
     End Sub
 
-    ''' <summary>CC-e: the typed correction is kept as the note's event, accepted, its procCCeNFe written and e-mailed.</summary>
+    ''' <summary>
+    ''' CC-e: a correction under 15 characters is refused by the schema; the next typed correction
+    ''' is kept as the note's first event, accepted, its procCCeNFe written and e-mailed.
+    ''' </summary>
     <Fact>
-    Public Sub CCe_Aceita_GravaEventoEArquivo()
+    Public Sub CCe_CorrecaoCurta_Aceita_GravaEventoEArquivo()
         Dim lcChave As String = mFunAutoriza(True)
         Dim lcTela As frmMatCadNotaVenda = mFunAbreNota(mFunNota(lcChave, 99))
+
+        mBase.mEntrada = "Erro no peso"
+        mBase.gSubExecuta(Sub() lcTela.cmdCCe.PerformClick())
+        Assert.Contains(mBase.mMensagens, Function(m) m.Contains("Erro na validação do XML (schemas\CCe_v1.00a\envCCe_v1.00.xsd)"))
 
         mBase.mEntrada = "Peso bruto correto: 12,5 kg"
         mBase.gSubExecuta(Sub() lcTela.cmdCCe.PerformClick())
@@ -99,11 +107,11 @@ Public Class tstNFe
 
     ''' <summary>
     ''' Cancel: a reason under 15 characters is refused by the schema; with a good reason the
-    ''' authority accepts it, the note shows cancelled and its event file is written; a second
-    ''' cancellation is refused by the authority.
+    ''' authority accepts it, the note shows cancelled and its event file is written; Cancela is
+    ''' then off and the accepted cancellation stays as it is.
     ''' </summary>
     <Fact>
-    Public Sub Cancela_MotivoCurto_Aceita_SegundaRecusada()
+    Public Sub Cancela_MotivoCurto_Aceita_CancelaDesligado()
         Dim lcChave As String = mFunAutoriza(True)
         Dim lcTela As frmMatCadNotaVenda = mFunAbreNota(mFunNota(lcChave, 99))
 
@@ -120,11 +128,10 @@ Public Class tstNFe
         Assert.True(IO.File.Exists(IO.Path.Combine(mPasta, "Autorizados", lcChave & "01-procEventoCancNFe.xml")))
         mBase.gSubExecuta(Sub() Assert.True(lcTela.SayCancelado.Visible))
 
-        mBase.mMensagens.Clear()
+        mBase.gSubExecuta(Sub() Assert.False(lcTela.cmdExcluir.Enabled))
         mBase.mEntrada = "Pedido cancelado pelo cliente"
         mBase.gSubExecuta(Sub() lcTela.cmdExcluir.PerformClick())
-        Assert.DoesNotContain(mBase.mMensagens, Function(m) m.StartsWith("135"))
-        Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StMovNotaVdaEvento WHERE tpEvento = '110111'")))
+        Assert.Equal("135", Trim(mBase.gFunLeValor("SELECT cStat FROM StMovNotaVdaEvento WHERE tpEvento = '110111'")))
     End Sub
 
     ''' <summary>E-mail: the note's XML and DANFE PDF reach the e-mail server, to the customer's address.</summary>
