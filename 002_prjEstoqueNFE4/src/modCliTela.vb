@@ -193,10 +193,12 @@ Module modCliTela
         cmd.Parameters.AddWithValue("@SeqCli", vCodCli)
         rs = cmd.ExecuteReader()
         If rs.Read Then
-            vCodDoc = gFunMostra(rs, "CodCli", "") & ""
+            vCodDoc = gFunMostra(rs, IIf(gParCodigoClienteCGC, "CodCgcCpf", "CodCli"), "") & ""
             vDescr = "Alteração do Cliente " & gFunMostra(rs, "NomCli", "")
             For i = 0 To UBound(mCamposCliente, 1)
                 vCtl = mFunControle(vForm, mCamposCliente(i, 0))
+                ' With gParCodigoClienteCGC the CNPJ/CPF is typed in txtCodCli (its own box is hidden).
+                If gParCodigoClienteCGC And mCamposCliente(i, 0) = "txtCodCgcCpf" Then vCtl = mFunControle(vForm, "txtCodCli")
                 If vCtl IsNot Nothing Then
                     vOld = gFunMostra(rs, mCamposCliente(i, 1), "")
                     ' Stored numbers are written as Str writes the control's, with a point.

@@ -65,6 +65,33 @@ Public Class tstCliente
         Assert.Equal("1933334444", mBase.gFunLeValor("SELECT ValorNew FROM LogOperacao WHERE CodOpr = 'ALT' AND Campo = 'NumTel' AND SeqReg = " & lnCli))
     End Sub
 
+    ''' <summary>Altera, a new phone and e-mail, Salvar, right after Adiciona (the code is the CPF) and after a Consulta: only those are logged, with the CPF as CodDoc as the INS row has.</summary>
+    <Fact>
+    Public Sub Altera_AposAdicionaEAposConsulta_LogaSoOAlteradoComODocumento()
+        mSubAbreTela()
+        mBase.gSubExecuta(Sub()
+                              mCli.cmdAdiciona.PerformClick()
+                              mCli.txtNomCli.Text = "MU COMERCIO"
+                              mCli.txtCodCli.Text = "52998224725"
+                              mCli.cmdOk.PerformClick()
+                              For Each lcTel As String In {"1933334444", "1933335555"}
+                                  mCli.cmdAltera.PerformClick()
+                                  mCli.txtNumTel.Text = lcTel
+                                  mCli.txtEMail.Text = lcTel & "@mu.com.br"
+                                  mCli.cmdOk.PerformClick()
+                                  mCli.cmdConsulta.PerformClick()
+                                  mCli.txtNomCli.Text = "MU COMERCIO"
+                                  mCli.cmdOk.PerformClick()
+                              Next
+                          End Sub)
+
+        Assert.Empty(mBase.mMensagens)
+        Dim lcLog As String = "SELECT COUNT(*) FROM LogOperacao WHERE CodTab = 'StCliente' AND SeqReg = " & mCli.mnCodCli
+        Assert.Equal(5, CInt(mBase.gFunLeValor(lcLog)))
+        Assert.Equal(1, CInt(mBase.gFunLeValor(lcLog & " AND CodOpr = 'INS' AND CodDoc = '52998224725'")))
+        Assert.Equal(4, CInt(mBase.gFunLeValor(lcLog & " AND CodOpr = 'ALT' AND CodDoc = '52998224725' AND Campo IN ('NumTel', 'Email')")))
+    End Sub
+
     ''' <summary>Excluir, confirmed: the customer and its addresses are deleted and the screen is emptied.</summary>
     <Fact>
     Public Sub Exclui_ConfirmadoApagaOCliente()
