@@ -1,5 +1,5 @@
 ' Stand-in for SQL Server for this project: INSERT, UPDATE and DELETE (with T-SQL's FROM joins,
-' IDENTITY columns, conversions to the column types and AFTER triggers with Inserted/Deleted).
+' positioned DELETE (WHERE CURRENT OF), IDENTITY columns, conversions to the column types and AFTER triggers with Inserted/Deleted).
 Public Module Dml
    Dim Level As Integer
 
@@ -180,7 +180,7 @@ Public Module Dml
       If spec.FromClause Is Nothing Then
          Dim al = If(nt.Alias IsNot Nothing, nt.Alias.Value, nm)
          sc.Srcs.Add(New Src With {.Alia = al, .Table = ti.Name, .Cols = ti.Cols, .Colls = ti.Colls, .Base = True})
-         If spec.WhereClause IsNot Nothing Then whereSql = " WHERE " & tr.Bo(spec.WhereClause.SearchCondition, sc)
+         If spec.WhereClause IsNot Nothing Then whereSql = " WHERE " & If(spec.WhereClause.Cursor Is Nothing, tr.Bo(spec.WhereClause.SearchCondition, sc), "rowid = " & tr.Param(s.CurRowId(spec.WhereClause.Cursor, ti.Name)))
          sql = "DELETE FROM " & tsql & " AS " & Tr.QI(al) & whereSql
       ElseIf found IsNot Nothing Then
          If spec.WhereClause IsNot Nothing Then whereSql = " WHERE " & tr.Bo(spec.WhereClause.SearchCondition, sc)

@@ -27,6 +27,7 @@ End Class
 
 Public Class CursorState
    Public Sel As SelectStatement, Rows As List(Of Object()), Cols As List(Of TType), Pos As Integer
+   Public Table As String, Ids As List(Of Object), At As Integer = -1   ' a cursor over one table: its rows' rowids, the row last fetched
 End Class
 
 Public Class TrigCtx
@@ -446,9 +447,13 @@ Public Class Session
             Cursors(d.Name.Value) = New CursorState With {.Sel = d.CursorDefinition.Select}
          Case TypeOf st Is OpenCursorStatement
             Dim c = Cur(CType(st, CursorStatement))
-            Dim tr As New Tr(Me)
-            Dim q = tr.Qry(c.Sel.QueryExpression, New Scope())
-            Dim lr = Lite.Query(q.Sql, tr.P)
+            Dim tr As New Tr(Me), sc As New Scope()
+            Dim q = tr.Qry(c.Sel.QueryExpression, sc)
+            Dim qs = TryCast(c.Sel.QueryExpression, QuerySpecification)
+            Dim one = qs IsNot Nothing AndAlso qs.UniqueRowFilter <> UniqueRowFilter.Distinct AndAlso qs.GroupByClause Is Nothing AndAlso sc.Srcs.Count = 1 AndAlso sc.Srcs(0).Base
+            Dim lr = Lite.Query(If(one, "SELECT " & Tr.QI(sc.Srcs(0).Alia) & ".rowid, " & q.Sql.Substring(7), q.Sql), tr.P)
+            c.Table = If(one, sc.Srcs(0).Table, Nothing) : c.Ids = If(one, lr.Rows.Select(Function(r) r(0)).ToList(), Nothing) : c.At = -1
+            If one Then lr.Rows = lr.Rows.Select(Function(r) r.Skip(1).ToArray()).ToList() : lr.Names.RemoveAt(0) : lr.Decls.RemoveAt(0)
             Dim rs = MakeResult(q, lr)
             c.Rows = lr.Rows : c.Cols = rs.Cols.Select(Function(x) x.T).ToList() : c.Pos = 0
          Case TypeOf st Is FetchCursorStatement
@@ -462,7 +467,7 @@ Public Class Session
                Case FetchOrientation.Prior : c.Pos -= 2
             End Select
             If c.Pos >= 0 AndAlso c.Pos < c.Rows.Count Then
-               Dim row = c.Rows(c.Pos) : c.Pos += 1
+               Dim row = c.Rows(c.Pos) : c.At = c.Pos : c.Pos += 1
                FetchStatus = 0
                If f.IntoVariables IsNot Nothing AndAlso f.IntoVariables.Count > 0 Then
                   For i = 0 To f.IntoVariables.Count - 1
@@ -475,6 +480,7 @@ Public Class Session
                End If
             Else
                If c.Pos < 0 Then c.Pos = 0 Else c.Pos = c.Rows.Count
+               c.At = -1
                FetchStatus = -1
             End If
          Case TypeOf st Is CloseCursorStatement : Cur(CType(st, CursorStatement)).Rows = Nothing
@@ -519,6 +525,15 @@ Public Class Session
       Dim s As CursorState = Nothing
       If Not Cursors.TryGetValue(c.Cursor.Name.Value, s) Then Throw New SqlErr(16916, "A cursor with the name '" & c.Cursor.Name.Value & "' does not exist.", 16)
       Return s
+   End Function
+
+   ' the rowid of the row of the table that the cursor last fetched (DELETE ... WHERE CURRENT OF)
+   Public Function CurRowId(cu As CursorId, table As String) As Object
+      Dim c As CursorState = Nothing
+      If Not Cursors.TryGetValue(cu.Name.Value, c) Then Throw New SqlErr(16916, "A cursor with the name '" & cu.Name.Value & "' does not exist.", 16)
+      If c.Ids Is Nothing OrElse Not Tr.Eq(c.Table, table) Then Throw New SqlErr(16929, "The cursor is READ ONLY.", 16)
+      If c.Rows Is Nothing OrElse c.At < 0 Then Throw New SqlErr(16930, "The requested row is not in the fetch buffer.", 16)
+      Return c.Ids(c.At)
    End Function
 
    Sub UseDb(name As String)

@@ -112,7 +112,10 @@ Public Class tstNotaVenda
                           End Sub)
     End Sub
 
-    ''' <summary>An item deleted: the totals follow and the save removes it from the database.</summary>
+    ''' <summary>
+    ''' An item of a saved invoice deleted (Altera, delete on item 2, Salvar): the stored items, the
+    ''' header's total and the instalments follow.
+    ''' </summary>
     <Fact>
     Public Sub ExcluiItem_TotaisAcompanham()
         Dim f As frmMatCadNotaVenda = mFunAbreTela()
@@ -122,15 +125,19 @@ Public Class tstNotaVenda
                               mSubDigita(f.txtCodCli, "11444777000161")
                               mSubItem(f, "000001", 1, 100, 0)
                               mSubItem(f, "000002", 1, 50, 0)
-                              Assert.Equal(150D, f.sayVlrTotal.Value)
-                              f.sprItens.CurrentCell = f.sprItens(0, 0)
+                              mSubDigita(f.txtQtdParc, 2D)
+                              f.cmdOk.PerformClick()
+                              f.cmdAltera.PerformClick()
+                              f.sprItens.CurrentCell = f.sprItens(0, 1)
                               f.cmd_delete_item.PerformClick()
-                              Assert.Equal(50D, f.sayVlrTotal.Value)
-                              Assert.Equal(9D, f.txtVlrICMS.Value)
+                              Assert.Equal(100D, f.sayVlrTotal.Value)
                               f.cmdOk.PerformClick()
                           End Sub)
+        Assert.Empty(mBase.mMensagens)
         Dim lnSeq As Integer = mBase.gFunLeValor("SELECT MAX(SeqReg) FROM stMovNotaVda")
-        Assert.Equal("000002:1:50:50", mFunItens(lnSeq))
+        Assert.Equal("000001:1:100:100", mFunItens(lnSeq))
+        Assert.Equal(100D, CDec(mBase.gFunLeValor("SELECT VlrTotal FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
+        Assert.Equal("2:100", mBase.gFunLeValor("SELECT CAST(COUNT(*) AS varchar(5)) + ':' + CAST(CAST(SUM(Valor) AS int) AS varchar(10)) FROM StMovFatura WHERE SeqNot = " & lnSeq))
     End Sub
 
     ''' <summary>Copia: a new invoice with the items of the one shown; the source stays as it was.</summary>
