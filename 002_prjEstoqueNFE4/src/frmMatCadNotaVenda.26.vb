@@ -360,7 +360,7 @@ Partial Public Class frmMatCadNotaVenda
                 sprItens.Item(20, tLinha).Value = Format(.pFCP, "0.00")
             End If
         End With
-        mValorOld = vEditor.Value
+        mValorOld = vEditor.Text
         If vEditor Is txtColQtd Or vEditor Is txtColVlrUnitario Or vEditor Is txtColPerDesc Then mSubRecalculaItem()
         mSubRecalculo(False)
     End Sub

@@ -140,6 +140,32 @@ Public Class tstNotaVenda
         Assert.Equal("2:100", mBase.gFunLeValor("SELECT CAST(COUNT(*) AS varchar(5)) + ':' + CAST(CAST(SUM(Valor) AS int) AS varchar(10)) FROM StMovFatura WHERE SeqNot = " & lnSeq))
     End Sub
 
+    ''' <summary>
+    ''' A saved invoice found by its number: Altera, the window's close box (refused while editing),
+    ''' OK, Cancela, Sair: the screen closes and the program goes on (no error reaches the loop).
+    ''' </summary>
+    <Fact>
+    Public Sub FechaRecusado_Cancela_Sair_FechaATela()
+        Dim f As frmMatCadNotaVenda = mFunAbreTela()
+        Dim lcNota As String = Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = " & mFunNotaGravada(f)))
+        Dim lcErro As Exception = Nothing
+        Dim lcTrata As New Threading.ThreadExceptionEventHandler(Sub(o, e) lcErro = e.Exception)
+        f = mFunAbreTela()
+
+        mBase.gSubExecuta(Sub()
+                              AddHandler Application.ThreadException, lcTrata
+                              mSubProcura(f, lcNota)
+                              f.cmdAltera.PerformClick()
+                              f.Close()
+                              f.cmdCancela.PerformClick()
+                              f.cmdSair.PerformClick()
+                              RemoveHandler Application.ThreadException, lcTrata
+                          End Sub)
+        Assert.Null(lcErro)
+        Assert.True(f.IsDisposed)
+        Assert.Equal({"Esta tela não pode ser fechado enquanto está em edição"}, mBase.mMensagens)
+    End Sub
+
     ''' <summary>Copia: a new invoice with the items of the one shown; the source stays as it was.</summary>
     <Fact>
     Public Sub Copia_NovaNotaEOriginalIntacta()
