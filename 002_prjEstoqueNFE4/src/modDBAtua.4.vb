@@ -42,6 +42,8 @@ Partial Module modDBAtua
     ''' <summary>
     ''' Etapa seguinte a mSubAtualizaDB15 (100824). StMovNotaVdaEvento, criada na etapa 100737, não
     ''' tem a coluna ArqXML em que o XML do evento é gravado e lido (NorreRen modDB e modEnvia.2).
+    ''' 100826: StCadPro.SeqFor, pela qual a importação da NF-e de compra conta os produtos do
+    ''' fornecedor (NorreRen modImpXML).
     ''' </summary>
     Public Sub mSubAtualizaDB16()
         Dim xSql, xVer As String
@@ -53,6 +55,17 @@ Partial Module modDBAtua
         xVer = "100825"
         If gFunPegaParametro("gVersaoDB", "000000") < xVer Then
             xSql = gFunSQLCriaCampo("StMovNotaVdaEvento", "ArqXML", "text NULL")
+            Call ExecutaSQL(xSql)
+
+            xSql = "UPDATE SysParametro SET Valor = @Valor WHERE Parametro = 'gVersaoDB' "
+            Dim vCmd As New SqlClient.SqlCommand(xSql, gdbsys)
+            vCmd.Parameters.AddWithValue("@Valor", xVer)
+            vCmd.ExecuteNonQuery()
+        End If
+
+        xVer = "100826"
+        If gFunPegaParametro("gVersaoDB", "000000") < xVer Then
+            xSql = gFunSQLCriaCampo("StCadPro", "SeqFor", "int NULL")
             Call ExecutaSQL(xSql)
 
             xSql = "UPDATE SysParametro SET Valor = @Valor WHERE Parametro = 'gVersaoDB' "

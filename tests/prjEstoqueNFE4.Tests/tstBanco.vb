@@ -20,8 +20,8 @@ Public Class tstBanco
 
         Assert.True(mBase.gFunEntra("sa", mBase.mSenhaSa))
 
-        ' Last step: mSubAtualizaDB16 (100825).
-        Assert.Equal("100825", mBase.gFunLeValor("SELECT Valor FROM SysParametro WHERE Parametro = 'gVersaoDB'"))
+        ' Last step: mSubAtualizaDB16 (100826).
+        Assert.Equal("100826", mBase.gFunLeValor("SELECT Valor FROM SysParametro WHERE Parametro = 'gVersaoDB'"))
 
         ' Every line of the files loaded; the files renamed so the next login skips them.
         Assert.Equal(IO.File.ReadAllLines(IO.Path.Combine(lcDir, "SysCidades.cs1")).Count(Function(l) l.Trim <> ""), CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM SysMunicipio")))

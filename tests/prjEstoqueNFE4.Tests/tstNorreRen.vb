@@ -210,8 +210,9 @@ Public Class tstNorreRen
 
     ''' <summary>
     ''' DF-e distribution for the company's CNPJ (a second company, the recipient of a note the
-    ''' stand-in holds): the summary filed under Recebido\CNPJ_x, imported as a purchase note, and the
-    ''' last NSU kept; then the single download by access key gets the whole note.
+    ''' stand-in holds, which has confirmed the operation): the summary filed under Recebido\CNPJ_x,
+    ''' it and the whole note imported as one purchase note with no error box, and the last NSU kept;
+    ''' then the single download by access key gets the whole note.
     ''' </summary>
     <Fact>
     Public Sub DistribuicaoDFe_ArquivaNotasEBaixaPorChave()
@@ -221,8 +222,11 @@ Public Class tstNorreRen
         Dim lcChave As String = mFunNotaAutorizada(401, "2")
         Dim lcPasta As String = mFunRegistroNFe(lnSeqDest)
         Dim lcMsg As String = ""
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunTransmiteManifesto(lcChave, 1, "", "35", "55666777000108", "4.00", lcMsg, lnSeqDest)), lcMsg)
+        mBase.mMensagens.Clear()
 
         Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunDistribuicaoNFe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, "4.00", lcMsg, lnSeqDest)), lcMsg)
+        Assert.Empty(mBase.mMensagens)
         Assert.True(IO.File.Exists(IO.Path.Combine(lcPasta, "Recebido", "CNPJ_55666777000108", lcChave & "-nfe-res.xml")))
         Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM stMovNotaCpa WHERE ChaveAcesso = '" & lcChave & "'")))
         Assert.NotNull(mBase.gFunLeValor("SELECT MAX(ultNSU) FROM StDisNFe_NSU WHERE SeqEmp = " & lnSeqDest))

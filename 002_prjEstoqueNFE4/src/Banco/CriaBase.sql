@@ -343,6 +343,7 @@ CREATE TABLE StCadPro (
    Preco_Vend money NULL,
    QtdDec int NULL,
    SeqBdg int NULL,
+   SeqFor int NULL,
    SeqHis int NULL,
    SeqHisCpa int NULL,
    SitTrib varchar(5) NULL,
