@@ -632,7 +632,7 @@ Partial Public Class frmTABNatureza
             End If
 
             If vUF <> "" Then
-                If vAliICMS <> 0 Or vAliFCP <> 0 Or vAliICMSInt <> 0 Or vObservacao <> "" Or vObsCorNot <> "" Then
+                If vAliICMS <> 0 Or vAliFCP <> 0 Or vAliICMSInt <> 0 Or vObservacao <> "" Or vObsCorNot <> "" Or vRedMVA <> 0 Then
                     y = y & "IF EXISTS ("
                     y = y & "              SELECT "
                     y = y & "                 * "

@@ -135,6 +135,34 @@ Public Class tstNatureza
         Assert.Equal(0, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM SysNatOperacao WHERE CodCfo = '510299'")))
     End Sub
 
+    ''' <summary>A state's row with only a reduction of MVA (BA, 5) is saved.</summary>
+    <Fact>
+    Public Sub Adiciona_LinhaDaUFSoComRedMVA_Grava()
+        Dim lcLista As frmTALGenerico = mFunAbreLista()
+        Dim lcNat As frmTABNatureza = Nothing
+        Dim lcEditor As Task = mFunAbreDialogo(Sub() lcLista.cmdAdic.PerformClick(), Function() MyProject.Forms.frmTABNatureza)
+        Dim lnBA As Integer
+
+        mBase.gSubExecuta(Sub()
+                              lcNat = MyProject.Forms.frmTABNatureza
+                              lcNat.txtCodHis.Focus()
+                              lcNat.txtCodHis.Text = "6.403-98"
+                              lcNat.txtDesHis.Text = "Venda ST BA"
+                              lnBA = lcNat.sprCFO.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "BA").Index
+                          End Sub)
+        Dim lcUF As Task = mFunAbreDialogo(Sub() mSubEvento(lcNat.sprCFO, "OnCellClick", lcNat.Column5.Index, lnBA), Function() MyProject.Forms.frmTABNatUF)
+        mBase.gSubExecuta(Sub()
+                              MyProject.Forms.frmTABNatUF.txtRedMVA.Value = 5
+                              MyProject.Forms.frmTABNatUF.cmdOk.PerformClick()
+                          End Sub)
+        Assert.True(lcUF.Wait(10000) AndAlso mBase.gFunEspera(Function() lcNat.cmdOk.CanSelect))
+        mBase.gSubExecuta(Sub() lcNat.cmdOk.PerformClick())
+        Assert.True(lcEditor.Wait(10000))
+
+        Assert.Equal("5.00", mBase.gFunLeValor("SELECT CONVERT(varchar, CONVERT(decimal(9,2), RedMVA)) FROM SysNatEst WHERE CodCfo = '640398' AND UF = 'BA'"))
+        Assert.Empty(mBase.mMensagens)
+    End Sub
+
     ''' <summary>An empty code is refused with the code's message; Cancela then closes without saving.</summary>
     <Fact>
     Public Sub CodigoVazio_Recusado_CancelaFechaSemGravar()
