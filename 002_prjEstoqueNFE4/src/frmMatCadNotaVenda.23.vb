@@ -238,10 +238,10 @@ Partial Public Class frmMatCadNotaVenda
         ' Salvar and Cancela take the places of Altera and Sair.
         cmdAltera.Visible = Not vHab
         cmdSair.Visible = Not vHab
-        For Each vCmd As Control In New Control() {cmdAddPed, cmd_delete_item, cmdRecalc, cmdConsProd, cmdAltCad}
+        For Each vCmd As Control In New Control() {cmdAddPed, cmd_delete_item, cmdRecalc, cmdConsProd, cmdAltCad, cmdGerPag}
             vCmd.Enabled = vHab
         Next
-        For Each vCmd As Control In New Control() {cmdAdiciona, cmdAltera, cmdExcluir, cmdSair, cmdConsulta, cmdAddCopy, cmdImprime, cmdImprimeFat, cmdImprimeFatCodBar, cmdEntEst, cmdGerPag}
+        For Each vCmd As Control In New Control() {cmdAdiciona, cmdAltera, cmdExcluir, cmdSair, cmdConsulta, cmdAddCopy, cmdImprime, cmdImprimeFat, cmdImprimeFatCodBar, cmdEntEst}
             vCmd.Enabled = Not vHab
         Next
 
@@ -541,6 +541,38 @@ Partial Public Class frmMatCadNotaVenda
                 ReDim Preserve mNotaItem_Exp(f + 1)
             End If
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Adições: the import addition of the current item (number, sequence, manufacturer and DI
+    ''' discount) on one row of frmMatCadNotaVenda_ItemDet, its columns named for them; typed
+    ''' there while editing, read-only otherwise.
+    ''' </summary>
+    Private Sub CmdImpAdi_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdImpAdi.Click
+        Dim tLinha As Integer = ITE_Linha()
+        If tLinha < 0 OrElse tLinha > UBound(mNotaItem) OrElse Not mFunItemValido(tLinha) Then Exit Sub
+        Dim vDet As New frmMatCadNotaVenda_ItemDet
+        Dim vGrid As DataGridView = vDet.GridImp
+
+        vDet.TabPage1.Text = CmdImpAdi.Text
+        vDet.Text = "Item " & Trim(tLinha + 1) & " - " & sprItens.Item(1, tLinha).Value
+        vDet.Column1.HeaderText = "Adição" : vDet.Column1.MaxInputLength = 3
+        vDet.Column2.HeaderText = "Sequência" : vDet.Column2.MaxInputLength = 3
+        vDet.Column3.HeaderText = "Fabricante" : vDet.Column3.MaxInputLength = 60
+        vDet.Column4.HeaderText = "Desconto"
+        vGrid.Rows.Add(mNotaItem(tLinha).ImpNumAdi, mNotaItem(tLinha).ImpNumSeq, mNotaItem(tLinha).ImpCodFab, mNotaItem(tLinha).ImpDesDI)
+        vGrid.ReadOnly = Not mHabEdi
+        vGrid.AllowUserToAddRows = False
+        vDet.ShowDialog()
+
+        vGrid.EndEdit()
+        If mHabEdi Then
+            mNotaItem(tLinha).ImpNumAdi = Trim(vGrid(0, 0).Value & "")
+            mNotaItem(tLinha).ImpNumSeq = Trim(vGrid(1, 0).Value & "")
+            mNotaItem(tLinha).ImpCodFab = Trim(vGrid(2, 0).Value & "")
+            mNotaItem(tLinha).ImpDesDI = mFunNum(vGrid(3, 0).Value)
+        End If
+        vDet.Dispose()
     End Sub
 
     ''' <summary>

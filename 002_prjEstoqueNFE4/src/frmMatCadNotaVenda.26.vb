@@ -7,10 +7,14 @@ Partial Public Class frmMatCadNotaVenda
 #Region " Comandos "
 
     ''' <summary>
-    ''' New invoice: a blank screen in edit mode with an entry row for the first item.
+    ''' New invoice: a blank screen in edit mode with an entry row for the first item, in the
+    ''' company's series (the save stores it with the invoice and in SysEmpresa again).
     ''' </summary>
     Private Sub cmdAdiciona_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAdiciona.Click
         mSubLimpaTela()
+        Dim cmd As New SqlCommand("SELECT CodSerie FROM SysEmpresa WHERE SeqReg = @SeqReg", gdbsys)
+        cmd.Parameters.AddWithValue("@SeqReg", mnSeqEmp)
+        txtCodSerie.Text = Trim(cmd.ExecuteScalar() & "")
         mAddRec = True
         mSubHabilitaEdicao(True)
         cboTipoEmissao.Enabled = True
@@ -620,10 +624,12 @@ Partial Public Class frmMatCadNotaVenda
     End Sub
 
     ''' <summary>
-    ''' The number of instalments: that many rows, the amount spread over them.
+    ''' The number of instalments, or Fatura: that many rows, the amount billed spread over them,
+    ''' on the Faturamento tab.
     ''' </summary>
-    Private Sub txtQtdParc_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtQtdParc.ValueChanged
+    Private Sub txtQtdParc_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtQtdParc.ValueChanged, cmdGerPag.Click
         If Not mHabEdi Or txtQtdParc.Tag = "NaoProcura" Or txtQtdParc.Value < 1 Then Exit Sub
+        tabExtNFe.SelectedTab = tab_ext_pagto
         sprFatura.Rows.Clear()
         For i As Integer = 1 To txtQtdParc.Value
             sprFatura.Rows.Add("", "", "", "")

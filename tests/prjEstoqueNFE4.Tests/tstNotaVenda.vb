@@ -354,4 +354,89 @@ Public Class tstNotaVenda
         Return String.Join("|", lcItens)
     End Function
 
+    ''' <summary>A new invoice is in the company's series (1) and stored with it; the company keeps it.</summary>
+    <Fact>
+    Public Sub NovaNota_SerieDaEmpresa()
+        Dim f As frmMatCadNotaVenda = mFunAbreTela()
+        mBase.gSubGrava("UPDATE SysEmpresa SET CodSerie = '1'")
+        Dim lnSeq As Integer = mFunNotaGravada(f)
+
+        Assert.Equal("1", Trim(mBase.gFunLeValor("SELECT CodSerie FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
+        Assert.Equal("1", Trim(mBase.gFunLeValor("SELECT CodSerie FROM SysEmpresa")))
+    End Sub
+
+    ''' <summary>
+    ''' Adições: the import addition typed for an item is saved with it and shown again (read-only)
+    ''' when the invoice is found again.
+    ''' </summary>
+    <Fact>
+    Public Sub Adicoes_DoItem_GravadasEMostradas()
+        Dim f As frmMatCadNotaVenda = mFunAbreTela()
+        Dim lnSeq As Integer
+
+        mBase.gSubExecuta(Sub()
+                              f.cmdAdiciona.PerformClick()
+                              mSubDigita(f.txtCodCli, "11444777000161")
+                              mSubItem(f, "000001", 1, 100, 0)
+                              mSubClicaCelula(f, 1, 0)
+                              Assert.Equal("|||0", mFunAdicoes(f, {"001", "002", "Fabrica Exterior", "5.5"}))
+                          End Sub)
+        ' The screen is enabled again by the program's Idle handler after the dialog.
+        Assert.True(mBase.gFunEspera(Function() f.cmdOk.CanSelect))
+        mBase.gSubExecuta(Sub() f.cmdOk.PerformClick())
+        Assert.Empty(mBase.mMensagens)
+        lnSeq = mBase.gFunLeValor("SELECT MAX(SeqReg) FROM stMovNotaVda")
+        Assert.Equal("001|002|Fabrica Exterior|5.5", mBase.gFunLeValor("SELECT I.ImpNumAdi + '|' + I.ImpNumSeq + '|' + I.ImpCodFab + '|' + CAST(CAST(I.ImpDesDI AS float) AS varchar(10)) FROM stMovItemVda I JOIN stMovNotaVda N ON N.CodMov = I.CodMov WHERE N.SeqReg = " & lnSeq))
+
+        mBase.gSubExecuta(Sub()
+                              mSubProcura(f, Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = " & lnSeq)))
+                              mSubClicaCelula(f, 1, 0)
+                              Assert.Equal("001|002|Fabrica Exterior|5.5000 (somente leitura)", mFunAdicoes(f, Nothing))
+                          End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Fatura, after an instalment's value was typed by hand: the three instalments made again
+    ''' from the amount billed, on the Faturamento tab, and saved so.
+    ''' </summary>
+    <Fact>
+    Public Sub Fatura_RefazAsParcelas_EGrava()
+        Dim f As frmMatCadNotaVenda = mFunAbreTela()
+
+        mBase.gSubExecuta(Sub()
+                              f.cmdAdiciona.PerformClick()
+                              mSubDigita(f.txtCodCli, "11444777000161")
+                              mSubItem(f, "000001", 1, 100, 0)
+                              mSubDigita(f.txtQtdParc, 3D)
+                              mSubDigita(f.txtVlrChq, 50D)
+                              f.cmdGerPag.PerformClick()
+                              Assert.Same(f.tab_ext_pagto, f.tabExtNFe.SelectedTab)
+                              Assert.Equal("33.34|33.33|33.33", String.Join("|", f.sprFatura.Rows.Cast(Of DataGridViewRow).Select(Function(r) CDec(r.Cells(4).Value).ToString("0.00"))))
+                              f.cmdOk.PerformClick()
+                          End Sub)
+        Assert.Empty(mBase.mMensagens)
+        Assert.Equal("3:100", mBase.gFunLeValor("SELECT CAST(COUNT(*) AS varchar(5)) + ':' + CAST(CAST(SUM(Valor) AS float) AS varchar(10)) FROM StMovFatura WHERE SeqNot = (SELECT MAX(SeqReg) FROM stMovNotaVda)"))
+    End Sub
+
+    ''' <summary>
+    ''' Adições pressed on the Importação tab: what its dialog shows (and whether read-only), vValores typed there when
+    ''' given, then Sair.
+    ''' </summary>
+    Private Function mFunAdicoes(ByVal f As frmMatCadNotaVenda, ByVal vValores() As String) As String
+        Dim lcLido As String = ""
+        f.BeginInvoke(Sub()
+                          Dim lcDet As frmMatCadNotaVenda_ItemDet = Application.OpenForms.OfType(Of frmMatCadNotaVenda_ItemDet).LastOrDefault()
+                          If lcDet Is Nothing Then Return
+                          Dim lcLinha As DataGridViewRow = lcDet.GridImp.Rows(0)
+                          lcLido = String.Join("|", lcLinha.Cells.Cast(Of DataGridViewCell).Select(Function(c) Trim(c.Value & ""))) & If(lcDet.GridImp.ReadOnly, " (somente leitura)", "")
+                          For lnI As Integer = 0 To If(vValores Is Nothing, -1, 3)
+                              lcLinha.Cells(lnI).Value = vValores(lnI)
+                          Next
+                          lcDet.cmdSair.PerformClick()
+                      End Sub)
+        f.tabExtNFe.SelectedTab = f.tab_ext_importa
+        f.CmdImpAdi.PerformClick()
+        Return lcLido
+    End Function
+
 End Class
