@@ -2,6 +2,8 @@
 # - the company's signing certificate: when Mono's CurrentUser\My store has none for NFE_CNPJ (default 11222333000181,
 #   the CNPJ to give the company in Tabelas → Cadastra Empresa), a self-signed test certificate "CN=EMPRESA TESTE:<CNPJ>"
 #   is made with openssl and put there with its private key; NFE_CERT is its serial (the library's `cert` setting);
+#   one that Mono sees without its private key (it happens to a fresh key now and then, though certmgr says it imported
+#   it) is taken out of the store and a new one made;
 # - the e-mail server: Debian's aiosmtpd on 127.0.0.1:SMTP_PORT keeps each message it receives in the Maildir SMTP_DIR
 #   (SMTPPID is its process when started here);
 # - nfe_registro <exe folder> <NF-e folder>: writes the NF-e settings of company 1 that are missing (the addresses of this
@@ -16,8 +18,17 @@ nfe_serie() {
   done
   return 0
 }
+# True when Mono gives the certificate NFE_CERT its private key; else it is taken out of the store
+nfe_chave() {
+  csharp 2>/dev/null <<EOF
+using System.Security.Cryptography.X509Certificates;
+var s = new X509Store("My"); s.Open(OpenFlags.ReadWrite);
+foreach (var c in s.Certificates.Find(X509FindType.FindBySerialNumber, "$NFE_CERT", false)) { print(c.HasPrivateKey); if (!c.HasPrivateKey) s.Remove(c); }
+EOF
+}
 NFE_CERT=$(nfe_serie)
-if [ -z "$NFE_CERT" ]; then
+for nfe_vez in 1 2 3 4 5; do
+  [ -n "$NFE_CERT" ] && [ "$(nfe_chave)" = True ] && break
   T=$(mktemp -d)
   openssl req -x509 -newkey rsa:2048 -nodes -keyout $T/k.pem -out $T/c.pem -days 3650 -set_serial $(( (RANDOM % 120 + 1) * 16777216 + RANDOM * 256 + RANDOM % 256 )) \
     -subj "/C=BR/O=Teste/CN=EMPRESA TESTE:$NFE_CNPJ" 2>/dev/null
@@ -27,7 +38,7 @@ if [ -z "$NFE_CERT" ]; then
   certmgr -importKey -c -p nfe My $T/c.pfx >/dev/null && certmgr -add -c My $T/c.cer >/dev/null
   rm -rf $T
   NFE_CERT=$(nfe_serie)
-fi
+done
 export NFE_CNPJ NFE_CERT
 SMTP_PORT=${SMTP_PORT:-$(python3 -c 'import socket;s=socket.socket();s.bind(("127.0.0.1",0));print(s.getsockname()[1])')}
 SMTP_DIR=${SMTP_DIR:-$(mktemp -d)}
