@@ -63,6 +63,9 @@ Public Class clsBaseTeste
             If IO.File.Exists(lcCarregado) And Not IO.File.Exists(IO.Path.Combine(lcDir, lcArq)) Then IO.File.Move(lcCarregado, IO.Path.Combine(lcDir, lcArq))
         Next
 
+        ' Mono's file dialogs open in the folder they showed last, kept in ~/.mono/mwf_config (LastFolder) from
+        ' an earlier run; when it is gone they show a Desktop folder that refuses a typed full path: the program folder here.
+        GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig").GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", lcDir})
         mThread = New Thread(Sub()
                                  mTela = New Control
                                  mTela.CreateControl()

@@ -7,7 +7,7 @@ Imports System.Threading.Tasks
 ''' invoice screen's print buttons.
 ''' </summary>
 Public Class tstRelatorio
-    Implements IClassFixture(Of clsBaseTeste)
+    Implements IClassFixture(Of clsBaseTeste), IDisposable
 
     Private mBase As clsBaseTeste
 
@@ -91,8 +91,6 @@ Public Class tstRelatorio
                               lcSalvar.PerformClick()
                           End Sub)
         Assert.True(lcTarefa.Wait(30000))
-        ' The hidden period dialog is let go here (its finalizer at the process's end would lay out a disposed font).
-        mBase.gSubExecuta(Sub() prjEstoqueNFE4.My.MyProject.Forms.frmGENPeriodo.Dispose())
         Assert.Equal({"Exportação efetuada com sucesso"}, mBase.mMensagens)
 
         Dim lcLinhas() As String = IO.File.ReadAllText(lcArq).Split({vbCrLf}, StringSplitOptions.None)
@@ -253,6 +251,27 @@ Public Class tstRelatorio
         Finally
             IO.File.Delete(lcLayout)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The modal windows a test left open when a step failed (a file dialog, the screen that showed
+    ''' it): closed here, the innermost first, until each has ended its loop; then they and the
+    ''' period dialog (a default instance that ends hidden) are let go while their owners live, not
+    ''' later by Mono's finalizer.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dim lcFechados As New List(Of Form)
+        mBase.gFunEspera(Function()
+                             Dim lcForm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal)
+                             If lcForm Is Nothing Then Return True
+                             lcForm.Close()
+                             If Not lcFechados.Contains(lcForm) Then lcFechados.Add(lcForm)
+                             Return False
+                         End Function)
+        mBase.gSubExecuta(Sub()
+                              lcFechados.ForEach(Sub(f) f.Dispose())
+                              prjEstoqueNFE4.My.MyProject.Forms.frmGENPeriodo.Dispose()
+                          End Sub)
     End Sub
 
     Private Function mFunChave(ByVal vCNPJ As String, ByVal vNumero As String) As String
