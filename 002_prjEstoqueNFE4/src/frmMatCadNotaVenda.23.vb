@@ -228,7 +228,7 @@ Partial Public Class frmMatCadNotaVenda
     ''' are open, OK and Cancela are shown and the other commands are off, the line editors follow
     ''' the grids and the search box is locked. The customer tabs (cmdAltCad), the tax totals
     ''' (complementary invoices), the total (cmd_edit_saytotal) and the invoice number
-    ''' (double click) keep their own switches.
+    ''' (double click) keep their own switches; the NF-e commands (Cancela too) follow the note's state.
     ''' </summary>
     Private Sub mSubHabilitaEdicao(ByVal vHab As Boolean)
         mHabEdi = vHab
@@ -241,7 +241,7 @@ Partial Public Class frmMatCadNotaVenda
         For Each vCmd As Control In New Control() {cmdAddPed, cmd_delete_item, cmdRecalc, cmdConsProd, cmdAltCad, cmdGerPag}
             vCmd.Enabled = vHab
         Next
-        For Each vCmd As Control In New Control() {cmdAdiciona, cmdAltera, cmdExcluir, cmdSair, cmdConsulta, cmdAddCopy, cmdImprime, cmdImprimeFat, cmdImprimeFatCodBar, cmdEntEst}
+        For Each vCmd As Control In New Control() {cmdAdiciona, cmdAltera, cmdSair, cmdConsulta, cmdAddCopy, cmdImprime, cmdImprimeFat, cmdImprimeFatCodBar, cmdEntEst}
             vCmd.Enabled = Not vHab
         Next
 
