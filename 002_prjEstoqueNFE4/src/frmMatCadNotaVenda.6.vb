@@ -73,6 +73,13 @@ Partial Public Class frmMatCadNotaVenda
         End If
 
     End Sub
+    ''' <summary>
+    ''' A close validates only the box being left (the form's Validate), not every box: each box's
+    ''' Validating compares its own value with mValorOld, which holds the value of the box entered last.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return Validate()
+    End Function
     Private Sub frmMatCadNotaVenda_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         ' Clears the shared state that Validating handlers compare against, so the next opening

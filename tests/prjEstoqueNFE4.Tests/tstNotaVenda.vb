@@ -166,6 +166,42 @@ Public Class tstNotaVenda
         Assert.Equal({"Esta tela não pode ser fechado enquanto está em edição"}, mBase.mMensagens)
     End Sub
 
+    ''' <summary>
+    ''' Issue 28: the Frete box entered, then Sair; Adiciona, the Qtde of the first row entered, X
+    ''' (refused), the customer box entered, X (refused), Cancela, Sair. A close validates only the
+    ''' box being left, not every box against the value of the one entered last: no error, the form closed.
+    ''' </summary>
+    <Fact>
+    Public Sub Fecha_AposCaixaNumericaOuDeTexto_SemValidarAsOutras()
+        Dim f As frmMatCadNotaVenda = mFunAbreTela()
+        Dim lcErro As Exception = Nothing
+        Dim lcTrata As New Threading.ThreadExceptionEventHandler(Sub(o, e) lcErro = e.Exception)
+        mBase.gSubExecuta(Sub()
+                              AddHandler Application.ThreadException, lcTrata
+                              mSubEvento(f.txtVlrFrete, "OnEnter", EventArgs.Empty)
+                              mSubEvento(f.txtVlrFrete, "OnGotFocus", EventArgs.Empty)
+                              f.cmdSair.PerformClick()
+                          End Sub)
+        Assert.True(f.IsDisposed)
+
+        f = mFunAbreTela()
+        mBase.gSubExecuta(Sub()
+                              f.cmdAdiciona.PerformClick()
+                              mSubEvento(f.txtColQtd, "OnEnter", EventArgs.Empty)
+                              mSubEvento(f.txtColQtd, "OnGotFocus", EventArgs.Empty)
+                              f.Close()
+                              mSubEvento(f.txtCodCli, "OnEnter", EventArgs.Empty)
+                              mSubEvento(f.txtCodCli, "OnGotFocus", EventArgs.Empty)
+                              f.Close()
+                              f.cmdCancela.PerformClick()
+                              f.cmdSair.PerformClick()
+                              RemoveHandler Application.ThreadException, lcTrata
+                          End Sub)
+        Assert.Null(lcErro)
+        Assert.True(f.IsDisposed)
+        Assert.Equal(Enumerable.Repeat("Esta tela não pode ser fechado enquanto está em edição", 2), mBase.mMensagens)
+    End Sub
+
     ''' <summary>Copia: a new invoice with the items of the one shown; the source stays as it was.</summary>
     <Fact>
     Public Sub Copia_NovaNotaEOriginalIntacta()
