@@ -364,7 +364,7 @@ Partial Public Class frmMatCadNotaVenda
                 sprItens.Item(20, tLinha).Value = Format(.pFCP, "0.00")
             End If
         End With
-        mValorOld = vEditor.Text
+        mValorOld = vEditor.Value
         If vEditor Is txtColQtd Or vEditor Is txtColVlrUnitario Or vEditor Is txtColPerDesc Then mSubRecalculaItem()
         mSubRecalculo(False)
     End Sub
