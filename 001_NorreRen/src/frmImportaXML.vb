@@ -78,8 +78,8 @@ Public Class frmImportaXML
                 Dim cNF As String = ""
                 Dim cEmi As String = ""
                 Dim cCli As String = ""
-                Dim nVlrProd As Single = 0
-                Dim nVlrNota As Single = 0
+                Dim nVlrProd As Double = 0
+                Dim nVlrNota As Double = 0
                 Dim cNFCod As String = ""
                 Dim cIDNfe As String = ""
                 Dim cVerNfe As String = ""
@@ -766,10 +766,10 @@ Public Class frmImportaXML
         Select Case e.Severity
             Case Schema.XmlSeverityType.Error
                 mbErrCen = True
-                msErroStrCen = "Error: {0}" & e.Message
+                msErroStrCen = "Error: " & e.Message
             Case Schema.XmlSeverityType.Warning
                 mbErrCen = True
-                msErroStrCen = "Warning {0}:" & e.Message
+                msErroStrCen = "Warning: " & e.Message
         End Select
 
     End Sub
