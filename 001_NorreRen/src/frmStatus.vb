@@ -12,6 +12,7 @@ Public Class frmStatus
         Dim b As System.Drawing.Brush = New System.Drawing.Drawing2D.LinearGradientBrush(rect, Color.FromArgb(233, 238, 245), Color.FromArgb(201, 214, 231), System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         ' The transparent exit button lets this gradient show through.
         e.Graphics.FillRectangle(b, rect)
+        b.Dispose()
     End Sub
 
     Private Sub frmStatus_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
