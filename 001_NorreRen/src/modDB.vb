@@ -253,7 +253,7 @@ Public Module modDB
         Dim vCommand As SqlCommand = Nothing     'Cria um objeto "Command"
 
         Try
-            vQuery = New SqlDataAdapter(vSQL, gDbSys)
+            vQuery = New SqlDataAdapter(vSQL, vDbSys)
         Catch EExc As SqlClient.SqlException
             ShowErrors(EExc)
             gSubOpenDataAdapter = False
@@ -398,12 +398,13 @@ Public Module modDB
         Else
             ' The UserID column returned by sp_helpuser for this name becomes gnSeqUsu.
             CmdSql = "sp_helpuser '" & gFunTrataAspa(gsUserId) & "'"
+            gnSeqUsu = -1
             If gSubOpenDynaset(gDbSys, CmdSql, vQuery) Then
                 If vQuery.Read Then
                     gnSeqUsu = vQuery.Item("UserID")
                 End If
+                vQuery.Close()
             End If
-            vQuery.Close()
         End If
 
         gMachineName = System.Environment.MachineName
@@ -621,7 +622,9 @@ Public Module modDB
             ' A missing parameter is written to SysParametro with the default value and an empty
             ' third column, and the default is returned. gParametro itself is not changed, so the
             ' new row is seen only after gSubCargaParametro runs again.
-            vInsert = "INSERT INTO SysParametro " & _
+            vInsert = "IF NOT EXISTS (SELECT * FROM SysParametro WHERE Parametro = '" & _
+                gFunTrataAspa(Trim(vPalavra)) & "') " & _
+                "INSERT INTO SysParametro " & _
                 "VALUES ('" & gFunTrataAspa(Trim(vPalavra)) & "','" & _
                 gFunTrataAspa(Trim(vDefault)) & "','')"
             gSubExecutaSQL(gDbSys, vInsert, True)
@@ -1113,20 +1116,23 @@ Public Module modDB
         SmtGrava.CommandText = SqlText
         SmtGrava.Connection = vConnect
 
-        ' ExecuteScalar returns Nothing when no row matches, and then no file is created.
-        obj = SmtGrava.ExecuteScalar
-        vBuffer = DirectCast(obj, String)
+        Try
+            ' ExecuteScalar returns Nothing when no row matches, and then no file is created.
+            obj = SmtGrava.ExecuteScalar
+            vBuffer = TryCast(obj, String)
 
-        If Not vBuffer Is Nothing Then
-            ' File.CreateText writes UTF-8.
-            Dim objWriter As StreamWriter = File.CreateText(vNomArq)
-            objWriter.Write(vBuffer)
-            objWriter.Close()
-        End If
+            If Not vBuffer Is Nothing Then
+                ' File.CreateText writes UTF-8.
+                Dim objWriter As StreamWriter = File.CreateText(vNomArq)
+                objWriter.Write(vBuffer)
+                objWriter.Close()
+            End If
+        Finally
+            vConnect.Close()
+        End Try
 
         SmtGrava = Nothing
         vBuffer = Nothing
-        vConnect.Close()
 
     End Sub
 
