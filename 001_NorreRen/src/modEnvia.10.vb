@@ -284,6 +284,7 @@ Partial Public Class modEnvia
                 ' this company is cleared before returning False.
                 If msgCert <> "" Then
                     gFunGravaRegistro("cert", "", gnSeqEmp)
+                    gDbSys.Close()
                     vRetorno = False
                     vMsgErro = "Erro na assinatura eletronica: " & msgCert
                     vMsgErro = gFunMsgErro(vMsgErro, mnTipAmb, vVerPro)
@@ -309,6 +310,12 @@ Partial Public Class modEnvia
                     wsw.Write(oAsinaNFe.XMLStringAssinado)
                     wsw.Write("</envEvento>")
                     wsw.Close()
+                Else
+                    gDbSys.Close()
+                    vRetorno = False
+                    vMsgErro = "Erro na assinatura eletronica: " & Trim(sResultado)
+                    vMsgErro = gFunMsgErro(vMsgErro, mnTipAmb, vVerPro)
+                    Exit Function
                 End If
 
                 xmlSchemaCanc = "schemas\Evento_Canc_PL\envEventoCancNFe_v1.00.xsd"
@@ -316,6 +323,7 @@ Partial Public Class modEnvia
                 ' The schema path is relative to the application folder. The module field
                 ' msErroStrCen supplies the detail text for the message.
                 If mFunValidaXML(sPath & "\Temporario\" & arquivoRet, sPathAplicacao & "\" & xmlSchemaCanc) = False Then
+                    gDbSys.Close()
                     vRetorno = False
                     vMsgErro = "Erro na validação do XML (" & xmlSchemaCanc & "): " & msErroStrCen
                     vMsgErro = gFunMsgErro(vMsgErro, mnTipAmb, vVerPro)
@@ -447,7 +455,8 @@ Partial Public Class modEnvia
 
                             mSubGravaXMLNFEvento(vSeqRegEvento, sPath & "\Autorizados\" & arquivoCancRet)
 
-                            gFunConsultaNFE(vServer, vDataBase, vLogin, vSenha, vSeqReg, vVerPro, "1", vMsgErro, 1, 0)
+                            Dim vMsgConsulta As String = ""
+                            gFunConsultaNFE(vServer, vDataBase, vLogin, vSenha, vSeqReg, vVerPro, "1", vMsgConsulta, vSeqEmp, vSeqEmp_loja)
 
                             xmlSchemaCanc = "schemas\Evento_Canc_PL\procEventoCancNFe_v1.00.xsd"
 
