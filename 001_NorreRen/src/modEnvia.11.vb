@@ -192,7 +192,8 @@ Partial Public Class modEnvia
         cSQL = cSQL & "   LEFT JOIN SysEstado C "
         cSQL = cSQL & "      ON C.UF = B.EndUFE "
         cSQL = cSQL & "WHERE "
-        cSQL = cSQL & "   Eve.SeqRegPed = " & Trim(vSeqRegPed) & " "
+        cSQL = cSQL & "   Eve.SeqRegPed = " & Trim(vSeqRegPed) & " AND "
+        cSQL = cSQL & "   Eve.descEvento = 'Cancelamento' "
 
         ' If this query cannot be opened, the function returns False and leaves vMsgErro
         ' unchanged.
@@ -349,6 +350,11 @@ Partial Public Class modEnvia
                             objFileStream.Write("</envEvento>")
                             objFileStream.Close()
 
+                        Else
+                            gFunCancelaNFCe = False
+                            vMsgErro = "Erro na assinatura eletronica: " & CStr(r)
+                            gDbSys.Close()
+                            Exit Function
                         End If
 
                         sArqEec = "schemas\Evento_Canc_PL\envEventoCancNFe_v1.00.xsd"
@@ -405,7 +411,8 @@ Partial Public Class modEnvia
                                 cSQL = cSQL & "   cStat   = '" & gFunTrataAspa(cStatRetEnv) & "', "
                                 cSQL = cSQL & "   xMotivo = '" & gFunTrataAspa(xMotRetEnv) & "' "
                                 cSQL = cSQL & "WHERE "
-                                cSQL = cSQL & "   SeqRegPed = " & Trim(vSeqRegPed) & " "
+                                cSQL = cSQL & "   SeqRegPed = " & Trim(vSeqRegPed) & " AND "
+                                cSQL = cSQL & "   descEvento = 'Cancelamento' "
 
                                 If Not gSubExecutaSQL(gDbSys, cSQL, True) Then
                                     gDbSys.Close()
@@ -420,8 +427,8 @@ Partial Public Class modEnvia
                                 If cStatRetEnv = "128" Or cStatRetEnv = "135" Or cStatRetEnv = "136" Or cStatRetEnv = "155" Then
                                     nProt = xmlRet.GetElementsByTagName("nProt").Item(0).InnerText
                                     ' Date and time are parsed separately from dhRegEvento and
-                                    ' joined as "yyyyMMdd hh:mm.ss" for the database column.
-                                    sDhEvento = Format(DateValue(xmlRet.GetElementsByTagName("dhRegEvento").Item(0).InnerText), "yyyyMMdd") & " " & Format(TimeValue(xmlRet.GetElementsByTagName("dhRegEvento").Item(0).InnerText), "hh:mm.ss")
+                                    ' joined as "yyyyMMdd HH:mm.ss" for the database column.
+                                    sDhEvento = Format(DateValue(xmlRet.GetElementsByTagName("dhRegEvento").Item(0).InnerText), "yyyyMMdd") & " " & Format(TimeValue(xmlRet.GetElementsByTagName("dhRegEvento").Item(0).InnerText), "HH:mm.ss")
 
                                     cSQL = ""
                                     cSQL = cSQL & "UPDATE StMovPedVenda_Evento "
@@ -429,7 +436,7 @@ Partial Public Class modEnvia
                                     cSQL = cSQL & "   nProt       = '" & gFunTrataAspa(nProt) & "', "
                                     cSQL = cSQL & "   dhRegEvento = '" & sDhEvento & "', "
                                     cSQL = cSQL & "   FlaOK       = 1 "
-                                    cSQL = cSQL & "WHERE SeqRegPed = " & Trim(vSeqRegPed) & " "
+                                    cSQL = cSQL & "WHERE SeqRegPed = " & Trim(vSeqRegPed) & " AND descEvento = 'Cancelamento' "
 
                                     If Not gSubExecutaSQL(gDbSys, cSQL, True) Then
                                         gDbSys.Close()
@@ -490,7 +497,8 @@ Partial Public Class modEnvia
                                     cSQL = cSQL & "SET "
                                     cSQL = cSQL & "   FlaOK   = 1 "
                                     cSQL = cSQL & "WHERE "
-                                    cSQL = cSQL & "   SeqRegPed = " & Trim(vSeqRegPed) & " "
+                                    cSQL = cSQL & "   SeqRegPed = " & Trim(vSeqRegPed) & " AND "
+                                    cSQL = cSQL & "   descEvento = 'Cancelamento' "
 
                                     If Not gSubExecutaSQL(gDbSys, cSQL, True) Then
                                         gDbSys.Close()
