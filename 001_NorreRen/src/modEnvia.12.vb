@@ -360,6 +360,7 @@ Partial Public Class modEnvia
          mstrSQL = mstrSQL & "   ITE.QTDE > 0 "
 
 
+         Try
          If gSubOpenDynaset(gDbSys, mstrSQL, mDbDynaset) Then
             ' K numbers the det elements from 1 in the order the items are read.
             K = 1
@@ -413,6 +414,7 @@ Partial Public Class modEnvia
                      mDbDynaset.Close()
                      gDbSys.Close()
                      mConnectSys.Close()
+                     objWriterXML.Close()
                      Exit Function
                   End If
                   mDbDynIcms.Close()
@@ -486,9 +488,9 @@ Partial Public Class modEnvia
 
                'Elemento TAG que informa o valor unitário da mercadoria.
                objWriterXML.WriteStartElement("vUnCom")
-               ' The unit value is rounded to 2 decimals. A total of 10.00 over a quantity of 3 is
+               ' The unit value is cut to 2 decimals, never rounded up. A total of 10.00 over a quantity of 3 is
                ' written as "3.33".
-               objWriterXML.WriteString(gFunStrSubstitui(Format(gFunMostra(mDbDynaset, "VlrUnit", 0), "0.00"), ",", "."))
+               objWriterXML.WriteString(gFunStrSubstitui(Format(Int(gFunMostra(mDbDynaset, "VlrUnit", 0) * 100) / 100, "0.00"), ",", "."))
                objWriterXML.WriteEndElement()
 
                objWriterXML.WriteStartElement("indRegra")
@@ -641,6 +643,9 @@ Partial Public Class modEnvia
             Loop
             mDbDynaset.Close()
          End If
+         Finally
+            mConnectSys.Close()
+         End Try
 
          '-----------------------------------------------------------
          'INICIO DO FECHAMENTO DO PEDIDO DE VENDA.
