@@ -541,6 +541,11 @@ Partial Public Class modEnvia
                 vErro = "Erro Impressão:" & ex.Message
                 vMsgErro = vErro
                 PRT_ImprimeCFe = False
+            Finally
+                If RdoSql IsNot Nothing AndAlso Not RdoSql.IsClosed Then
+                    RdoSql.Close()
+                End If
+                SQLCnt.Close()
             End Try
         End Function
 
