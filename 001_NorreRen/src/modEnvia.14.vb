@@ -259,12 +259,13 @@ Partial Public Class modEnvia
         Dim mFunDbSys As New SqlClient.SqlConnection
 
         Try
-            ' If this connection fails the method returns with gDbSys still open and the return
+            ' If this connection fails the method closes gDbSys and returns with the return
             ' value left at False.
             mFunDbSys = New SqlClient.SqlConnection(gConnectSys)
             mFunDbSys.Open()
         Catch errConn As Exception
             vMsgErro = errConn.Message
+            gDbSys.Close()
             Exit Function
         End Try
 
@@ -281,6 +282,7 @@ Partial Public Class modEnvia
             If mDynacase.Read Then
                 If gFunMostra(mDynacase, "vnProt", "") <> "" Then
                     mDynacase.Close()
+                    mFunDbSys.Close()
                     gDbSys.Close()
                     gFunTransmiteNFCe = True
                     If vFlaCompleto = False Then
@@ -303,6 +305,7 @@ Partial Public Class modEnvia
 
             If vcont_xJust = "" Then
                 mDynacase.Close()
+                mFunDbSys.Close()
                 gDbSys.Close()
                 gFunTransmiteNFCe = False
                 vMsgErro = "Deve-se colocar a justificativa em contigência"
@@ -314,6 +317,7 @@ Partial Public Class modEnvia
             ' range aborts the call before any number is given out.
             If Len(vcont_xJust) < 15 Then
                 mDynacase.Close()
+                mFunDbSys.Close()
                 gDbSys.Close()
                 gFunTransmiteNFCe = False
                 vMsgErro = "Deve-se ter no mínimo 15 caracteres"
@@ -323,6 +327,7 @@ Partial Public Class modEnvia
 
             If Len(vcont_xJust) > 256 Then
                 mDynacase.Close()
+                mFunDbSys.Close()
                 gDbSys.Close()
                 gFunTransmiteNFCe = False
                 vMsgErro = "Deve-se ter no máximo 256 caracteres"
@@ -337,8 +342,10 @@ Partial Public Class modEnvia
                 If gSubOpenDynaset(gDbSys, mSqlStr, mDynacase) Then
                     If mDynacase.Read Then
                         vcont_dhCont = Format(gFunMostra(mDynacase, "DtaCont", ""), "yyyy-MM-ddTHH:mm:sszzz")
+                        mDynacase.Close()
                     Else
                         mDynacase.Close()
+                        mFunDbSys.Close()
                         gDbSys.Close()
                         gFunTransmiteNFCe = False
                         vMsgErro = "Erro ao pegar a data de contigência"
@@ -346,6 +353,7 @@ Partial Public Class modEnvia
                         Exit Function
                     End If
                 Else
+                    mFunDbSys.Close()
                     gDbSys.Close()
                     gFunTransmiteNFCe = False
                     vMsgErro = "Erro ao pegar a data de contigência"
@@ -438,6 +446,7 @@ Partial Public Class modEnvia
                 ' stops before any number is given out.
                 If gFunMostra(mDynacase, "CodMun", "") = "" Then
                     mDynacase.Close()
+                    mFunDbSys.Close()
                     gDbSys.Close()
                     gFunTransmiteNFCe = False
                     vMsgErro = "Municipio da Empresa origem " & mEndCidFil & " inexistente"
@@ -449,6 +458,7 @@ Partial Public Class modEnvia
                 mCodMunCarro = mCodMun + gFunMostra(mDynacase, "CodMun", "")
             Else
                 mDynacase.Close()
+                mFunDbSys.Close()
                 gDbSys.Close()
                 gFunTransmiteNFCe = False
                 vMsgErro = "Empresa emitente não cadastrada"
@@ -457,6 +467,7 @@ Partial Public Class modEnvia
             End If
             mDynacase.Close()
         Else
+            mFunDbSys.Close()
             gDbSys.Close()
             gFunTransmiteNFCe = False
             vMsgErro = "Erro ao abrir a tabela SysEmpresa"
@@ -537,6 +548,7 @@ Partial Public Class modEnvia
         ' A RAISERROR from the batch, such as a missing counter, makes this call fail and stops
         ' the emission.
         If gSubExecutaSQL(gDbSys, mSqlStr, True) = False Then
+            mFunDbSys.Close()
             gDbSys.Close()
             gFunTransmiteNFCe = False
             vMsgErro = "Erro ao gerar o campo cNF"
@@ -580,6 +592,7 @@ Partial Public Class modEnvia
         mSqlStr = mSqlStr & "WHERE "
         mSqlStr = mSqlStr & "   A.SeqReg = " & Str(vSeqRegPed) & " "
         If gSubOpenDynaset(gDbSys, mSqlStr, mDynacase) = False Then
+            mFunDbSys.Close()
             gDbSys.Close()
             gFunTransmiteNFCe = False
             vMsgErro = "Erro ao abrir a tabela de Nota Fiscal"
@@ -589,6 +602,7 @@ Partial Public Class modEnvia
 
         If mDynacase.Read = False Then
             mDynacase.Close()
+            mFunDbSys.Close()
             gDbSys.Close()
             gFunTransmiteNFCe = False
             vMsgErro = "Nota Fiscal não existente"
@@ -1066,6 +1080,7 @@ Partial Public Class modEnvia
 
                             mDynacase2.Close()
                             mDynacase.Close()
+                            xmlChavWr.Close()
 
                             gDbSys.Close()
 
@@ -1297,6 +1312,7 @@ Partial Public Class modEnvia
                 mDynacase.Close()
 
             End If
+            mFunDbSys.Close()
 
             xmlChavWr.WriteStartElement("total")
             xmlChavWr.WriteStartElement("ICMSTot")
@@ -1816,12 +1832,12 @@ Partial Public Class modEnvia
                     xmlChavWr.WriteString(gFunStrSubstitui(Format(vTrocoTot, "0.00"), ",", "."))
                     xmlChavWr.WriteEndElement()
                 End If
+                mFunCmd.Close()
 
                 xmlChavWr.WriteEndElement()
             Else
-                ' Without vFlaCompleto the payment is a single cash line of mValorProd. This
-                ' equals vNF only when freight, insurance, discount and mode-1 VlrOutro are all
-                ' zero.
+                ' Without vFlaCompleto the payment is a single cash line of the invoice total, so
+                ' it always equals vNF.
                 xmlChavWr.WriteStartElement("pag")
                 xmlChavWr.WriteStartElement("detPag")
                 xmlChavWr.WriteStartElement("indPag")
@@ -1831,7 +1847,7 @@ Partial Public Class modEnvia
                 xmlChavWr.WriteString("01")
                 xmlChavWr.WriteEndElement()
                 xmlChavWr.WriteStartElement("vPag")
-                xmlChavWr.WriteString(gFunStrSubstitui(Format(mValorProd, "0.00"), ",", "."))
+                xmlChavWr.WriteString(gFunStrSubstitui(Format(vTotalNota, "0.00"), ",", "."))
                 xmlChavWr.WriteEndElement()
 
                 xmlChavWr.WriteEndElement()
@@ -1921,7 +1937,7 @@ Partial Public Class modEnvia
             If pAss.Assinar(nfeXMLString, "infNFe", x509, "") = 0 Then
                 ' The lot id is 14 characters taken from the current time. It names the lot file
                 ' and is stored as idLote once the lot is received.
-                mCodLoteI = Trim(Format(Now, "yyyyMMddhhmmss"))
+                mCodLoteI = Trim(Format(Now, "yyyyMMddHHmmss"))
                 mArquivoLote = mCodLoteI & "-env-lote.xml"
 
                 Dim mUrl_QRCode As String = gURL_ConsultaQRCode & "?"
@@ -2317,6 +2333,7 @@ Partial Public Class modEnvia
             End Try
         Else
             mDynacase.Close()
+            mFunDbSys.Close()
             '
             ' Verifica a versão em que a NFCe foi emitida
             '
@@ -2352,9 +2369,9 @@ Partial Public Class modEnvia
             End If
         End If
 
-        ' This block runs only when neither a receipt nor a protocol was stored before this call.
+        ' This block runs when a receipt is held without a protocol.
         ' It builds a consReciNFe from mNumRecibo and queries it until an answer is final.
-        If mNumRecibo = "" And mProtNfe = "" Then
+        If mNumRecibo <> "" And mProtNfe = "" Then
 
             ' Executa a função consultar lote
 
