@@ -233,7 +233,7 @@ Partial Public Class modEnvia
                 'Esta TAG poderá ser informado ISENTO para contribuinte que possua inscrição estadual, desde que não esteja obrigado 
                 'a inscrever-se no cadastro de contribuintes estadual (CONFAZ/155/2016).
                 If gFunMostra(rsQuery, "CodReg", "") <> "ISENTO" And gFunMostra(rsQuery, "CodReg", "") <> "" Then
-                    gFunMostra(rsQuery, "CodReg", "")
+                    xmlNFe.WriteString(gFunMostra(rsQuery, "CodReg", ""))
                 End If
 
                 xmlNFe.WriteEndElement()
@@ -417,9 +417,9 @@ Partial Public Class modEnvia
             ' - Ajustes                                                  -02/02/12
             '9 – Não Contribuinte, que pode ou não possuir Inscrição Estadual no Cadastro de Contribuintes do ICMS
             xmlNFe.WriteStartElement("indIEDest")
-            ' Here an empty CodReg gives 2 and ISENTO or ISENTA gives 9, the reverse of the CPF
+            ' Here an empty CodReg gives 9 and ISENTO or ISENTA gives 2, as in the CPF
             ' branch.
-            If gFunMostra(rsQuery, "CodReg", "") = "" Then
+            If gFunMostra(rsQuery, "CodReg", "") <> "" Then
                 xmlNFe.WriteString("2")
             Else
                 xmlNFe.WriteString("9")
