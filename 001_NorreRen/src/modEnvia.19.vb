@@ -77,9 +77,9 @@ Partial Public Class modEnvia
 
         ' This is an exact text match on mnVersao; any other value leaves these fields out.
         If mnVersao = "4.00" Then
-            ' The three fields are written together only when pFCPST is above zero. Zero or
+            ' The three fields are written together only when pFCP is above zero. Zero or
             ' negative omits all of them.
-            If gFunMostra(rsQuery, "pFCPST", 0) > 0 Then
+            If gFunMostra(rsQuery, "pFCP", 0) > 0 Then
                 xmlNFe.WriteStartElement("vBCFCP")
                 xmlNFe.WriteString(gFunStrSubstitui(Format(gFunMostra(rsQuery, "vBCFCP", 0), "0.00"), ",", "."))
                 xmlNFe.WriteEndElement()
@@ -359,7 +359,7 @@ Partial Public Class modEnvia
         End If
 
         If mnVersao = "4.00" Then
-            If gFunMostra(rsQuery, "pFCPST", 0) > 0 Then
+            If gFunMostra(rsQuery, "pFCP", 0) > 0 Then
                 xmlNFe.WriteStartElement("vBCFCP")
                 xmlNFe.WriteString(gFunStrSubstitui(Format(gFunMostra(rsQuery, "vBCFCP", 0), "0.00"), ",", "."))
                 xmlNFe.WriteEndElement()
