@@ -70,6 +70,8 @@ Partial Public Class modEnvia
             Dim vSqlselect As String
             rsDb = Nothing
 
+            Try
+
             Dim vMailAccount As String = gFunPegaRegistro("EMAIL_FROM", "", gnSeqEmp)
             Dim vDocCGC As String = ""
             Dim vCodIBGE As String = ""
@@ -157,6 +159,10 @@ Partial Public Class modEnvia
 
             If Not Directory.Exists(vPath_SAT & "\Autorizados") Then
                 My.Computer.FileSystem.CreateDirectory(vPath_SAT & "\Autorizados")
+            End If
+
+            If Not Directory.Exists(vNFCe_Path_SAT & "\Autorizados") Then
+                My.Computer.FileSystem.CreateDirectory(vNFCe_Path_SAT & "\Autorizados")
             End If
 
             ' The archive exists only in memory until Save, so any exception before then leaves no
@@ -434,35 +440,38 @@ Partial Public Class modEnvia
                             End Try
 
 
-                            Dim rsDb_img As SqlClient.SqlCommand = New SqlClient.SqlCommand
-                            Dim rsload_img As String
-                            Dim vImage As Object
+                            Try
+                                Dim rsDb_img As SqlClient.SqlCommand = New SqlClient.SqlCommand
+                                Dim rsload_img As String
+                                Dim vImage As Object
 
-                            vSqlselect = "SELECT ArqXML FROM StMovInutilizaNFe WHERE SeqReg = " & Trim(vSeqReg) & " "
-                            rsDb_img.CommandText = vSqlselect
-                            rsDb_img.Connection = MySqlConn1
+                                vSqlselect = "SELECT ArqXML FROM StMovInutilizaNFe WHERE SeqReg = " & Trim(vSeqReg) & " "
+                                rsDb_img.CommandText = vSqlselect
+                                rsDb_img.Connection = MySqlConn1
 
-                            vImage = rsDb_img.ExecuteScalar
+                                vImage = rsDb_img.ExecuteScalar
 
-                            rsload_img = vImage
+                                rsload_img = If(IsDBNull(vImage), Nothing, vImage)
 
-                            ' When no row matches, nothing is written for this range.
-                            If Not rsload_img Is Nothing Then
-                                Dim sw As StreamWriter
-                                ' CreateText replaces any existing file and writes UTF-8.
-                                sw = File.CreateText(vPathArquivo)
-                                sw.Write(rsload_img)
-                                sw.Close()
-                            End If
+                                ' When no row matches, nothing is written for this range.
+                                If Not rsload_img Is Nothing Then
+                                    Dim sw As StreamWriter
+                                    ' CreateText replaces any existing file and writes UTF-8.
+                                    sw = File.CreateText(vPathArquivo)
+                                    sw.Write(rsload_img)
+                                    sw.Close()
+                                End If
 
-                            rsDb_img = Nothing
-                            rsload_img = Nothing
+                                rsDb_img = Nothing
+                                rsload_img = Nothing
 
-                            MySqlConn1.Close()
+                            Finally
+                                MySqlConn1.Close()
+                            End Try
 
                             ' The file date is set to the record's entry date rather than the
                             ' export time, so the folder scan below treats it by its own date.
-                            File.SetLastWriteTime(vPathArquivo, gFunMostra(rsDb, "DtaEnt", Now))
+                            If File.Exists(vPathArquivo) Then File.SetLastWriteTime(vPathArquivo, gFunMostra(rsDb, "DtaEnt", Now))
 
                         End If
 
@@ -478,7 +487,7 @@ Partial Public Class modEnvia
                 vSqlselect &= "   A.* "
                 vSqlselect &= "FROM "
                 vSqlselect &= "   StMovNotaVdaEvento A "
-                vSqlselect &= "   LEFT JOIN StMovNotaVda B ON B.SeqReg = A.SeqReg "
+                vSqlselect &= "   LEFT JOIN StMovNotaVda B ON B.SeqReg = A.SeqRegNFe "
                 vSqlselect &= "WHERE "
                 vSqlselect &= "   A.dhEvento >= '" & Format(vDtaIni, "yyyyMMdd") & "' AND "
                 vSqlselect &= "   A.dhEvento <  '" & Format(DateAdd(DateInterval.Day, 1, vDtaFim), "yyyyMMdd") & "' AND "
@@ -525,29 +534,32 @@ Partial Public Class modEnvia
 
                             End Try
 
-                            Dim rsDb_img As SqlClient.SqlCommand = New SqlClient.SqlCommand
-                            Dim rsload_img As String
-                            Dim vImage As Object
+                            Try
+                                Dim rsDb_img As SqlClient.SqlCommand = New SqlClient.SqlCommand
+                                Dim rsload_img As String
+                                Dim vImage As Object
 
-                            vSqlselect = "SELECT ArqXML FROM StMovNotaVdaEvento WHERE SeqReg = " & Trim(vSeqReg) & " "
-                            rsDb_img.CommandText = vSqlselect
-                            rsDb_img.Connection = MySqlConn1
+                                vSqlselect = "SELECT ArqXML FROM StMovNotaVdaEvento WHERE SeqReg = " & Trim(vSeqReg) & " "
+                                rsDb_img.CommandText = vSqlselect
+                                rsDb_img.Connection = MySqlConn1
 
-                            vImage = rsDb_img.ExecuteScalar
+                                vImage = rsDb_img.ExecuteScalar
 
-                            rsload_img = vImage
+                                rsload_img = vImage
 
-                            If Not rsload_img Is Nothing Then
-                                Dim sw As StreamWriter
-                                sw = File.CreateText(vPathArquivo)
-                                sw.Write(rsload_img)
-                                sw.Close()
-                            End If
+                                If Not rsload_img Is Nothing Then
+                                    Dim sw As StreamWriter
+                                    sw = File.CreateText(vPathArquivo)
+                                    sw.Write(rsload_img)
+                                    sw.Close()
+                                End If
 
-                            rsDb_img = Nothing
-                            rsload_img = Nothing
+                                rsDb_img = Nothing
+                                rsload_img = Nothing
 
-                            MySqlConn1.Close()
+                            Finally
+                                MySqlConn1.Close()
+                            End Try
 
                             ' Stamping the event time on the file lets the later folder scan
                             ' pre-filter it by event date.
@@ -584,7 +596,7 @@ Partial Public Class modEnvia
                     Dim vPathArquivo As String
 
                     Do While rsDb.Read
-                        vSeqReg = gFunMostra(rsDb, "SeqRegPed", 0)
+                        vSeqReg = gFunMostra(rsDb, "SeqReg", 0)
                         vChaveAcesso = gFunMostra(rsDb, "ChaveAcesso", "")
                         vDescEvento = gFunMostra(rsDb, "nSeqEvento", 0)
 
@@ -608,29 +620,32 @@ Partial Public Class modEnvia
 
                             End Try
 
-                            Dim rsDb_img As SqlClient.SqlCommand = New SqlClient.SqlCommand
-                            Dim rsload_img As String
-                            Dim vImage As Object
+                            Try
+                                Dim rsDb_img As SqlClient.SqlCommand = New SqlClient.SqlCommand
+                                Dim rsload_img As String
+                                Dim vImage As Object
 
-                            vSqlselect = "SELECT ArqXML FROM StMovPedVenda_Evento WHERE SeqReg = " & Trim(vSeqReg) & " "
-                            rsDb_img.CommandText = vSqlselect
-                            rsDb_img.Connection = MySqlConn1
+                                vSqlselect = "SELECT ArqXML FROM StMovPedVenda_Evento WHERE SeqReg = " & Trim(vSeqReg) & " "
+                                rsDb_img.CommandText = vSqlselect
+                                rsDb_img.Connection = MySqlConn1
 
-                            vImage = rsDb_img.ExecuteScalar
+                                vImage = rsDb_img.ExecuteScalar
 
-                            rsload_img = vImage
+                                rsload_img = vImage
 
-                            If Not rsload_img Is Nothing Then
-                                Dim sw As StreamWriter
-                                sw = File.CreateText(vPathArquivo)
-                                sw.Write(rsload_img)
-                                sw.Close()
-                            End If
+                                If Not rsload_img Is Nothing Then
+                                    Dim sw As StreamWriter
+                                    sw = File.CreateText(vPathArquivo)
+                                    sw.Write(rsload_img)
+                                    sw.Close()
+                                End If
 
-                            rsDb_img = Nothing
-                            rsload_img = Nothing
+                                rsDb_img = Nothing
+                                rsload_img = Nothing
 
-                            MySqlConn1.Close()
+                            Finally
+                                MySqlConn1.Close()
+                            End Try
 
                             ' Stamping the event time on the file lets the later folder scan
                             ' pre-filter it by event date.
@@ -715,7 +730,7 @@ Partial Public Class modEnvia
 
                                 ' Adicionar arquivo a pasta para compactação
 
-                                If dtaCria >= vDtaIni And dtaCria <= vDtaFim And vDocCGC = CNPJ_XML Then
+                                If dtaCria >= vDtaIni And dtaCria < DateAdd(DateInterval.Day, 1, vDtaFim.Date) And vDocCGC = CNPJ_XML Then
 
                                     ' This runs only when the XML date falls in the period and its
                                     ' CNPJ equals DocCGC. A folder shared by several companies
@@ -803,7 +818,7 @@ Partial Public Class modEnvia
 
                                 ' Adicionar arquivo a pasta para compactação
 
-                                If dtaCria >= vDtaIni And dtaCria <= vDtaFim And vDocCGC = CNPJ_XML Then
+                                If dtaCria >= vDtaIni And dtaCria < DateAdd(DateInterval.Day, 1, vDtaFim.Date) And vDocCGC = CNPJ_XML Then
 
                                     vStatus.Text = "Compactando Arquivo " & vArquivo_nfce
                                     vStatus.Refresh()
@@ -829,7 +844,10 @@ Partial Public Class modEnvia
 
             End Using
 
-            MySqlConn.Close()
+            Finally
+                If rsDb IsNot Nothing Then rsDb.Close()
+                MySqlConn.Close()
+            End Try
 
             mSubGeraLoteNFe = True
 
