@@ -167,7 +167,7 @@ Partial Public Class modEnvia
                     ' general rate vAliPIS is used, e.g. base 1000.00 at 1.65 gives 16.50.
                     If vAliPISClaFis = -1 Then
                         Dim vVlrTotalCalcPIS As Decimal
-                        vVlrTotalCalcPIS = Math.Round(vVlrTotalPIS * vAliPIS / 100, 2)
+                        vVlrTotalCalcPIS = Math.Round(vVlrTotalPIS * CDec(vAliPIS) / 100, 2)
                         xmlNFe.WriteStartElement("pPIS")
                         xmlNFe.WriteString(gFunStrSubstitui(Format(vAliPIS, "0.00"), ",", "."))
                         xmlNFe.WriteEndElement()
@@ -304,7 +304,7 @@ Partial Public Class modEnvia
 
 
                         Dim vVlrTotalCalcCOFINS As Decimal
-                        vVlrTotalCalcCOFINS = Math.Round(vVlrTotalCOFINS * vAliCOFINS / 100, 2)
+                        vVlrTotalCalcCOFINS = Math.Round(vVlrTotalCOFINS * CDec(vAliCOFINS) / 100, 2)
                         xmlNFe.WriteStartElement("pCOFINS")
                         xmlNFe.WriteString(gFunStrSubstitui(Format(vAliCOFINS, "0.00"), ",", "."))
                         xmlNFe.WriteEndElement()
