@@ -274,6 +274,9 @@ Partial Public Class modEnvia
 
             smtp.Send(mail)
         Catch ex As Exception
+        Finally
+            mail.Dispose()
+            smtp.Dispose()
         End Try
 
     End Sub
