@@ -340,6 +340,9 @@ Partial Public Class modEnvia
                         SmtpMail.Send(message)
                     Catch ex As Exception
                         MsgBox(ex.Message)
+                    Finally
+                        message.Dispose()
+                        SmtpMail.Dispose()
                     End Try
                 Else
 
@@ -456,6 +459,9 @@ Partial Public Class modEnvia
                     smtpMail.Send(message)
                 Catch ex As Exception
                     MsgBox(ex.Message)
+                Finally
+                    message.Dispose()
+                    smtpMail.Dispose()
                 End Try
 
                 vPDestinatario = gFunPegaPalDelimitado(pDEstinaEmail, ";")
@@ -517,13 +523,25 @@ Partial Public Class modEnvia
         gDtabaseName = vDataBase
         gSubAbreDatabase()
 
-        ' This query has no WHERE clause, so the name comes from the first SysEmpresa row
-        ' returned, whatever gnSeqEmp holds.
+        ' The name is read for the company or store held in gnSeqEmp, as in mSubEnviaEmail.
         U = ""
-        U = U + "SELECT "
-        U = U + "   A.RazSoc "
-        U = U + "FROM "
-        U = U + "   SysEmpresa A "
+        If vSeqEmp_loja = 0 Then
+            ' EMPRESA MATRIZ
+            U = U + "SELECT "
+            U = U + "   A.RazSoc "
+            U = U + "FROM "
+            U = U + "   SysEmpresa A "
+            U = U + "WHERE "
+            U = U + "   A.SeqReg = " & Str(gnSeqEmp) & " "
+        Else
+            ' VERIFICA SE TEM LOJA
+            U = U + "SELECT "
+            U = U + "   A.RazSoc "
+            U = U + "FROM "
+            U = U + "   SysEmpresa_loja A "
+            U = U + "WHERE "
+            U = U + "   A.CodLoj = " & Str(gnSeqEmp) & " "
+        End If
 
         If gSubOpenDynaset(gDbSys, U, dbPesquisa) Then
             If dbPesquisa.Read Then
@@ -641,6 +659,9 @@ Partial Public Class modEnvia
                 ' The loop carries on to the remaining recipients, but the result stays False.
                 mSubEnviaEmailCCe = False
                 MsgBox(ex.Message)
+            Finally
+                message.Dispose()
+                smtpMail.Dispose()
             End Try
 
             vPDestinatario = gFunPegaPalDelimitado(pDEstinaEmail, ";")
