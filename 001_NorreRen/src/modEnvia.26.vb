@@ -40,9 +40,9 @@ Partial Public Class modEnvia
 
     Sub mSubPausa(ByVal vTempo As Integer)
         Dim vDatFim As Date
-        vDatFim = TimeOfDay
+        vDatFim = Now
         ' The thread spins without yielding for about vTempo seconds.
-        Do While TimeOfDay < DateAdd(DateInterval.Second, vTempo, vDatFim)
+        Do While Now < DateAdd(DateInterval.Second, vTempo, vDatFim)
             'Loop Empty
         Loop
     End Sub
