@@ -71,7 +71,7 @@ Partial Public Class modEnvia
 
         gDbSys.Close()
 
-        If Dir(vPath & "\Autorizados\" & vNomeXML) <> "" Then
+        If vNomeXML <> "" AndAlso Dir(vPath & "\Autorizados\" & vNomeXML) <> "" Then
             Return vPath & "\Autorizados\" & vNomeXML
         Else
             Return ""
@@ -125,7 +125,7 @@ Partial Public Class modEnvia
 
         ' Nothing is written here; only a PDF already stored as the access key plus "-nfe.PDF" is
         ' returned.
-        If Dir(vPath & "\PDF\" & vNomeXML) <> "" Then
+        If vNomeXML <> "" AndAlso Dir(vPath & "\PDF\" & vNomeXML) <> "" Then
             Return vPath & "\PDF\" & vNomeXML
         Else
             Return ""
@@ -406,7 +406,7 @@ Partial Public Class modEnvia
                 ' A classification rate of -1 defers to the item rate; any other value is used as
                 ' the rate itself. Example: base 200.00 at 1.65 gives 3.30.
                 If vAliPISClaFis = -1 Then
-                    vValPIS = Round((CSng(vValorBase) * vAliPIS) / 100, 2)
+                    vValPIS = Round((vValorBase * CDec(vAliPIS)) / 100, 2)
                     xmlNFe.WriteStartElement("pPIS")
                     xmlNFe.WriteString(gFunStrSubstitui(Format(vAliPIS, "0.00"), ",", "."))
                     xmlNFe.WriteEndElement()
@@ -416,7 +416,7 @@ Partial Public Class modEnvia
                     xmlNFe.WriteEndElement()
                     vVlrPIS += CSng(vValPIS)
                 Else
-                    vValPIS = Round((CSng(vValorBase) * vAliPISClaFis) / 100, 2)
+                    vValPIS = Round((vValorBase * CDec(vAliPISClaFis)) / 100, 2)
                     xmlNFe.WriteStartElement("pPIS")
                     xmlNFe.WriteString(gFunStrSubstitui(Format(vAliPISClaFis, "0.00"), ",", "."))
                     xmlNFe.WriteEndElement()
@@ -632,8 +632,11 @@ Partial Public Class modEnvia
         ' The destination is created or truncated before the source is opened, so a missing source
         ' still leaves an empty destination file.
         Dim foutstream As New FileStream(destFile, FileMode.Create, FileAccess.Write, FileShare.Read)
-        Dim finstream As New FileStream(sourceFile, FileMode.Open, FileAccess.Read, FileShare.Read)
-        Dim zipstream As New System.IO.Compression.GZipStream(finstream, System.IO.Compression.CompressionMode.Decompress)
+        Dim finstream As FileStream = Nothing
+        Dim zipstream As System.IO.Compression.GZipStream = Nothing
+        Try
+        finstream = New FileStream(sourceFile, FileMode.Open, FileAccess.Read, FileShare.Read)
+        zipstream = New System.IO.Compression.GZipStream(finstream, System.IO.Compression.CompressionMode.Decompress)
         Dim size As Integer
         Const BufSize As Integer = 10000
         ' The array bound is the highest index, so the buffer holds BufSize + 1 bytes; only the
@@ -646,9 +649,11 @@ Partial Public Class modEnvia
             foutstream.Write(buffer, 0, size)
             size = zipstream.Read(buffer, 0, buffer.Length)
         Loop
-        zipstream.Close()
+        Finally
+        If zipstream IsNot Nothing Then zipstream.Close()
         foutstream.Close()
-        finstream.Close()
+        If finstream IsNot Nothing Then finstream.Close()
+        End Try
     End Sub
 
 End Class
