@@ -119,7 +119,7 @@ Partial Public Class modEnvia
         SQL += "   C.CodIBGE, "
         ' ultNSU is compared as text, so MAX gives the latest number only while every stored value
         ' keeps the same zero-padded width.
-        SQL += "   (SELECT MAX(Y.ultNSU) FROM StDisNFe_NSU Y WHERE Y.SeqEmp = B.SeqReg) AS UltNSU "
+        SQL += "   (SELECT MAX(Y.ultNSU) FROM StDisNFe_NSU Y WHERE Y.SeqEmp = " & Trim(gnSeqEmp) & ") AS UltNSU "
         SQL += "FROM "
         If vSeqEmp_loja = 0 Then
             SQL += "SysEmpresa B "
@@ -358,6 +358,7 @@ Partial Public Class modEnvia
                                 TipoNumero = 4
                                 strTipoDoc = "NFe Completa"
                             Else
+                                strTipoDoc = ""
                                 Debug.Print("")
                             End If
 
