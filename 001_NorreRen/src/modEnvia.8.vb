@@ -227,6 +227,11 @@ Partial Public Class modEnvia
             sw.Write(AD.XMLStringAssinado)
             sw.Write("</envEvento>")
             sw.Close()
+        Else
+            gFunTransmiteManifesto = False
+            vMsgErro = "Erro na assinatura eletronica: " & vErro
+            vMsgErro = gFunMsgErro(vMsgErro, mnTipAmb, vVerPro)
+            Exit Function
         End If
 
         'Validação do XML -----------
