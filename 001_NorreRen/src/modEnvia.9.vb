@@ -250,6 +250,7 @@ Partial Public Class modEnvia
 
             If sCertVal <> "" Then                                                       'Critica certificado
                 gFunGravaRegistro("cert", "", gnSeqEmp)
+                gDbSys.Close()
                 gFunTransmiteCCe = False
                 vMsgErro = "Erro na assinatura eletronica: " & sCertVal
                 vMsgErro = gFunMsgErro(vMsgErro, mnTipAmb, vVerPro)
@@ -263,7 +264,7 @@ Partial Public Class modEnvia
             If nRet = 0 Then
 
                 ' The batch id is the current clock formatted as 14 digits.
-                sLote = Trim(Format(Now(), "yyyyMMddhhmmss"))
+                sLote = Trim(Format(Now(), "yyyyMMddHHmmss"))
                 sNomeArqLote = Trim(sChaveAcesso) + Format(nSeqEvento, "00") + "-env-cce-lote.xml"
 
                 Dim oArqTxtLote As System.IO.StreamWriter
@@ -282,6 +283,12 @@ Partial Public Class modEnvia
                 oArqTxt2.Write(oAD.XMLStringAssinado)
                 oArqTxt2.Write("</envEvento>")
                 oArqTxt2.Close()
+            Else
+                gDbSys.Close()
+                gFunTransmiteCCe = False
+                vMsgErro = "Erro na assinatura eletronica: " & Trim(nRet)
+                vMsgErro = gFunMsgErro(vMsgErro, mnTipAmb, vVerPro)
+                Exit Function
             End If
 
             'Validacao com o Schema na pasta Schema
@@ -289,6 +296,7 @@ Partial Public Class modEnvia
             ' The whole batch file is checked, envelope included, against the schema under the
             ' application folder and not the data path.
             If Not mFunValidaXML(sPathDefault + "\Temporario" + "\" + sNomeArqLote, sAppPath + "\" + sNomeArqSchema) Then
+                gDbSys.Close()
                 gFunTransmiteCCe = False
                 vMsgErro = "Erro na validação do XML (" & sNomeArqSchema & "): " + msErroStrCen
                 vMsgErro = gFunMsgErro(vMsgErro, mnTipAmb, vVerPro)
@@ -436,6 +444,7 @@ Partial Public Class modEnvia
                             MsgBox("Erro na validação do XML (" & sNomeArqSchema & "): " & msErroStrCen)
                         End If
 
+                        gDbSys.Close()
                         Exit Function
                     ElseIf sStatus = "573" Then
                         sSql = ""
