@@ -23,10 +23,10 @@ Partial Public Class modEnvia
         Select Case e.Severity
             Case System.Xml.Schema.XmlSeverityType.Error
                 mbErrCen = True
-                msErroStrCen = "Error: {0}" + e.Message
+                msErroStrCen = String.Format("Error: {0}", e.Message)
             Case System.Xml.Schema.XmlSeverityType.Warning
                 mbErrCen = True
-                msErroStrCen = "Warning {0}:" + e.Message
+                msErroStrCen = String.Format("Warning {0}:", e.Message)
         End Select
 
     End Sub
