@@ -273,8 +273,9 @@ Partial Public Class modEnvia
         ' closes.
         If vSeqEmp_loja = 0 Then gnSeqEmp = vSeqEmp Else gnSeqEmp = vSeqEmp_loja
 
-        Dim newParam As New frmParametro
-        newParam.ShowDialog()
+        Using newParam As New frmParametro
+            newParam.ShowDialog()
+        End Using
 
     End Sub
 
