@@ -80,6 +80,8 @@ Module modPrint
 
         funSizeF = New SizeF
 
+        Dim funX As Single = vPos.X
+
         'VERIFICAR SE A QUEBRA E NECESSARIA
         If vWidth <> 0 Then
             funxTexto = mSubQuebraTexto(funxTexto, vWidth, vFont, e)
@@ -100,6 +102,7 @@ Module modPrint
 
             'SERA IMPRESSO NA DIREITO PASSADO E DEVIDO A PARAMETRIZACAO DO ALINHAMENTO DA STRING APLICADO A FONT DO TEXTO
             'APESAR DO ALINHAMENTO ESTA PARAMETRIZADA NA FONTE E NECESSARIO DEFINIR A POSICAO X E Y , O VALOR DE CADA PARAMETRO DIFERENTE INTERFERE NO ALINHAMENTO
+            vPos.X = funX
             If vAlign = "C" Then
                 vPos.X = vPos.X + (vWidth - funSizeF.Width) / 2
                 e.Graphics.DrawString(funxSubTexto, vFont, vBrush, vPos)
@@ -111,7 +114,7 @@ Module modPrint
             End If
 
             'INCREMENTA O VPOS.Y COM O LENGHT DA FONTE, ACERTA ESPAÇAMENTO ENTRE AS LINHAS
-            If funxTexto <> "" Then
+            If funxTexto <> "" And vTruncate = False Then
                 ' Y advances only when another line follows, so on return vPos.Y is the top of the
                 ' last printed line. The caller must add that line's height to move below it.
                 vPos.Y = vPos.Y + funSizeF.Height
@@ -145,6 +148,8 @@ Module modPrint
 
         funSizeF = New SizeF
 
+        Dim funX As Single = vPos.X
+
         'VERIFICAR SE SERA NECESSARIA A QUEBRA DE LINHA
         If vWidth <> 0 Then
             funxTexto = mSubQuebraTexto(funxTexto, vWidth, vFont, e)
@@ -163,6 +168,7 @@ Module modPrint
             funSizeF = e.Graphics.MeasureString(funxSubTexto, vFont)
 
             'SETA O TEXTO A SER IMPRESSO NA POSICAO ESPECIFICADA
+            vPos.X = funX
             If vAlign = "C" Then
                 vPos.X = vPos.X + (vWidth - funSizeF.Width) / 2
             ElseIf vAlign = "R" Then
@@ -170,7 +176,7 @@ Module modPrint
             End If
 
             'INCREMENTA O VPOS.Y COM O LENGHT DA FONTE, ACERTA ESPAÇAMENTO ENTRE AS LINHAS
-            If funxTexto <> "" Then
+            If funxTexto <> "" And vTruncate = False Then
                 vPos.Y = vPos.Y + funSizeF.Height
             End If
 
@@ -326,19 +332,25 @@ Module modPrint
         If Dir(strImg & "\" & strLogImp, FileAttribute.Normal).ToString = "" Then
             ' The logo is optional: when the file is not in the application folder nothing is
             ' printed.
+            LocalPictureBox.Dispose()
             Exit Sub
         End If
 
         LocalPictureBox.Load(strImg & "\" & strLogImp)
+        Dim LoadedImage As Image = LocalPictureBox.Image
 
 
         'CONVERTENDO LA PARA BITMAP
         mSubConvBitmap(LocalPictureBox)
+        LoadedImage.Dispose()
 
         LocalPictureBox.SizeMode = PictureBoxSizeMode.AutoSize
 
         vHeight = LocalPictureBox.Height
         vWidth = LocalPictureBox.Width
+
+        printRect.Height = vHeight
+        printRect.Width = vWidth
 
         'PRESERVAR PROPORCAO DA IMAGEM DO PICTURE
         If vMaxHeight <> 0 Then
@@ -374,6 +386,9 @@ Module modPrint
         printRect.Y = vTop
 
         e.Graphics.DrawImage(LocalPictureBox.Image, printRect)
+
+        LocalPictureBox.Image.Dispose()
+        LocalPictureBox.Dispose()
 
     End Sub
     ''' <summary>
@@ -569,19 +584,19 @@ Module modPrint
             If vAux Mod 2 = 1 Then 'Impar
                 Dim X As Integer
                 If Val(Mid(vCodBar128C, vAux, 1)) = 1 Then
-                    pen1 = New Pen(Color.FromArgb(255, 0, 0, 0), 1.0F)
+                    pen1.Width = 1.0F
                     e.Graphics.DrawLine(pen1, vX1, vY, vX1, vY2)
                 ElseIf Val(Mid(vCodBar128C, vAux, 1)) = 2 Then
-                    pen1 = New Pen(Color.FromArgb(255, 0, 0, 0), 1.8F)
+                    pen1.Width = 1.8F
                     ' Pen width grows 0.8 per extra module and the line moves right by half that
                     ' growth, 0.4 per module. So the left edge of the bar stays at vX1 - 0.5
                     ' whatever its width.
                     e.Graphics.DrawLine(pen1, vX1 + 0.4F, vY, vX1 + 0.4F, vY2)
                 ElseIf Val(Mid(vCodBar128C, vAux, 1)) = 3 Then
-                    pen1 = New Pen(Color.FromArgb(255, 0, 0, 0), 2.6F)
+                    pen1.Width = 2.6F
                     e.Graphics.DrawLine(pen1, vX1 + 0.8F, vY, vX1 + 0.8F, vY2)
                 ElseIf Val(Mid(vCodBar128C, vAux, 1)) = 4 Then
-                    pen1 = New Pen(Color.FromArgb(255, 0, 0, 0), 3.4F)
+                    pen1.Width = 3.4F
                     e.Graphics.DrawLine(pen1, vX1 + 1.2F, vY, vX1 + 1.2F, vY2)
                 End If
 
@@ -595,6 +610,8 @@ Module modPrint
 
             End If
         Next
+
+        pen1.Dispose()
 
     End Sub
     ''' <summary>
@@ -644,6 +661,10 @@ Module modPrint
             ' printing without the barcode.
             MessageBox.Show(ex.Message)
         End Try
+
+        If LocalPictureBox.Image IsNot Nothing AndAlso LocalPictureBox.Image IsNot BmpBranco Then LocalPictureBox.Image.Dispose()
+        BmpBranco.Dispose()
+        LocalPictureBox.Dispose()
 
     End Sub
 End Module
