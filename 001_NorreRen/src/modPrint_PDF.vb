@@ -69,6 +69,7 @@ Module modPrint_PDF
         Dim Frase As String
 
         Dim vSize As New XSize
+        Dim vBaseX As Double = vPos.X
 
         If vWidth <> 0 Then Texto = mSubQuebraTexto_PDF(Texto, vWidth, vFont, e)
         While Texto <> ""
@@ -87,10 +88,10 @@ Module modPrint_PDF
             ' starts (20.2 cm - w) / 2 to the right. Any value other than "C" or "R" prints
             ' left-aligned at vPos.X.
             If vAlign = "C" Then
-                vPos.X = vPos.X + (vWidth - vSize.Width) / 2
+                vPos.X = vBaseX + (vWidth - vSize.Width) / 2
                 e.DrawString(Frase, vFont, vBrush, vPos, XStringFormats.TopLeft)
             ElseIf vAlign = "R" Then
-                vPos.X = vPos.X + (vWidth - vSize.Width)
+                vPos.X = vBaseX + (vWidth - vSize.Width)
                 e.DrawString(Frase, vFont, vBrush, vPos, XStringFormats.TopLeft)
             Else
                 e.DrawString(Frase, vFont, vBrush, vPos, XStringFormats.TopLeft)
@@ -304,12 +305,15 @@ Module modPrint_PDF
         vArq += ".JPG"
 
         If Dir(vCam & "\" & vArq).ToString = "" Then
+            vPB.Dispose()
             Exit Sub
         End If
 
         vPB.Load(vCam & "\" & vArq)
+        Dim vImgCarregada As Image = vPB.Image
 
         mSubConvBitmap(vPB)
+        vImgCarregada.Dispose()
         ' AutoSize must be set before reading Height and Width so that they equal the image's own
         ' pixel size.
         vPB.SizeMode = PictureBoxSizeMode.AutoSize
@@ -330,18 +334,19 @@ Module modPrint_PDF
             End If
         End If
 
-        ' This width rule runs after the height rule and overwrites both sizes. When both limits
-        ' are given, its result is what gets drawn.
+        ' This width rule runs after the height rule and shrinks its result further when it is
+        ' still wider than vMaxWidth, so both limits are kept.
         If vMaxWidth <> 0 Then
-            ' Reajusta para o Máximo de 2.8cm
-            If vWidth > 2.8 * gCen2Pix_PDF Then
-                vRect.Width = vMaxWidth
-                ' The height keeps the aspect ratio. For example, 600x300 with a width of 90
-                ' becomes 90x45.
-                vRect.Height = (vHeight * vMaxWidth) / vWidth
-            Else
+            ' Reajusta para a largura máxima
+            If vMaxHeight = 0 Then
                 vRect.Width = vPB.Width
                 vRect.Height = vPB.Height
+            End If
+            If vRect.Width > vMaxWidth Then
+                ' The height keeps the aspect ratio. For example, 600x300 with a width of 90
+                ' becomes 90x45.
+                vRect.Height = (vRect.Height * vMaxWidth) / vRect.Width
+                vRect.Width = vMaxWidth
             End If
         End If
 
@@ -349,6 +354,9 @@ Module modPrint_PDF
         vRect.Y = vTop
 
         e.DrawImage(vPB.Image, vRect)
+
+        vPB.Image.Dispose()
+        vPB.Dispose()
 
     End Sub
     '-----------------------------------------------------------------------
@@ -403,6 +411,10 @@ Module modPrint_PDF
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+
+        vPB.Image.Dispose()
+        vBmp.Dispose()
+        vPB.Dispose()
 
     End Sub
 
