@@ -15,6 +15,7 @@ Public Class AutoUpdateShowAlt
         Dim myRectangle As New Rectangle(0, 0, myRect.Width, myRect.Height)
         Dim myLinearGradientBrush As Brush = New System.Drawing.Drawing2D.LinearGradientBrush(myRectangle, Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(myLinearGradientBrush, myRectangle)
+        myLinearGradientBrush.Dispose()
     End Sub
 
 End Class
