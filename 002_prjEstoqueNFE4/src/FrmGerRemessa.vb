@@ -49,6 +49,8 @@ Public Class frmGerRemessa
             Exit Sub
         End Try
 
+        lcConn.Dispose()
+
         Me.cboConta.Visible = False
         Me.lblLoja.Visible = False
 
