@@ -377,6 +377,7 @@ Module ModImprime_PDF
          RecConf.Close()
       Else
          MsgBox("Erro" & gsErro)
+         Exit Sub
       End If
 
       'Verifica os status iniciais da configuraçao e verifica se existe uma chamda para o recordset
@@ -1072,7 +1073,7 @@ Module ModImprime_PDF
             pos_w = CInt(Val(mFunTrataFuncao(vGraf, mFunPegaParametro(mParametro))))
             vParam = mFunTrataFuncao(vGraf, mFunPegaParametro(mParametro))
             txt = mFunTrataFuncao(vGraf, mFunPegaParametro(mParametro))
-            pos_i = mFunPegaComp(vGraf, txt, pos_w)
+            pos_i = mFunPegaComp(vGraf, txt, CInt(pos_w * vGraf.MeasureString("A", New XFont(gsFont_name, gsFont_size, gsFontStyle_PDF)).Width))
             linha_w = Mid(txt, 1, pos_i)
             linha_w = gFunStrSubstitui(linha_w, Chr(13), " ")
             linha_w = gFunStrSubstitui(linha_w, Chr(10), "")
@@ -1181,7 +1182,7 @@ Module ModImprime_PDF
 
             'Atualiza o formulario de Status
             If Not frmGENStatus.mnCancel Then
-               frmGENStatus.lblStatus.Text = "Imprimindo...(Pag. " & Trim(gPag + 1) & ") "
+               frmGENStatus.lblStatus.Text = "Imprimindo...(Pag. " & Trim(gPag) & ") "
                frmGENStatus.Refresh()
                Application.DoEvents()
             End If
@@ -1347,7 +1348,7 @@ Module ModImprime_PDF
 
                   'Atualiza o formulario de Status
                   If Not frmGENStatus.mnCancel Then
-                     frmGENStatus.lblStatus.Text = "Imprimindo...(Pag. " & Trim(gPag + 1) & ") "
+                     frmGENStatus.lblStatus.Text = "Imprimindo...(Pag. " & Trim(gPag) & ") "
                      frmGENStatus.Refresh()
                      Application.DoEvents()
                   End If
@@ -1390,12 +1391,12 @@ Module ModImprime_PDF
                   vGraf.DrawString(sLinha, New XFont(gsFont_name, gsFont_size, gsFontStyle_PDF), gsBrush_PDF, gsPos_PDF)
                ElseIf vAlinha = "R" Then
                   Dim fSize As New PdfSharp.Drawing.XSize
-                  fSize = vGraf.MeasureString(vFrase, New XFont(gsFont_name, gsFont_size, gsFontStyle_PDF))
+                  fSize = vGraf.MeasureString(sLinha, New XFont(gsFont_name, gsFont_size, gsFontStyle_PDF))
                   gsPos_PDF.X = pos_col + pos_w - fSize.Width + gMargEsq
                   vGraf.DrawString(sLinha, New XFont(gsFont_name, gsFont_size, gsFontStyle_PDF), gsBrush_PDF, gsPos_PDF)
                Else
                   Dim fSize As New PdfSharp.Drawing.XSize
-                  fSize = vGraf.MeasureString(vFrase, New XFont(gsFont_name, gsFont_size, gsFontStyle_PDF))
+                  fSize = vGraf.MeasureString(sLinha, New XFont(gsFont_name, gsFont_size, gsFontStyle_PDF))
                   gsPos_PDF.X = (pos_col + ((pos_w - fSize.Width) / 2)) + gMargEsq
                   vGraf.DrawString(sLinha, New XFont(gsFont_name, gsFont_size, gsFontStyle_PDF), gsBrush_PDF, gsPos_PDF)
                End If
@@ -1464,7 +1465,7 @@ Module ModImprime_PDF
             pos_w = Val(mFunStr(mFunTrataFuncao(vGraf, mFunPegaParametro(mParametro)))) * gCen2Pix_PDF
             pos_h = Val(mFunStr(mFunTrataFuncao(vGraf, mFunPegaParametro(mParametro)))) * gCen2Pix_PDF
 
-            mPrintCodBarra(vGraf, vCodBarra, pos_x, pos_y, pos_h, 0)
+            mPrintCodBarra(vGraf, vCodBarra, pos_x, pos_y, pos_w, pos_h)
 
 
          Case "BOX"
@@ -1694,10 +1695,11 @@ Module ModImprime_PDF
 
             If mExpCondicao = 1 Then
                mValor = mFunTrataFuncao(vGraf, mFunPegaParametro(mParametro))
-               mValor = mFunPegaParametro(mParametro)
+               mFunTrataFuncao = mValor
             Else
                mValor1 = mFunPegaParametro(mParametro)
                mValor1 = mFunTrataFuncao(vGraf, mFunPegaParametro(mParametro))
+               mFunTrataFuncao = mValor1
             End If
 
          Case "VALOREXTENSO"
@@ -1999,9 +2001,9 @@ Module ModImprime_PDF
             If upd_Conf = "Endereço de Cobrança" Then
                'Verifica se existe algum endereço de cobrança e imprime
 
-               If VarType(gPrtQuery(gPrtQuery_cur).Item("TipoEnd")) <> VariantType.Null Then
+               If gPrtQuery_cur <= gPrtQuery.Rows.Count - 1 AndAlso VarType(gPrtQuery(gPrtQuery_cur).Item("TipoEnd")) <> VariantType.Null Then
                   oExiste = False
-                  Do While gPrtQuery_cur > gPrtQuery.Rows.Count - 1
+                  Do While Not gPrtQuery_cur > gPrtQuery.Rows.Count - 1
                      If gPrtQuery(gPrtQuery_cur).Item("TipoEnd") = "CB" Then
 
                         If gNumFil = 0 Then
@@ -2018,7 +2020,7 @@ Module ModImprime_PDF
                End If
 
                'Verifica se existe um endereco valido
-               If VarType(gPrtQuery(gPrtQuery_cur).Item("TipoEnd")) = VariantType.Null Or Not oExiste Then
+               If gPrtQuery_cur > gPrtQuery.Rows.Count - 1 OrElse VarType(gPrtQuery(gPrtQuery_cur).Item("TipoEnd")) = VariantType.Null Or Not oExiste Then
                   'Nao existe entao sai fora
                   Do While upd_Conf <> "Dados de Entrega"
                      upd_Conf = LineInput(gNumFil)
@@ -2032,9 +2034,9 @@ Module ModImprime_PDF
             If upd_Conf = "Dados de Entrega" Then
                'Verifica se existe algum endereço de entrega e imprime
 
-               If VarType(gPrtQuery(gPrtQuery_cur).Item("TipoEnd")) <> VariantType.Null Then
+               If gPrtQuery_cur <= gPrtQuery.Rows.Count - 1 AndAlso VarType(gPrtQuery(gPrtQuery_cur).Item("TipoEnd")) <> VariantType.Null Then
                   oExiste = False
-                  Do While gPrtQuery_cur > gPrtQuery.Rows.Count - 1
+                  Do While Not gPrtQuery_cur > gPrtQuery.Rows.Count - 1
                      If gPrtQuery(gPrtQuery_cur).Item("TipoEnd") = "EN" Then
                         upd_Conf = LineInput(gNumFil)
                         If InStr(upd_Conf, "FlaEnt") Then
@@ -2058,7 +2060,7 @@ Module ModImprime_PDF
                End If
 
                'Verifica se existe um endereco valido
-               If VarType(gPrtQuery(gPrtQuery_cur).Item("TipoEnd")) = VariantType.Null Or Not oExiste Then
+               If gPrtQuery_cur > gPrtQuery.Rows.Count - 1 OrElse VarType(gPrtQuery(gPrtQuery_cur).Item("TipoEnd")) = VariantType.Null Or Not oExiste Then
                   'Nao existe entao sai fora
                   Do While upd_Conf <> "Dados da Transportadora"
                      upd_Conf = LineInput(gNumFil)
@@ -2076,6 +2078,7 @@ Module ModImprime_PDF
                mFunTrataFuncao(vGraf, upd_Conf)
                'Se vier verdadeiro sai fora, pois quebrou o bloco
                If gHasMorePages_PDF Then
+                  If gNumFil = 0 Then mQueryCmd_cur = mQueryCmd_cur + 1
                   Return False
                End If
             Catch e As Exception
