@@ -26,7 +26,7 @@ Partial Public Class frmCLICadastraMDI
         vQryStr = vQryStr & "   SysContas.SaldoIni AS SaldoInicial, "
         vQryStr = vQryStr & "   SysContas.SldTotal, "
         vQryStr = vQryStr & "   SysContas.SldConsolidado, "
-        vQryStr = vQryStr & "   (SELECT "
+        vQryStr = vQryStr & "   COALESCE((SELECT "
         ' Credits raise the balance and debits lower it. Any other FlaDC value yields NULL, which
         ' SUM ignores.
         vQryStr = vQryStr & "      SUM(CASE FlaDC "
@@ -42,7 +42,7 @@ Partial Public Class frmCLICadastraMDI
         ' the same way under any language setting. Only movements before that day count towards
         ' the opening balance.
         vQryStr = vQryStr & "       FinMovFinanceiro.DtaEfet < '" & Format(txtDtaRef.Value, "yyyyMM") & "01' "
-        vQryStr = vQryStr & "        ) + COALESCE(SysContas.SaldoIni,0) as SaldoIni "
+        vQryStr = vQryStr & "        ), 0) + COALESCE(SysContas.SaldoIni,0) as SaldoIni "
         vQryStr = vQryStr & "FROM  "
         vQryStr = vQryStr & "   SysContas "
         vQryStr = vQryStr & "WHERE "
@@ -92,7 +92,7 @@ Partial Public Class frmCLICadastraMDI
         If vSaldoAnterior < 0 Then
             sprExtrato.Item(5, vRow).Style.SelectionForeColor = System.Drawing.Color.Red
             sprExtrato.Item(5, vRow).Style.ForeColor = System.Drawing.Color.Red
-            sprExtrato.Item(5, vRow).Value = Format(vSaldoAnterior, "#,##0.00") & "-"
+            sprExtrato.Item(5, vRow).Value = Format(Math.Abs(vSaldoAnterior), "#,##0.00") & "-"
         Else
             sprExtrato.Item(5, vRow).Style.SelectionForeColor = System.Drawing.Color.Black
             sprExtrato.Item(5, vRow).Style.ForeColor = System.Drawing.Color.Black
@@ -168,7 +168,7 @@ Partial Public Class frmCLICadastraMDI
         If mSaldo < 0 Then
             sprExtrato.Item(5, vRow).Style.SelectionForeColor = System.Drawing.Color.Red
             sprExtrato.Item(5, vRow).Style.ForeColor = System.Drawing.Color.Red
-            sprExtrato.Item(5, vRow).Value = Format(mSaldo, "#,##0.00") & "-"
+            sprExtrato.Item(5, vRow).Value = Format(Math.Abs(mSaldo), "#,##0.00") & "-"
         Else
             sprExtrato.Item(5, vRow).Style.SelectionForeColor = System.Drawing.Color.Black
             sprExtrato.Item(5, vRow).Style.ForeColor = System.Drawing.Color.Black
