@@ -167,8 +167,8 @@ Partial Public Class frmCLICadastraMDI
     End Sub
 
     ''' <summary>
-    ''' Resets every extended field to its empty value. Combo fields only lose their text here, and
-    ''' their Tag is not reset.
+    ''' Resets every extended field to its empty value. Combo fields lose their text and their Tag
+    ''' is set to " 0".
     ''' </summary>
     Sub EXT_LimpaCampo()
         '******************************************************
@@ -212,8 +212,9 @@ Partial Public Class frmCLICadastraMDI
                 End With
             ElseIf mCampoExt(vCont).Tipo = "Combo" Then
 
-                With CType(pnlFixoExt.Controls("Ext_Txt_" & mCampoExt(vCont).Campo), ComboBox)
+                With CType(pnlFixoExt.Controls("Ext_Txt_" & mCampoExt(vCont).Campo), LansavanCombo30)
                     .Text = ""
+                    .Tag = Str(0)
                 End With
             End If
         Next
@@ -326,7 +327,7 @@ Partial Public Class frmCLICadastraMDI
                 End With
             ElseIf mCampoExt(vCont).Tipo = "Combo" Then
 
-                With CType(pnlFixoExt.Controls("Ext_Txt_" & mCampoExt(vCont).Campo), ComboBox)
+                With CType(pnlFixoExt.Controls("Ext_Txt_" & mCampoExt(vCont).Campo), LansavanCombo30)
                     ' The combo's Tag holds the SeqReg of the chosen TabExtend row, not its text.
                     ' Val turns an empty or " 0" Tag into 0.
                     vSql &= " " & mCampoExt(vCont).Campo & "     = " & Str(Val(.Tag)) & " ;" & Chr(0) & "  "
@@ -347,7 +348,7 @@ Partial Public Class frmCLICadastraMDI
         Dim rsCombo As SqlConnection = New SqlConnection
         Dim vSql As String
         Dim rsQuery As SqlDataReader = Nothing
-        Dim vNomCampo As String = Mid(sender, 8)
+        Dim vNomCampo As String = Mid(sender.Name, 9)
         ' The form is marked as changed even when the insert is refused or fails.
         vFlaAlt = True
         Try
