@@ -95,7 +95,7 @@ Partial Public Class frmCLICadastraMDI
         txtCodFreCli.ReadOnly = Not vHab
         txtNomFreCli.Locked = Not vHab
         cboRegTrib.Enabled = vHab
-        txtVlrLimite.ReadOnly = Not vHab
+        txtVlrLimite.ReadOnly = Not (vHab And vHabLimCre)
         txtVlrDesCta.ReadOnly = Not vHab
         txtCodAtv.ReadOnly = Not vHab
         txtNomAtv.Locked = Not vHab
@@ -107,7 +107,7 @@ Partial Public Class frmCLICadastraMDI
         txtCodFreCli.BackColor = vCor
         txtNomFreCli.BackColor = vCor
         cboRegTrib.BackColor = vCor
-        txtVlrLimite.BackColor = vCor
+        txtVlrLimite.BackColor = IIf(vHabLimCre, vCor, pnlEdicao.BackColor)
         txtVlrDesCta.BackColor = vCor
         txtCodAtv.BackColor = vCor
         txtNomAtv.BackColor = vCor
@@ -119,7 +119,7 @@ Partial Public Class frmCLICadastraMDI
         txtCodFreCli.TabStop = vHab
         txtNomFreCli.TabStop = vHab
         cboRegTrib.TabStop = vHab
-        txtVlrLimite.TabStop = vHab
+        txtVlrLimite.TabStop = vHab And vHabLimCre
         txtVlrDesCta.TabStop = vHab
         txtCodAtv.TabStop = vHab
         txtNomAtv.TabStop = vHab
@@ -245,6 +245,7 @@ Partial Public Class frmCLICadastraMDI
             gSubLimpaTela()
             lblRecCur.Text = Trim(0)
             Cursor.Current = Cursors.Default
+            vConn.Close()
             Exit Sub
         End If
 
