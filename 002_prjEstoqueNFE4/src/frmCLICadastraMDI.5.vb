@@ -32,7 +32,7 @@ Partial Public Class frmCLICadastraMDI
             Case 0
                 Dim lnCodCon As Integer
 
-                lnCodCon = Val(sprContato.Item(0, sprContato.CurrentCell.RowIndex).Value)
+                If sprContato.CurrentCell IsNot Nothing Then lnCodCon = Val(sprContato.Item(0, sprContato.CurrentCell.RowIndex).Value)
 
                 ' A nonzero code counts as True. A blank or non-numeric first cell gives Val = 0,
                 ' so nothing is deleted.
@@ -45,6 +45,7 @@ Partial Public Class frmCLICadastraMDI
                                 If gFunMostra(rx, "Qtde", 0) > 0 Then
                                     If MsgBox("Existe(m) " & Str(gFunMostra(rx, "Qtde", 0)) & " Eventos relacionados a ele, deseja excluir assim mesmo ?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                                         rx.Close()
+                                        cn.Close()
                                         Exit Sub
                                     End If
                                     ' The reader is closed before the UPDATE because a
@@ -68,10 +69,11 @@ Partial Public Class frmCLICadastraMDI
                                     ' On cancel the contact is kept and its events are left
                                     ' unchanged.
                                     If frmGENSubst.mnCancel Then
+                                        cn.Close()
                                         Exit Sub
                                     Else
                                         'Muda o nome do contato destino no link do evento
-                                        snSQL = "UPDATE EveEvento SET CodSol = " & Str(frmGENSubst.mnCodDest) & " WHERE CodSol = " & Str(lnCodCon) & "  "
+                                        snSQL = "UPDATE EveEvento SET CodSol = " & Str(frmGENSubst.mnCodDest) & " WHERE TipMov = '" & "CLI" & "' AND CodMov = " & Str(mnCodCli) & " AND CodSol = " & Str(lnCodCon) & "  "
                                         gFunExeSQL(cn, snSQL, False, "")
                                     End If
 
@@ -161,7 +163,7 @@ Partial Public Class frmCLICadastraMDI
         Select Case Val(Strings.Right(sender.name, 1))
 
             Case 0
-                If sprContato.RowCount = 0 Then Exit Sub
+                If sprContato.RowCount = 0 Then cn.Close() : Exit Sub
                 lnCodCon = Val(sprContato.Item(0, sprContato.CurrentCell.RowIndex).Value)
                 If lnCodCon Then
 
@@ -170,6 +172,7 @@ Partial Public Class frmCLICadastraMDI
             Case 1
 
         End Select
+        cn.Close()
 
     End Sub
 
@@ -232,7 +235,7 @@ Partial Public Class frmCLICadastraMDI
         Dim snCampo As String
         ' Text from position 13 onward is the field suffix. A 12-character prefix followed by
         ' "Dta1" gives "Dta1", which finds Ext_Txt_Dta1 and Ext_Txt_ate_Dta1.
-        snCampo = Mid(sender, 13)
+        snCampo = Mid(sender.Name, 13)
 
         Dim lnTxt_ini As DateTimePicker
         Dim lnTxt_ate As DateTimePicker
@@ -341,7 +344,7 @@ Partial Public Class frmCLICadastraMDI
         frmPRTSeleciona.Top = lnAlt + cmdImprime.Height
         frmPRTSeleciona.ShowDialog()
 
-        If frmPRTSeleciona.mnCancel Then Exit Sub
+        If frmPRTSeleciona.mnCancel Then cn.Close() : Exit Sub
 
         If UCase(laRela(frmPRTSeleciona.lstListagem.SelectedIndex)) = UCase("relCliente") Then
             ' The report gets "customer;contact" parameters. An empty contact Tag gives 0.
@@ -354,11 +357,11 @@ Partial Public Class frmCLICadastraMDI
 
                 snSQL = snSQL + "   StMovPedVenda.FlaOrc = 1 AND "
                 If gsFiltroOrc <> "" Then
-                    snSQL = snSQL + "   " + gsFiltroOrc + " "
+                    snSQL = snSQL + "   " + gsFiltroOrc + " AND "
                 End If
 
                 If gsFiltroVen <> "" Then
-                    snSQL = snSQL + "   " + gsFiltroVen + " "
+                    snSQL = snSQL + "   " + gsFiltroVen + " AND "
                 End If
 
                 If gsFiltroCli <> "" Then
@@ -418,7 +421,7 @@ Partial Public Class frmCLICadastraMDI
                 snSQL = ""
                 snSQL = snSQL + "WHERE "
                 If gsFiltroCon <> "" Then
-                    snSQL = snSQL + "   " + gsFiltroCon + " "
+                    snSQL = snSQL + "   " + gsFiltroCon + " AND "
                 End If
 
                 If gsFiltroCli <> "" Then
@@ -437,8 +440,8 @@ Partial Public Class frmCLICadastraMDI
                     snSQL = snSQL + "   AND "
                 End If
 
-                ' gsFiltroCon is added without "AND ", so when it is the last piece the cut takes
-                ' its final four characters.
+                ' gsFiltroCon is added with a trailing "AND ", so the cut removes only that
+                ' "AND " when it is the last piece.
                 snSQL = Mid(snSQL, 1, Len(snSQL) - 4)
                 ' Contact listings have no prefix, so the whole code is passed.
                 gSubImprimeConfDB(gdbsys, laRela(frmPRTSeleciona.lstListagem.SelectedIndex), snSQL)
