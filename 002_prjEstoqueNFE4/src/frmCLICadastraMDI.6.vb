@@ -32,6 +32,7 @@ Partial Public Class frmCLICadastraMDI
             Exit Sub
         End Try
 
+        Try
         sLinha = vbCrLf
 
         If mnProcura = False Then
@@ -113,7 +114,7 @@ Partial Public Class frmCLICadastraMDI
                         sSQL = sSQL & "   AND SeqReg <> '" & Trim(mnCodCli) & "' "
                     End If
                     If gSubOpenDynaset(cnLoc, sSQL, RdoCli, 0) Then
-                        If gFunMostra(RdoCli, "Qtde", 0) > 0 Then
+                        If RdoCli.Read AndAlso gFunMostra(RdoCli, "Qtde", 0) > 0 Then
                             RdoCli.Close()
                             If vCodCgcCpfOld = gFunGetValor_masked(txtCodCgcCpf) Then
                                 If MsgBox("CNPJ/CPF já existente, continua assim mesmo ?", vbCritical + vbQuestion + vbYesNo) <> vbYes Then
@@ -143,7 +144,7 @@ Partial Public Class frmCLICadastraMDI
                         sSQL = sSQL & "   AND SeqReg <> '" & Trim(mnCodCli) & "' "
                     End If
                     If gSubOpenDynaset(cnLoc, sSQL, RdoCli, 0) Then
-                        If gFunMostra(RdoCli, "Qtde", 0) > 0 Then
+                        If RdoCli.Read AndAlso gFunMostra(RdoCli, "Qtde", 0) > 0 Then
                             RdoCli.Close()
                             MsgBox("Código já existente")
                             txtCodCli.Focus()
@@ -383,6 +384,7 @@ Partial Public Class frmCLICadastraMDI
             sSQL = sSQL & "EXEC GravaControle @Identidade = @SeqCli  "
             If Not gFunExeSQL(cnLoc, sSQL, False, "") Then
                 MsgBox("Erro:  " & gsErro)
+                Exit Sub
             End If
 
             If mnCodCli <= 0 Then
@@ -726,7 +728,9 @@ Partial Public Class frmCLICadastraMDI
             mSubHabTela(False)
             Cursor.Current = System.Windows.Forms.Cursors.Default
         End If
-        cnLoc.Close()
+        Finally
+            cnLoc.Close()
+        End Try
     End Sub
 
 
