@@ -199,6 +199,7 @@ Partial Public Class frmCLICadastraMDI
                         SQL = SQL & "FROM "
                         SQL = SQL & "   SysFrete "
                         gSubOpenDynaset(RdoTrans, SQL, RdoTra, 0)
+                        RdoTra.Read()
                         ' The new carrier code is the current MAX(CodFre) plus one, so a MAX of 41
                         ' gives 42 before gParCodTraFormato is applied. The "0000" default makes
                         ' the first code 1.
