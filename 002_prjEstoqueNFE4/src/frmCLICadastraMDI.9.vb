@@ -126,12 +126,14 @@ Partial Public Class frmCLICadastraMDI
         Dim fill As Brush = New LinearGradientBrush(rec, Color.FromArgb(255, 223, 140), Color.FromArgb(252, 241, 199), LinearGradientMode.Horizontal)
 
         e.Graphics.FillRectangle(fill, rec)
+        fill.Dispose()
     End Sub
     Private Sub pnlCadCliente_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Tab_end_ent.Paint
         Dim pnl As Control = sender
         Dim rec As New Rectangle(0, 0, pnl.Width, pnl.Height)
         Dim fill As Brush = New LinearGradientBrush(rec, Color.FromArgb(252, 255, 244), Color.FromArgb(213, 213, 186), LinearGradientMode.ForwardDiagonal)
         e.Graphics.FillRectangle(fill, rec)
+        fill.Dispose()
 
 
         Dim vGraphic As Graphics
@@ -305,8 +307,8 @@ Partial Public Class frmCLICadastraMDI
                     mReturn = mReturn + "  (" + gFunMostra(rs, "SQL", "") + ") as " + gFunMostra(rs, "NomCampo", "") + " ,"
                 End If
             Loop
-            cnn.Close()
         End If
+        cnn.Close()
 
         If Len(mReturn) > 0 Then
             ' Drops the comma left after the last field.
@@ -363,7 +365,7 @@ Partial Public Class frmCLICadastraMDI
                     Else
                         If TypeOf (obj) Is DateTimePicker Then
                             With CType(obj, DateTimePicker)
-                                If .Enabled = False Then
+                                If .Enabled Then
                                     ' This date is treated as an empty value.
                                     If .Value <> #12/30/1899# Then
                                         vMensagem = vMensagem & vNomCampo & vbTab & Format(.Value, "yyyyMMdd") & vbNewLine
