@@ -20,6 +20,7 @@ Public Class frmCLIObsCom
         Dim br As New System.Drawing.Drawing2D.LinearGradientBrush _
             (rect, Color.FromArgb(247, 244, 253), Color.FromArgb(220, 195, 255), System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(br, rect)
+        br.Dispose()
     End Sub
 
     Private Sub frmCLIObsCom_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
