@@ -7,6 +7,7 @@ Public Class frmDBInstaceName
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
 
         ' Empty input restores the default name and keeps the dialog open.
+        txtDatabase.Text = Trim(txtDatabase.Text)
         If txtDatabase.Text = "" Then
             MsgBox("Nome do Banco de dados inválido")
             txtDatabase.Text = "sydevikdb"
@@ -36,6 +37,7 @@ Public Class frmDBInstaceName
         ' Draws a fresh diagonal gradient over the whole header on each repaint.
         Dim b As Brush = New Drawing2D.LinearGradientBrush(thisRect, Color.FromArgb(134, 134, 134), Color.FromArgb(245, 245, 245), Drawing2D.LinearGradientMode.ForwardDiagonal)
         e.Graphics.FillRectangle(b, thisRect)
+        b.Dispose()
     End Sub
 
     Private Sub pnlComando_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlComando.Paint
@@ -43,6 +45,7 @@ Public Class frmDBInstaceName
         Dim thisRect As Rectangle = New Rectangle(0, 0, ctl.Width, ctl.Height)
         Dim b As Brush = New Drawing2D.LinearGradientBrush(thisRect, Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(b, thisRect)
+        b.Dispose()
 
     End Sub
 
