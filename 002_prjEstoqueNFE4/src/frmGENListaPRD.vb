@@ -531,6 +531,8 @@ Public Class frmGENListaPRD
                 vTexto = ""
             End If
 
+            If vPalavra = "" Then e.PaintContent(e.CellBounds)
+
             Do While vPalavra <> ""
 
                 If Not String.IsNullOrEmpty(vPalavra) Then
@@ -771,9 +773,9 @@ Public Class frmGENListaPRD
                 Dim vDescricao As String
 
                 If iOrd > 0 Then
-                    vDescricao = Trim(DBGrid1.Rows(0).Cells(1).Value)
+                    vDescricao = Trim(DBGrid1.Rows(0).Cells(8).Value)
                 Else
-                    vDescricao = ""
+                    vDescricao = "ZZZZZZZZZZZZZZZZZZZZZ"
                 End If
 
                 mSQL = ""
@@ -856,7 +858,7 @@ Public Class frmGENListaPRD
             Dim vDescricao As String
 
             If DBGrid1.Rows.Count > 0 Then
-                vDescricao = Trim(DBGrid1.Rows(0).Cells(1).Value)
+                vDescricao = Trim(DBGrid1.Rows(0).Cells(8).Value)
             Else
                 vDescricao = "ZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZZ"
             End If
