@@ -43,6 +43,7 @@ Public Class frmGENPeriodo
             Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), Drawing.Drawing2D.LinearGradientMode.Vertical)
 
         e.Graphics.FillRectangle(f, p)
+        f.Dispose()
 
     End Sub
 End Class
