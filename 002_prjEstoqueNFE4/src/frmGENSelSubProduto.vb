@@ -65,6 +65,7 @@ Public Class frmGENSelSubProduto
     Private Sub sprItens_KeyDown(sender As Object, e As KeyEventArgs) Handles sprItens.KeyDown
         If e.KeyCode = Keys.Enter Then
             Call BotOK_Click(BotOK, New System.EventArgs())
+            e.Handled = True
         End If
     End Sub
 
@@ -73,6 +74,7 @@ Public Class frmGENSelSubProduto
         Dim mnRetangulo As Rectangle = New Rectangle(0, 0, mnPainel.Width, mnPainel.Height)
         Dim mnTinta As Brush = New System.Drawing.Drawing2D.LinearGradientBrush(mnRetangulo, Color.FromArgb(224, 224, 224), Color.FromArgb(136, 156, 182), Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(mnTinta, mnRetangulo)
+        mnTinta.Dispose()
 
     End Sub
 
@@ -81,6 +83,7 @@ Public Class frmGENSelSubProduto
         Dim mnRetangulo As Rectangle = New Rectangle(0, 0, mnPainel.Width, mnPainel.Height)
         Dim mnTinta As Brush = New System.Drawing.Drawing2D.LinearGradientBrush(mnRetangulo, Color.FromArgb(136, 156, 182), Color.FromArgb(224, 224, 224), Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(mnTinta, mnRetangulo)
+        mnTinta.Dispose()
     End Sub
 
     Private Sub frmGENSelSubProduto_Load(sender As Object, e As EventArgs) Handles MyBase.Load
