@@ -261,7 +261,6 @@ Public Class frmGenSelCampo
 
         mnCancel = False
 
-        lnReg = sprCampos.CurrentCell.RowIndex
         If SSTab1.SelectedTab Is TabPage2 Then
             ' With the SQL tab active, msTabela is the marker "SQL" and msCampo carries the whole
             ' statement text.
@@ -269,6 +268,7 @@ Public Class frmGenSelCampo
             msCampo = txtSQL.Text
             msTipo = ""
         Else
+            lnReg = sprCampos.CurrentCell.RowIndex
             msTabela = sprCampos.Item(0, lnReg).Value
             msCampo = sprCampos.Item(1, lnReg).Value
             msTipo = sprCampos.Item(3, lnReg).Value
@@ -336,5 +336,6 @@ Public Class frmGenSelCampo
         lpRct = New Rectangle(0, 0, lpFrm.Width, lpFrm.Height)
         lpBrh = New LinearGradientBrush(lpRct, Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(lpBrh, lpRct)
+        lpBrh.Dispose()
     End Sub
 End Class
