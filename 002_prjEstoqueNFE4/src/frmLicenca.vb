@@ -31,9 +31,10 @@ Public Class frmLicenca
         Dim Ctrl As Control = CType(sender, Control)
         Dim rect As New Rectangle(0, 0, Ctrl.Width, Ctrl.Height)
 
-        Dim brush As System.Drawing.Brush = New LinearGradientBrush(rect, Color.FromArgb(0, 103, 52), Color.FromArgb(0, 215, 107), LinearGradientMode.ForwardDiagonal)
+        Using brush As System.Drawing.Brush = New LinearGradientBrush(rect, Color.FromArgb(0, 103, 52), Color.FromArgb(0, 215, 107), LinearGradientMode.ForwardDiagonal)
 
-        e.Graphics.FillRectangle(brush, rect)
+            e.Graphics.FillRectangle(brush, rect)
+        End Using
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
