@@ -185,7 +185,7 @@ Public Class frmMATLista
             End If
         Else
             mORDER = mORDER & "ORDER BY "
-            mORDER = mORDER & "   StCadpro.Descricao , "
+            mORDER = mORDER & "   StCadpro.Descricao + "
             mORDER = mORDER & "   StCadpro.CodPrd ASC "
 
         End If
@@ -198,6 +198,7 @@ Public Class frmMATLista
                 sprPhone.Rows.Clear()
                 vRsTemp.Close()
                 mSubPesquisa = 0
+                Conn.Close()
                 Exit Function
             End If
 
@@ -258,7 +259,10 @@ Public Class frmMATLista
             Case 33
                 ' A blank key in the top row means the grid holds no data, so there is nothing to
                 ' page from.
-                If sprPhone.Item(0, 0).Value = "" Then Exit Sub
+                If sprPhone.Item(0, 0).Value = "" Then
+                    Conn.Close()
+                    Exit Sub
+                End If
                 vWhere = ""
                 vWhere = vWhere & "SET ROWCOUNT " & Str(mNumMaxLinha) & " "
                 vWhere = vWhere & mSELECT & " "
@@ -284,7 +288,7 @@ Public Class frmMATLista
                         vWhere = vWhere & "   StCadPro.CodPrd DESC "
                     End If
                 Else
-                    vWhere = vWhere & "   StCadPro.Descricao DESC, "
+                    vWhere = vWhere & "   StCadPro.Descricao + "
                     vWhere = vWhere & "   StCadPro.CodPrd DESC "
                 End If
                 vWhere = vWhere & "SET ROWCOUNT 0 "
@@ -307,7 +311,10 @@ Public Class frmMATLista
                 ' row 0 and drops the bottom row. This keeps the grid at mNumMaxLinha rows.
                 vRow = sprPhone.CurrentCell.RowIndex
                 If vRow = 0 Then
-                    If sprPhone.Item(0, 0).Value = "" Then Exit Sub
+                    If sprPhone.Item(0, 0).Value = "" Then
+                        Conn.Close()
+                        Exit Sub
+                    End If
                     vWhere = ""
                     vWhere = vWhere & "SET ROWCOUNT 1 "
                     vWhere = vWhere & mSELECT & " "
@@ -333,7 +340,7 @@ Public Class frmMATLista
                             vWhere = vWhere & "   StCadPro.CodPrd DESC "
                         End If
                     Else
-                        vWhere = vWhere & "   StCadPro.Descricao DESC, "
+                        vWhere = vWhere & "   StCadPro.Descricao + "
                         vWhere = vWhere & "   StCadPro.CodPrd DESC "
                     End If
                     vWhere = vWhere & "SET ROWCOUNT 0 "
@@ -363,7 +370,10 @@ Public Class frmMATLista
                 vRow = sprPhone.Rows.Count - 1
                 ' Trailing rows are blank when the last fetch returned less than a page, so there
                 ' is no further data to page to.
-                If sprPhone.Item(0, vRow).Value = "" Then Exit Sub
+                If sprPhone.Item(0, vRow).Value = "" Then
+                    Conn.Close()
+                    Exit Sub
+                End If
                 vWhere = ""
                 vWhere = vWhere & "SET ROWCOUNT " & Str(mNumMaxLinha) & " "
                 vWhere = vWhere & mSELECT & " "
@@ -389,7 +399,7 @@ Public Class frmMATLista
                         vWhere = vWhere & "   StCadPro.CodPrd ASC "
                     End If
                 Else
-                    vWhere = vWhere & "   StCadPro.Descricao ASC, "
+                    vWhere = vWhere & "   StCadPro.Descricao + "
                     vWhere = vWhere & "   StCadPro.CodPrd ASC "
 
                 End If
@@ -413,6 +423,10 @@ Public Class frmMATLista
                 ' drops row 0 and appends the new row, so the page slides by one.
                 vRow = sprPhone.SelectedCells(0).RowIndex
                 If vRow = sprPhone.Rows.Count - 1 Then
+                    If sprPhone.Item(0, vRow).Value = "" Then
+                        Conn.Close()
+                        Exit Sub
+                    End If
                     vWhere = ""
                     vWhere = vWhere & "SET ROWCOUNT 1 "
                     vWhere = vWhere & mSELECT & " "
@@ -438,7 +452,7 @@ Public Class frmMATLista
                             vWhere = vWhere & "   StCadPro.CodPrd ASC "
                         End If
                     Else
-                        vWhere = vWhere & "   StCadPro.Descricao ASC, "
+                        vWhere = vWhere & "   StCadPro.Descricao + "
                         vWhere = vWhere & "   StCadPro.CodPrd ASC "
 
                     End If
@@ -476,7 +490,7 @@ Public Class frmMATLista
                         vWhere = vWhere & "   StCadPro.CodPrd ASC "
                     End If
                 Else
-                    vWhere = vWhere & "   StCadPro.Descricao ASC, "
+                    vWhere = vWhere & "   StCadPro.Descricao + "
                     vWhere = vWhere & "   StCadPro.CodPrd ASC "
 
                 End If
@@ -492,8 +506,8 @@ Public Class frmMATLista
                             Call gSubPreencheRow(vRsTemp, vNewRow)
                             vNewRow = vNewRow + 1
                         Loop While vRsTemp.Read = True
-                        If vNewRow < mNumMaxLinha Then
-                            sprPhone.Rows.Insert(vNewRow, mNumMaxLinha - vNewRow)
+                        If sprPhone.Rows.Count < mNumMaxLinha Then
+                            sprPhone.Rows.Insert(sprPhone.Rows.Count, mNumMaxLinha - sprPhone.Rows.Count)
                         End If
                     End If
 
@@ -518,7 +532,7 @@ Public Class frmMATLista
                         vWhere = vWhere & "   StCadPro.CodPrd DESC "
                     End If
                 Else
-                    vWhere = vWhere & "   StCadPro.Descricao DESC, "
+                    vWhere = vWhere & "   StCadPro.Descricao + "
                     vWhere = vWhere & "   StCadPro.CodPrd DESC "
 
                 End If
@@ -668,11 +682,51 @@ Public Class frmMATLista
             frmMATCadProduto.ShowDialog()
             If frmMATCadProduto.mnCancel = False Then
                 ' After a save, the list reloads starting at the new product.
-                Call mSubPesquisa(frmMATCadProduto.msCodPrd)
+                Call mSubPesquisa(mFunIndiceProduto(frmMATCadProduto.msCodPrd))
             End If
             frmMATCadProduto.mnModoAdd = False
         End If
     End Sub
+
+    Private Function mFunIndiceProduto(ByVal vCodPrd As String) As String
+        Dim vCmd As SqlClient.SqlCommand
+        Dim vRsTemp As SqlClient.SqlDataReader
+        Dim vSql As String
+
+        mFunIndiceProduto = vCodPrd
+        Dim Conn As New SqlClient.SqlConnection
+        Try
+            Conn = New SqlClient.SqlConnection(gConnectSys)
+            Conn.Open()
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            Exit Function
+        End Try
+
+        ' The key the list is sorted by in the current order (the same INDICE as mSELECT), so the
+        ' reload starts at the product just added.
+        vSql = "SELECT "
+        If vView <> 0 Then
+            vSql = vSql & "StCadpro.Descricao + StCadpro.CodPrd AS INDICE "
+        ElseIf gParCodMatInt <> 0 Then
+            vSql = vSql & "StCadpro.CodInt AS INDICE "
+        Else
+            vSql = vSql & "StCadpro.CodPrd AS INDICE "
+        End If
+        vSql = vSql & "FROM StCadpro WHERE StCadpro.CodPrd = @CodPrd "
+        Try
+            vCmd = New SqlClient.SqlCommand(vSql, Conn)
+            vCmd.Parameters.AddWithValue("@CodPrd", Trim(vCodPrd))
+            vRsTemp = vCmd.ExecuteReader()
+            If vRsTemp.Read = True Then
+                mFunIndiceProduto = gFunMostra(vRsTemp, "INDICE", "")
+            End If
+            vRsTemp.Close()
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+        Conn.Close()
+    End Function
 
     Private Sub cmdEdita_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEdita.Click
         Dim vSprCodigo As String
@@ -760,6 +814,7 @@ Public Class frmMATLista
         ' Fills the command panel with a vertical gradient from light to darker yellow.
         Dim br As Brush = New System.Drawing.Drawing2D.LinearGradientBrush(rect, Color.FromArgb(254, 251, 226), Color.FromArgb(252, 233, 97), System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(br, rect)
+        br.Dispose()
     End Sub
 #End Region
 
@@ -801,6 +856,10 @@ Public Class frmMATLista
                 ' After the row is removed, one row past the last visible key is fetched to refill
                 ' the bottom, so the page stays full when more data exists.
                 vRow = sprPhone.RowCount - 1
+                If sprPhone.Item(0, vRow).Value = "" Then
+                    Conn.Close()
+                    Exit Sub
+                End If
                 vWhere = ""
                 vWhere = vWhere & "SET ROWCOUNT 1 "
                 vWhere = vWhere & mSELECT & " "
@@ -826,7 +885,7 @@ Public Class frmMATLista
                         vWhere = vWhere & "   StCadPro.CodPrd ASC "
                     End If
                 Else
-                    vWhere = vWhere & "   StCadPro.Descricao ASC, "
+                    vWhere = vWhere & "   StCadPro.Descricao + "
                     vWhere = vWhere & "   StCadPro.CodPrd ASC "
 
                 End If
@@ -837,10 +896,12 @@ Public Class frmMATLista
                         Call gSubPreencheRow(vRsTemp, sprPhone.Rows.Count - 1)
                     End If
                     vRsTemp.Close()
+                    Conn.Close()
                     Exit Sub
                 End If
             End If
         End If
+        Conn.Close()
     End Sub
 
 
