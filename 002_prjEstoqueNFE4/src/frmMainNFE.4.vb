@@ -124,6 +124,7 @@ Partial Public Class frmMainNFE
         Dim sysMdiObj As Object
         Dim menuItObj As Object
         Dim mnusubItObj As Object
+        Dim lbHabilita As Boolean
 
         ' Errors from late-bound access are skipped so one odd item does not stop the whole menu
         ' pass. Top-level items are not type-checked.
@@ -133,7 +134,9 @@ Partial Public Class frmMainNFE
         ' state.
         For Each sysMdiObj In Me.MenuStrip.Items
             If sysMdiObj.TAG <> "" Then
-                If gFunPegaHabilitacao(sysMdiObj.TAG, Val("0")) Then
+                lbHabilita = False
+                lbHabilita = gFunPegaHabilitacao(sysMdiObj.TAG, Val("0"))
+                If lbHabilita Then
                     sysMdiObj.Enabled = True
                 Else
                     sysMdiObj.Enabled = False
@@ -142,7 +145,9 @@ Partial Public Class frmMainNFE
             For Each menuItObj In sysMdiObj.DropDownItems
                 If TypeOf menuItObj Is ToolStripMenuItem Then
                     If Not menuItObj.TAG = "" Then
-                        If gFunPegaHabilitacao(menuItObj.TAG, Val("0")) Then
+                        lbHabilita = False
+                        lbHabilita = gFunPegaHabilitacao(menuItObj.TAG, Val("0"))
+                        If lbHabilita Then
                             menuItObj.Enabled = True
                         Else
                             menuItObj.Enabled = False
@@ -151,7 +156,9 @@ Partial Public Class frmMainNFE
                     For Each mnusubItObj In menuItObj.DropDownItems
                         If TypeOf mnusubItObj Is ToolStripMenuItem Then
                             If Not mnusubItObj.TAG = "" Then
-                                If gFunPegaHabilitacao(mnusubItObj.TAG, Val("0")) Then
+                                lbHabilita = False
+                                lbHabilita = gFunPegaHabilitacao(mnusubItObj.TAG, Val("0"))
+                                If lbHabilita Then
                                     mnusubItObj.Enabled = True
                                 Else
                                     mnusubItObj.Enabled = False
