@@ -38,7 +38,7 @@ Partial Public Class frmMainNFE
         sLocal = InputBox("Digite o local do Backup", "Backup", sLocal)
 
         ' Stops before any file is deleted if the typed folder does not exist.
-        If Dir(sLocal, vbDirectory) = "" Then
+        If sLocal = "" OrElse Dir(sLocal, vbDirectory) = "" Then
             MsgBox("Diretorio inválido")
             Exit Sub
         Else
