@@ -107,13 +107,13 @@ Partial Public Class frmMatCadNotaVenda
             tRs.Close()
         End If
 
+        ctypesql.Close()
+
         ' Cleared so mSubTrataObs fills them from the newly built text.
         txtObsNatOpe.Text = ""
         txtObsNatCorp.Text = ""
         mSubTrataObs(mObsNatOper, txtObsNatOpe)
         mSubTrataObs(mObsNatCorp, txtObsNatCorp)
-
-        ctypesql.Close()
     End Sub
 
     ''' <summary>
@@ -142,6 +142,7 @@ Partial Public Class frmMatCadNotaVenda
             MsgBox(ex.Message)
             Exit Sub
         End Try
+        Try
         'COLOCA AS OBSERVACOES GERAL
         sqlSql = vTextoOrige
         vNumIni = 1
@@ -295,8 +296,8 @@ Partial Public Class frmMatCadNotaVenda
         nIND2 = 1
         Do While InStr(vTextMsg, "<<") > 0
             nIND1 = InStr(vTextMsg, "<<")
-            If InStr(vTextMsg, ">>") > 0 Then
-                nIND2 = InStr(vTextMsg, ">>")
+            If InStr(nIND1, vTextMsg, ">>") > 0 Then
+                nIND2 = InStr(nIND1, vTextMsg, ">>")
                 ' Each closed placeholder becomes an empty Chr(3)Chr(4) pair. An unclosed "<<"
                 ' drops everything after it.
                 vTextMsg = Mid(vTextMsg, 1, nIND1 - 1) & Chr(3) & Chr(4) & Mid(vTextMsg, nIND2 + 2)
@@ -313,7 +314,6 @@ Partial Public Class frmMatCadNotaVenda
         ' extra ones are appended at the end of the text.
         For nCount = 0 To UBound(vVetConf) - 1
             nIND1 = InStr(nIND2, vTextMsg, Chr(3))
-            nIND2 = InStr(nIND1, vTextMsg, Chr(4))
             If nIND1 = 0 Then
                 If Trim(vVetConf(nCount).Valor) = "" And vVetConf(nCount).Condicao = "1" Then
                     vTextMsg = vTextMsg & Chr(3) & Chr(4)
@@ -322,6 +322,7 @@ Partial Public Class frmMatCadNotaVenda
                 End If
                 nIND2 = Len(vTextMsg)
             Else
+                nIND2 = InStr(nIND1, vTextMsg, Chr(4))
                 ' With no Chr(4) after the Chr(3), the replacement starts right after the Chr(3).
                 If nIND2 = 0 Then nIND2 = nIND1
                 If Trim(vVetConf(nCount).Valor) = "" And vVetConf(nCount).Condicao = "1" Then
@@ -333,7 +334,9 @@ Partial Public Class frmMatCadNotaVenda
         Next
         ' Trim removes spaces at the ends only; the markers stay.
         vTextBox.Text = Trim(vTextMsg)
-        ctypesql.Close()
+        Finally
+            ctypesql.Close()
+        End Try
     End Sub
 
     ''' <summary>
