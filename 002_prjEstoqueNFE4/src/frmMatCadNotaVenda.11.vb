@@ -298,11 +298,10 @@ Partial Public Class frmMatCadNotaVenda
                             ' If the query can't be opened, the item keeps its previous MVA and
                             ' the cell is not rewritten.
                             If gSubOpenDynaset(lCnn, lcCpoMVA, lReader, 0) Then
-                                ' With no row found, VlrMVA keeps its previous value, but the
-                                ' reduction below is still applied to it.
+                                ' With no row found, VlrMVA keeps its previous value and the
+                                ' reduction below is not applied to it.
                                 If lReader.Read Then
                                     mNotaItem(Lnind).VlrMVA = gFunMostra(lReader, "VlrMVA", 0)
-                                End If
 
                                 'coloca reducao de mva
                                 If lCFOPInd >= 0 Then
@@ -311,6 +310,7 @@ Partial Public Class frmMatCadNotaVenda
                                         ' RedMVA 25 gives 40 * 75 / 100 = 30.
                                         mNotaItem(Lnind).VlrMVA = mNotaItem(Lnind).VlrMVA * (100 - msCodCFOP(lCFOPInd).RedMVA) / 100
                                     End If
+                                End If
                                 End If
 
                                 sprItens.Item(mColIVA, Lnind).Value = Format(mNotaItem(Lnind).VlrMVA, "0.00")
@@ -443,7 +443,7 @@ Partial Public Class frmMatCadNotaVenda
             If lFlaDel Then
                 lInd = lInd + 1                                                         ' PROXIMO PRODUTO
             Else
-                If lInd = 0 Then lFlaEncontrou = False
+                If lInd = 0 Then lFlaEncontrou = True
                 For lInd2 = lInd To UBound(msCodCFOP) - 1    'exclui o produto pondo os demais uma posicao atras
                     ' Safe up to UBound-1 because lInd2 + 1 reaches at most the spare slot.
                     msCodCFOP(lInd2) = msCodCFOP(lInd2 + 1)
