@@ -334,11 +334,13 @@ Partial Public Class frmMatCadNotaVenda
 
             e.Handled = ITE_SprMoveLinha(txtColCodPed, e.KeyCode)
             txtColCodPed.SelectAll()
+            mValorOld = txtColCodPed.Text
         ElseIf e.KeyCode = Keys.Down Then
             Call txtColCodPed_LostFocus()
 
             e.Handled = ITE_SprMoveLinha(txtColCodPed, e.KeyCode)
             txtColCodPed.SelectAll()
+            mValorOld = txtColCodPed.Text
         End If
     End Sub
 
@@ -376,12 +378,14 @@ Partial Public Class frmMatCadNotaVenda
 
             e.Handled = ITE_SprMoveLinha(txtColSeqPed, e.KeyCode)
             txtColSeqPed.SelectAll()
+            mValorOld = Trim(Val(txtColSeqPed.Text))
         ElseIf e.KeyCode = Keys.Down Then
             Call txtColSeqPed_LostFocus()
 
 
             e.Handled = ITE_SprMoveLinha(txtColSeqPed, e.KeyCode)
             txtColSeqPed.SelectAll()
+            mValorOld = Trim(Val(txtColSeqPed.Text))
         End If
     End Sub
 
