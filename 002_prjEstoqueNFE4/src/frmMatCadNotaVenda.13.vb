@@ -52,6 +52,7 @@ Partial Public Class frmMatCadNotaVenda
                 vMSG = "Excedeu o limite de " & Str(990) & " linhas "
                 txtColDesc.Tag = "NaoProcura" : txtColDesc.Text = "" : txtColDesc.Tag = ""
                 txtColDescGen.Text = ""
+                mCon.Close()
                 Return False
             End If
         End If
@@ -213,6 +214,7 @@ Partial Public Class frmMatCadNotaVenda
                 If mItem.FlaDesativo = True Then
                     txtColCodigo.Tag = "NaoProcura" : txtColCodigo.Text = "" : txtColCodigo.Tag = ""
                     ITE_SprIncluiNovoItem = False : vMSG = "Produto [" & mItem.Descricao & "] está desabilitado"
+                    mCon.Close()
                     Exit Function
                 End If
 
@@ -243,6 +245,7 @@ Partial Public Class frmMatCadNotaVenda
                             txtColDescGen.Locked = False : txtColDescGen.BackColor = Color.White
                         End If
                         txtColDesc.Text = "" : txtColDesc.Tag = ""
+                        mCon.Close()
                         Return False
                     End If
                     mCodSeqInc = mCodSeqInc + 1
