@@ -255,7 +255,7 @@ Partial Public Class frmMatCadNotaVenda
             If (
                     (nCST = "10" Or nCST = "30" Or nCST = "70" Or nCST = "90" Or
                      nCST = "201" Or nCST = "202" Or nCST = "900") And msCodCFOP(nItemCFO).FlaSub = True And
-                    (mNotaItem(i).VlrMVA <> -1)
+                    (nItem(i).VlrMVA <> -1)
                 ) Then
 
                 ' When IPI is not already in the amount, it is added to the ST base.
@@ -284,7 +284,7 @@ Partial Public Class frmMatCadNotaVenda
             End If
 
             '12/2013 ICMS ST ja pago
-            If nCST = "60" Or nCST = "500" And mNotaItem(i).VlrMVA <> -1 Then
+            If (nCST = "60" Or nCST = "500") And nItem(i).VlrMVA <> -1 Then
                 ' ST already paid: the base is the item total raised by MVA, and the value is the
                 ' difference of both amounts at the state rate. Example: 100.00, MVA 40, 18% gives
                 ' 25.20 - 18.00 = 7.20.
