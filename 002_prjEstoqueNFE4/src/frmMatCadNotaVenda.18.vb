@@ -128,6 +128,7 @@ Partial Public Class frmMatCadNotaVenda
                         vSql = vSql & "   (TipMov = 'NFDT' AND CodMov = " & Str(vSeqReg) & " AND FlaCtbAlt = 0 ) OR " & vbCrLf
                         vSql = vSql & "   (TipMov = 'NFIC' AND CodMov = " & Str(vSeqReg) & " AND FlaCtbAlt = 0 ) " & vbCrLf
                         If Not gFunExeSQL(Cn, vSql, False, "") Then 'Executar o comando SQL
+                            Cn.Close()
                             Exit Sub
                         End If
                     End If
@@ -1371,6 +1372,9 @@ Partial Public Class frmMatCadNotaVenda
                     vCn_Exp.Open()
                 Catch ex As Exception
                     MsgBox(ex.Message)
+                    vTabela.Dispose()
+                    Cn.Close()
+                    sprItens.Visible = True
                     Exit Sub
                 End Try
                 vSQL_Exp = "SELECT * FROM StMovItemVda_Exp WHERE SeqReg = " & Trim(gFunMostraTbl(vTabela.Rows(x).Item("SeqReg"), 0))
