@@ -390,6 +390,7 @@ Dim mnCodCgcCpfPEnt As String
 
         Else
             SDr.Close()
+            cnn.Close()
             Exit Sub
 
         End If
@@ -645,7 +646,7 @@ Dim mnCodCgcCpfPEnt As String
         ' When several orders are merged, the unit price is the weighted average. Example: 2 at 10
         ' plus 3 at 12 gives (20 + 36) / 5 = 11.20. A zero summed quantity falls back to the
         ' highest stored unit price.
-        If gParNFeMult = 0 Or UBound(mnCodMovOrcArr) = 0 Then
+        If gParNFeMult <> 0 Or UBound(mnCodMovOrcArr) = 0 Then
             mySql = mySql & "   MAX(StMovItemPed.VlrUnit)     as VlrUnit, "
 
         Else
@@ -997,7 +998,7 @@ Dim mnCodCgcCpfPEnt As String
     ' mCT counts item rows to find the row that takes the remainder. When grouping per order, the
     ' reset at each new CodMov makes the first row of each order count 1, so mCT reaches that
     ' order's QtdItens on its last row.
-    mCT = 1
+    mCT = 0
 
     Dim mnIndice As Integer
 
@@ -1285,7 +1286,11 @@ Dim mnCodCgcCpfPEnt As String
                 ' On the counted last row the charge not yet spread is divided by its quantity, so
                 ' the parts add back to the whole charge up to the 2-place rounding. Example:
                 ' charge 30 with 20.01 already spread over 3 units gives 9.99 / 3 = 3.33.
-                mValOut = Math.Round(CDec(CDec(mValOut) / gFunMostraTbl(mTb.Rows(mi)("Qtde"), 0)), 2)
+                If gFunMostraTbl(mTb.Rows(mi)("Qtde"), 0) = 0 Then
+                    mValOut = Math.Round(mValOut, 2)
+                Else
+                    mValOut = Math.Round(CDec(CDec(mValOut) / gFunMostraTbl(mTb.Rows(mi)("Qtde"), 0)), 2)
+                End If
             Else
                 mValOut = (mnDescIns * (mnVlrVdL * gFunMostraTbl(mTb.Rows(mi)("Qtde"), 0))) / mnVlrTotMerc
 
@@ -1351,7 +1356,7 @@ Dim mnCodCgcCpfPEnt As String
                 End If
             End If
         Else
-            If msCodCFOP(mSeekCFO).AliICMSOut < mNotaItem(mi).AliICMSItem Then
+            If mSeekCFO > -1 AndAlso msCodCFOP(mSeekCFO).AliICMSOut < mNotaItem(mi).AliICMSItem Then
                 mNotaItem(mi).AliICMS = msCodCFOP(mSeekCFO).AliICMSOut
             Else
                 mNotaItem(mi).AliICMS = mNotaItem(mi).AliICMSItem
