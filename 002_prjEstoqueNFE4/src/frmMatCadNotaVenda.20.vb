@@ -554,11 +554,11 @@ Partial Public Class frmMatCadNotaVenda
                 mNotaItem(lin).VlrTotalOld = gFunMostra(AdoStf, "VlrTotal", 0)
                 mNotaItem(lin).VlrBase = gFunMostra(AdoStf, "VlrBase", 0)
                 mNotaItem(lin).VlrBaseOld = gFunMostra(AdoStf, "VlrBase", 0)
-                ' The old ICMS and IPI are recomputed from the base and the item rates, rounded to
+                ' The old ICMS is recomputed from the base and the item rate, rounded to
                 ' 2 places, instead of reading the stored VlrIcms. Example: 1000 x 12 / 100 =
-                ' 120.00.
+                ' 120.00. The old IPI is the VlrTotalIPI computed by the query.
                 mNotaItem(lin).VlrIcmsOld = Math.Round((gFunMostra(AdoStf, "VlrBase", 0) * gFunMostra(AdoStf, "PerICMS", 0)) / 100, 2)
-                mNotaItem(lin).VlrIPIOld = Math.Round((gFunMostra(AdoStf, "VlrBase", 0) * gFunMostra(AdoStf, "PerIPI", 0)) / 100, 2)
+                mNotaItem(lin).VlrIPIOld = gFunMostra(AdoStf, "VlrTotalIPI", 0)
                 mNotaItem(lin).VlrBaseSubOld = gFunMostra(AdoStf, "VlrBaseSub", 0)
                 mNotaItem(lin).VlrIcmsSubOld = gFunMostra(AdoStf, "VlrIcmsSub", 0)
                 mNotaItem(lin).VlrMVA = gFunMostra(AdoStf, "VlrMVA", -1)
