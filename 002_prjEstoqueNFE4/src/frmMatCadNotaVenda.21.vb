@@ -155,7 +155,7 @@ Partial Public Class frmMatCadNotaVenda
                     If txtVlrBaseICM.Value <> 0 Then
                         If vVlrBaseOld Then
                             mNotaItem(i).VlrBase = Math.Round((txtVlrBaseICM.Value / vVlrBaseOld) * mNotaItem(i).VlrBaseOld, 2)
-                        ElseIf vVlrTotalOverOld Then
+                        ElseIf vVlrTotalOld Then
                             mNotaItem(i).VlrBase = Math.Round((txtVlrBaseICM.Value / vVlrTotalOld) * mNotaItem(i).VlrTotalOld, 2)
                         Else
                             mNotaItem(i).VlrBase = Math.Round((txtVlrBaseICM.Value / (vItemNotOver + 1)), 2)
@@ -168,7 +168,7 @@ Partial Public Class frmMatCadNotaVenda
                     If txtVlrICMS.Value <> 0 Then
                         If vVlrIcmsOld Then
                             mNotaItem(i).VlrICms = Math.Round((txtVlrICMS.Value / vVlrIcmsOld) * mNotaItem(i).VlrIcmsOld, 2)
-                        ElseIf vVlrTotalOverOld Then
+                        ElseIf vVlrTotalOld Then
                             mNotaItem(i).VlrICms = Math.Round((txtVlrICMS.Value / vVlrTotalOld) * mNotaItem(i).VlrTotalOld, 2)
                         Else
                             mNotaItem(i).VlrICms = Math.Round((txtVlrICMS.Value / (vItemNotOver + 1)), 2)
@@ -181,7 +181,7 @@ Partial Public Class frmMatCadNotaVenda
                     If txtVlrIPI.Value <> 0 Then
                         If vVlrIpiOld Then
                             mNotaItem(i).VlrIPI = Math.Round((txtVlrIPI.Value / vVlrIpiOld) * mNotaItem(i).VlrIPIOld, 2)
-                        ElseIf vVlrTotalOverOld Then
+                        ElseIf vVlrTotalOld Then
                             mNotaItem(i).VlrIPI = Math.Round((txtVlrIPI.Value / vVlrTotalOld) * mNotaItem(i).VlrTotalOld, 2)
                         Else
                             mNotaItem(i).VlrIPI = Math.Round((txtVlrIPI.Value / (vItemNotOver + 1)), 2)
@@ -194,7 +194,7 @@ Partial Public Class frmMatCadNotaVenda
                     If txtVlrBaseICMSSub.Value <> 0 Then
                         If vVlrBaseSubOld Then
                             mNotaItem(i).VlrBaseSub = Math.Round((txtVlrBaseICMSSub.Value / vVlrBaseSubOld) * mNotaItem(i).VlrBaseSubOld, 2)
-                        ElseIf vVlrTotalOverOld Then
+                        ElseIf vVlrTotalOld Then
                             mNotaItem(i).VlrBaseSub = Math.Round((txtVlrBaseICMSSub.Value / vVlrTotalOld) * mNotaItem(i).VlrTotalOld, 2)
                         Else
                             mNotaItem(i).VlrBaseSub = Math.Round((txtVlrBaseICMSSub.Value / (vItemNotOver + 1)), 2)
@@ -207,7 +207,7 @@ Partial Public Class frmMatCadNotaVenda
                     If txtVlrICMSSub.Value <> 0 Then
                         If vVlrIcmsSubOld Then
                             mNotaItem(i).VlrIcmsSub = Math.Round((txtVlrICMSSub.Value / vVlrIcmsSubOld) * mNotaItem(i).VlrIcmsSubOld, 2)
-                        ElseIf vVlrTotalOverOld Then
+                        ElseIf vVlrTotalOld Then
                             mNotaItem(i).VlrIcmsSub = Math.Round((txtVlrICMSSub.Value / vVlrTotalOld) * mNotaItem(i).VlrTotalOld, 2)
                         Else
                             mNotaItem(i).VlrIcmsSub = Math.Round((txtVlrICMSSub.Value / (vItemNotOver + 1)), 2)
