@@ -63,6 +63,7 @@ Partial Public Class frmMatCadNotaVenda
           vSQL = vSQL & "     ON stCliente.SeqReg = stMovNotaVda.SeqCli "
           vSQL = vSQL & "WHERE "
           vSQL = vSQL & "   stMovNotaVda.CodNot = '" & Replace(vCodNot, "'", "''") & "' AND "
+          vSQL = vSQL & "   stMovNotaVda.SeqEmp = " & Str(mnSeqEmp) & " AND "
           vSQL = vSQL & "   stMovNotaVda.CodLoj = " & Str(mnCodLoj)
 
           ' The Tag holds "NaoProcura" only while the list is rebuilt and is reset to empty after
