@@ -449,6 +449,8 @@ Partial Public Class frmMatCadNotaVenda
 
             Me.Tag = "INVALIDO"
 
+            cConn.Close()
+
             Exit Sub
 
         End If
