@@ -276,7 +276,7 @@ Partial Public Class frmMatCadNotaVenda
                             MsgBox("Codigo inválido")
 
                             gSubSetValor_masked(txtCfoOpr, "", False)
-                            cboNatOper.SelectedIndex = 0
+                            cboNatOper.SelectedIndex = -1
                             tbl.Close()
                             sqlCn.Close()
 
