@@ -443,7 +443,7 @@ Partial Public Class frmMatCadNotaVenda
             dbsSQL = dbsSQL & "INSERT INTO stMovNotaVda "
             dbsSQL = dbsSQL & "   " & gFunInsertUpdate2(dbsSQL_2, 0) & " " & vbNewLine
             dbsSQL = dbsSQL & "" & vbNewLine
-            dbsSQL = dbsSQL & "SELECT @SeqReg = IDENT_CURRENT('stMovNotaVda') " & vbNewLine
+            dbsSQL = dbsSQL & "SELECT @SeqReg = SCOPE_IDENTITY() " & vbNewLine
 
             dbsSQL = dbsSQL & "" & vbNewLine
             ' Only indexes 0 to UBound-1 of mnCodMovOrcArr are linked. With UBound 3, entries 0, 1
@@ -613,7 +613,7 @@ Partial Public Class frmMatCadNotaVenda
                     dbsSQL_2 = dbsSQL_2 & "UserIDAdd  = '" & gsUserId & "' ;" & vbNullChar & "  "
                     dbsSQL = dbsSQL & "INSERT INTO stCliente " & gFunInsertUpdate2(dbsSQL_2, 0) & "  " & vbNewLine
 
-                    dbsSQL = dbsSQL & "SELECT @SeqCli = IDENT_CURRENT('stCliente')  " & vbNewLine
+                    dbsSQL = dbsSQL & "SELECT @SeqCli = SCOPE_IDENTITY()  " & vbNewLine
 
                     If gParCodigoClienteAutoInc <> 0 Then
                         dbsSQL = dbsSQL & "EXEC "
@@ -1432,7 +1432,14 @@ Partial Public Class frmMatCadNotaVenda
         dbsSQL = dbsSQL & "   SeqEmp = " & Str(mnSeqEmp) & " AND  " & vbNewLine
         dbsSQL = dbsSQL & "   CodLoj = " & Str(mnCodLoj) & " AND  " & vbNewLine
         dbsSQL = dbsSQL & "   CodMov = " & Str(mnCodDoc) & "  " & vbNewLine
-        gFunExeSQL(cn, dbsSQL, False)
+        If gFunExeSQL(cn, dbsSQL, False) = False Then
+            frmGENStatus.Close()
+            MsgBox("A rotina de gravação dos totais da Nota falhou")
+            System.Windows.Forms.Cursor.Current = Cursors.Default
+            cn.Close()
+
+            Exit Sub
+        End If
 
 
         ' Grava a composicao  ---------------------------------------------------------------------------------------------
