@@ -41,6 +41,7 @@ Partial Public Class frmMatCadNotaVenda
         ' The loop below stops at UBound - 1, so the last slot is never saved. A UBound of 0
         ' therefore means no rows to save.
         If UBound(mNotaItemComp) = 0 Then
+            vbConnect.Close()
             mFunGravaComposicao = True
             Exit Function
         End If
@@ -150,6 +151,7 @@ Partial Public Class frmMatCadNotaVenda
             ' own.
             If Len(vCmdSQL) > 10000 Then
                 If gFunExeSQL(vbConnect, vCmdSQL, False, "") = False Then
+                    vbConnect.Close()
                     frmGENStatus.Close()
                     Cursor.Current = System.Windows.Forms.Cursors.Default
                     mFunGravaComposicao = False
@@ -199,6 +201,7 @@ Partial Public Class frmMatCadNotaVenda
         vCmdSQL = vCmdSQL & "         END " & vQuebra
         vCmdSQL = vCmdSQL & "   DEALLOCATE DelItemPedCur " & vQuebra
         If gFunExeSQL(vbConnect, vCmdSQL, False, "") = False Then
+            vbConnect.Close()
             frmGENStatus.Close()
             Cursor.Current = System.Windows.Forms.Cursors.Default
             mFunGravaComposicao = False
