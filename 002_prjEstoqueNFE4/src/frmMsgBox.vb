@@ -14,6 +14,8 @@ Public Class FrmMsgBox
         ' Setup only runs when the style differs from the previous call. -1 matches no style, so
         ' the first call always runs it.
         If Not vLastStilo = vStilo Then
+            RemoveHandler FundoMsg.Paint, AddressOf FundoMsg_azul
+            RemoveHandler FundoMsg.Paint, AddressOf FundoMsg_amarelo
             If vStilo = MsgBoxStyle.Information Then
                 AddHandler FundoMsg.Paint, AddressOf FundoMsg_azul
                 lblBarra.Text = "Aviso"
@@ -110,6 +112,7 @@ Public Class FrmMsgBox
         ' An empty title keeps the style's default text.
         If Not ShowBarra = "" Then
             lblBarra.Text = ShowBarra
+            vLastStilo = -1
         End If
 
         LblMsgBox.Text = ShowTxt
@@ -169,6 +172,7 @@ Public Class FrmMsgBox
         Dim r As Rectangle = New Rectangle(0, 0, c.Width, c.Height)
         Dim b As Brush = New Drawing2D.LinearGradientBrush(r, Color.FromArgb(0, 17, 66), Color.FromArgb(0, 44, 174), Drawing2D.LinearGradientMode.ForwardDiagonal)
         e.Graphics.FillRectangle(b, r)
+        b.Dispose()
     End Sub
 
     Private Sub FundoMsg_azul(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -176,6 +180,7 @@ Public Class FrmMsgBox
         Dim r As Rectangle = New Rectangle(0, 0, c.Width, c.Height)
         Dim b As Brush = New Drawing2D.LinearGradientBrush(r, Color.FromArgb(255, 255, 255), Color.FromArgb(220, 228, 237), Drawing2D.LinearGradientMode.ForwardDiagonal)
         e.Graphics.FillRectangle(b, r)
+        b.Dispose()
     End Sub
 
     Private Sub FundoMsg_amarelo(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -183,6 +188,7 @@ Public Class FrmMsgBox
         Dim r As Rectangle = New Rectangle(0, 0, c.Width, c.Height)
         Dim b As Brush = New Drawing2D.LinearGradientBrush(r, Color.FromArgb(255, 255, 234), Color.FromArgb(255, 255, 138), Drawing2D.LinearGradientMode.ForwardDiagonal)
         e.Graphics.FillRectangle(b, r)
+        b.Dispose()
     End Sub
 
     Private Sub BtnCancel_Click(sender As System.Object, e As System.EventArgs) Handles BtnCancel.Click
