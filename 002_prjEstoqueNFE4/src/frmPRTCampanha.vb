@@ -36,9 +36,9 @@ Public Class frmPRTCampanha
             mdbsTmp.Close()
         End If
 
-        lstCampanha.DataSource = mvListItems
         lstCampanha.DisplayMember = "Tipo"
         lstCampanha.ValueMember = "Codigo"
+        lstCampanha.DataSource = mvListItems
     End Sub
 
     Private Sub cmdCancela_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancela.Click
