@@ -68,7 +68,7 @@ Public Class frmTABNatUF
                         ' follows.
                         Vlr = Mid(txtObsNota.Text, 1, txtObsNota.SelectionStart) & "<<" & sCampo & ">>" & Mid(txtObsNota.Text, (txtObsNota.SelectionStart + txtObsNota.SelectionLength) + 1)
                     Else
-                        Vlr = "<<" & sCampo & ">>" & txtObsNota.Text
+                        Vlr = "<<" & sCampo & ">>" & Mid(txtObsNota.Text, txtObsNota.SelectionLength + 1)
                     End If
 
                     txtObsNota.Text = Vlr
@@ -77,7 +77,7 @@ Public Class frmTABNatUF
                     If txtObsCorp.SelectionStart > 0 Then
                         Vlr = Mid(txtObsCorp.Text, 1, txtObsCorp.SelectionStart) & "<<" & sCampo & ">>" & Mid(txtObsCorp.Text, (txtObsCorp.SelectionStart + txtObsCorp.SelectionLength) + 1)
                     Else
-                        Vlr = "<<" & sCampo & ">>" & txtObsCorp.Text
+                        Vlr = "<<" & sCampo & ">>" & Mid(txtObsCorp.Text, txtObsCorp.SelectionLength + 1)
                     End If
 
                     txtObsCorp.Text = Vlr
