@@ -12,6 +12,7 @@ Partial Public Class frmTABNatureza
         Dim vObservacao, vObsCorNot         As String
         Dim vRedMVA                         As Decimal
         Dim rs                              As SqlDataReader = Nothing
+        Dim vSqlPadrao                      As String = ""
 
         If cboTipoIPI.SelectedIndex < 0 Then
             MsgBox("Deve-se preencher o CST do IPI")
@@ -42,7 +43,7 @@ Partial Public Class frmTABNatureza
             If Mid(txtCodHis.Text, 1, 1) <> "2" And Mid(txtCodHis.Text, 1, 1) <> "6" Then y = y & "   FlaOutUF = 0 AND "
             y = y & "   FlaModoVenda = " & Str(cboModoVenda.SelectedIndex) & " AND "
             y = y & "   FlaRegTrib   = " & Str(CboRegTrib.SelectedIndex) & " AND "
-            If cboTipoOpe.SelectedIndex = 5 Or cboTipoOpe.SelectedIndex = 7 Or cboTipoOpe.SelectedIndex = 18 Or cboTipoOpe.SelectedIndex = 19 Or cboTipoOpe.SelectedIndex = 20 Then
+            If cboTipoOpe.SelectedIndex = 5 Or cboTipoOpe.SelectedIndex = 7 Or cboTipoOpe.SelectedIndex = 13 Or cboTipoOpe.SelectedIndex = 18 Or cboTipoOpe.SelectedIndex = 19 Or cboTipoOpe.SelectedIndex = 20 Then
                 y = y & "   FlaSubTrib   = 1 "
             Else
                 y = y & "   FlaSubTrib   = 0 "
@@ -91,7 +92,7 @@ Partial Public Class frmTABNatureza
             Else
                 y = y & "   AND (COALESCE(CST,'') = '' OR COALESCE(CST,'') = '00') "
             End If
-            gFunExecutaSQL(y, False, "")
+            vSqlPadrao = y
         End If
 
         x = ""
@@ -598,6 +599,10 @@ Partial Public Class frmTABNatureza
             End If
         End If
 
+        If vSqlPadrao <> "" Then
+            gFunExecutaSQL(vSqlPadrao & "   AND CodCfo <> '" & gFunGetValor_masked(txtCodHis) & "' ", False, "")
+        End If
+
         y = ""
         For I = 0 To sprCFO.RowCount - 1
 
@@ -659,7 +664,7 @@ Partial Public Class frmTABNatureza
                     y = y & "       UF = '" & gFunTrataAspa(vUF) & "' "
                 End If
             Else
-                y = ""
+                y = y & " "
                 y = y & "UPDATE "
                 y = y & "   SysNatOperacao "
                 y = y & "SET "
