@@ -39,7 +39,7 @@ Public Class frmTALGenerico
     End Sub
 
     Private Sub cmdEdita_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEdita.Click
-        Grid1_CellDoubleClick(Grid1, New DataGridViewCellEventArgs(Grid1.CurrentCell.ColumnIndex, Grid1.CurrentCell.RowIndex))
+        If Grid1.CurrentCell IsNot Nothing Then Grid1_CellDoubleClick(Grid1, New DataGridViewCellEventArgs(Grid1.CurrentCell.ColumnIndex, Grid1.CurrentCell.RowIndex))
     End Sub
 
     Private Sub cmdFim_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFim.Click
@@ -126,5 +126,6 @@ Public Class frmTALGenerico
         Dim rBrush As Rectangle = New Rectangle(0, 0, objSender.Width, objSender.Height)
         Dim orangeBrush As Brush = New LinearGradientBrush(rBrush, Color.FromArgb(255, 232, 187), Color.FromArgb(253, 202, 64), LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(orangeBrush, rBrush)
+        orangeBrush.Dispose()
     End Sub
 End Class
