@@ -160,7 +160,7 @@ Public Class frmTABFrete
 
         If (mnAddRec = -1) Then
             ' A duplicate code shows a message and keeps the form open with nothing written.
-            SQL = "SELECT count(*) as Conta FROM SysFrete " & "WHERE CodFre = '" & Replace(txtCodFre.Text, "'", "''") & "'"
+            SQL = "SELECT count(*) as Conta FROM SysFrete " & "WHERE CodFre = '" & Replace(Trim(txtCodFre.Text), "'", "''") & "'"
             If gSubOpenDynaset(gdbsys, SQL, dbsPos, 0) Then
                 If (dbsPos.Read) Then
                     If (gFunMostra(dbsPos, "Conta", 0) > 0) Then
