@@ -111,18 +111,8 @@ Public Class frmUSULogin
         txtDatabase.Text = ls_DataBase
         txtServer.Text = gServerName
 
-        ' This runs after gServerName is read from the INI file, so it tests that value.
         If ls_Maquina = "sydeviki5" Then
             txtIdeUsu.Text = "sa"
-            If gServerName = "store.example,1433" Or gServerName = "store.example, 2478" Then
-                txtSenha.Text = "<PASSWORD_1>"
-            Else
-                If gServerName = "branch-g01.example" Or gServerName = "branch-g02.example" Or gServerName = "branch-g03.example" Then
-                    txtSenha.Text = "<PASSWORD_2>"
-                Else
-                    txtSenha.Text = "<PASSWORD_3>"
-                End If
-            End If
         End If
 
 
