@@ -53,13 +53,20 @@ Public Class frmUSUValida
             mnSeqUsu = 0
         Else
             ' Doubling quotes keeps the name inside one string literal.
-            lcquery = "sp_helpuser '" & Replace(txtIdeUsu.Text, "'", "''") & "'"
+            lcquery = "sp_helpuser '" & Replace(Trim(txtIdeUsu.Text), "'", "''") & "'"
+            Dim lbAchou As Boolean = False
             If gSubOpenDynaset(gdbsys, lcquery, lcdtrUsuario, CommandBehavior.Default) Then
-                ' With no row returned, mnSeqUsu keeps its earlier value.
+                ' With no row returned, the login is refused.
                 If lcdtrUsuario.Read Then
                     mnSeqUsu = lcdtrUsuario.Item("UserID")
+                    lbAchou = True
                 End If
                 lcdtrUsuario.Close()
+            End If
+            If Not lbAchou Then
+                mnCancel = True
+                MsgBox("Usuário ou senha invalido")
+                Exit Sub
             End If
         End If
 
@@ -88,6 +95,7 @@ Public Class frmUSUValida
         lrect = New Rectangle(0, 0, lController.Width, lController.Height)
         lBrush = New Drawing2D.LinearGradientBrush(lrect, Color.FromArgb(147, 134, 19), Color.FromArgb(245, 239, 177), Drawing2D.LinearGradientMode.ForwardDiagonal)
         e.Graphics.FillRectangle(lBrush, lrect)
+        lBrush.Dispose()
     End Sub
 
     Private Sub pnlComando_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlComando.Paint
@@ -98,6 +106,7 @@ Public Class frmUSUValida
         lrect = New Rectangle(0, 0, lController.Width, lController.Height)
         lBrush = New Drawing2D.LinearGradientBrush(lrect, Color.FromArgb(245, 239, 177), Color.FromArgb(207, 194, 79), Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(lBrush, lrect)
+        lBrush.Dispose()
 
     End Sub
 
