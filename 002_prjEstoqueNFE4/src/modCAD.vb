@@ -97,6 +97,7 @@ Module modCAD
 
         Loop
 
+        Try
         If modDBNew.gSubOpenDynaset(sqlcnn, vSQL, readerF, 0) Then
             Dim schemaTable As DataTable = readerF.GetSchemaTable()
             ' Only the first query column is read here, as the record key.
@@ -156,6 +157,10 @@ Module modCAD
         frm.WindowState = FormWindowState.Maximized
 
         sqlcnn.Close()
+        Finally
+            If readerF IsNot Nothing Then readerF.Close()
+            sqlcnn.Close()
+        End Try
 
     End Sub
 
