@@ -737,9 +737,9 @@ Partial Module modDBAtua
          xSql = xSql + "   BEGIN" + vbCrLf
          ' For example, order value 1000 and payments already recorded in FinMovItem 400 give a
          ' pending value of 600. A value of zero or less means the note covers the whole order, so
-         ' open payments are deleted. When no FinMovItem rows exist, @VlrPagNF is NULL and so is
-         ' @VlrPend, and the IF below is not true.
-         xSql = xSql + "   SELECT @VlrPend = @VlrPed - @VlrPagNF" + vbCrLf
+         ' open payments are deleted. When no FinMovItem rows exist, @VlrPagNF counts as 0 and
+         ' the whole order value is pending.
+         xSql = xSql + "   SELECT @VlrPend = @VlrPed - COALESCE(@VlrPagNF, 0)" + vbCrLf
          xSql = xSql + "    /* Se o Valor Pago é menor que o valor do Pedido */" + vbCrLf
          xSql = xSql + "   IF @VlrPend <= 0 " + vbCrLf
          xSql = xSql + "       BEGIN" + vbCrLf
@@ -2055,7 +2055,9 @@ Partial Module modDBAtua
          xSql = xSql + "                   StMovItemSol.CodLoj    = StMovSaida.CodLoj AND" + vbCrLf
          xSql = xSql + "                   StMovItemSol.CodMov = StMovSaida.CodMov" + vbCrLf
          xSql = xSql + "                ) OR (" + vbCrLf
-         xSql = xSql + "                   StMovItemSol.SeqRegPedVda = @SeqReg" + vbCrLf
+         xSql = xSql + "                   StMovItemSol.SeqRegPedVda = @SeqReg AND" + vbCrLf
+         xSql = xSql + "                   NOT EXISTS (SELECT * FROM StMovSaida Y WHERE Y.CodPed = @SeqReg AND Y.TipMov = 'S' AND Y.SeqEmp = StMovItemSol.SeqEmp AND Y.CodLoj = StMovItemSol.CodLoj AND Y.CodMov = StMovItemSol.CodMov) AND" + vbCrLf
+         xSql = xSql + "                   NOT EXISTS (SELECT * FROM StMovSaida Y WHERE Y.CodPed = @SeqReg AND Y.TipMov = 'S' AND (Y.SeqEmp < StMovSaida.SeqEmp OR (Y.SeqEmp = StMovSaida.SeqEmp AND (Y.CodLoj < StMovSaida.CodLoj OR (Y.CodLoj = StMovSaida.CodLoj AND Y.CodMov < StMovSaida.CodMov)))))" + vbCrLf
          xSql = xSql + "                )) AND" + vbCrLf
          xSql = xSql + "            StMovItemSol.CodMovSeq = StMovItemPed.CodMovSeq AND" + vbCrLf
          xSql = xSql + "            StMovItemSol.CodMat    = StMovItemPed.CodMat AND" + vbCrLf
