@@ -731,8 +731,8 @@ Module modDBAtuaView
         ' @ColMes hold the quoted text, so it is spliced in as a string constant.
         vSQL = vSQL & "   select @ColMes = '''TOTAL''', " & vbCrLf
         vSQL = vSQL & "          @ColMesIni = '''TOTAL'''," & vbCrLf
-        vSQL = vSQL & "          @vFiltro = @vFiltro + 'mov.DtaOpr >= ''''' + convert(char(8),@DtaIniTmp,112) + ''''' and mov.DtaOpr < '''''+convert(char(8),@DtaFimTmp,112)+''''' ', " & vbCrLf
-        vSQL = vSQL & "          @vSQLCond=@vSQLCond+'>>Periodo de :'+substring(@DtaPerIni,7,2)+'/'+substring(@DtaPerIni,5,2)+'/'+substring(@DtaPerIni,1,4)+' a '+substring(@DtaPerFim,7,2)+'/'+substring(@DtaPerFim,5,2)+'/'+substring(@DtaPerFim,1,4)" & vbCrLf
+        vSQL = vSQL & "          @vFiltro = @vFiltro + COALESCE('mov.DtaOpr >= ''''' + convert(char(8),@DtaIniTmp,112) + ''''' ', '1 = 1 ') + COALESCE('and mov.DtaOpr < '''''+convert(char(8),@DtaFimTmp,112)+''''' ', ''), " & vbCrLf
+        vSQL = vSQL & "          @vSQLCond=@vSQLCond+'>>Periodo de :'+COALESCE(substring(@DtaPerIni,7,2)+'/'+substring(@DtaPerIni,5,2)+'/'+substring(@DtaPerIni,1,4), '')+' a '+COALESCE(substring(@DtaPerFim,7,2)+'/'+substring(@DtaPerFim,5,2)+'/'+substring(@DtaPerFim,1,4), '')" & vbCrLf
         vSQL = vSQL & "   END " & vbCrLf
         vSQL = vSQL & vbCrLf
         vSQL = vSQL & "IF @FlaComparativo = 0 " & vbCrLf
@@ -1331,8 +1331,8 @@ Module modDBAtuaView
         vSQL = vSQL & "       ELSE '01' " & vbCrLf
         vSQL = vSQL & "    END AS CST_PIS," & vbCrLf
         vSQL = vSQL & "    Item.VlrTotal AS VL_BC_PIS," & vbCrLf
-        vSQL = vSQL & "    COALESCE(Item.AliPIS, Clas.AliPIS, Emp.AliPIS) AS ALIQ_PIS," & vbCrLf
-        vSQL = vSQL & "    COALESCE(Item.AliPIS, Clas.AliPIS, Emp.AliPIS, 0) * Item.VlrTotal / 100 AS VL_PIS_ITEM," & vbCrLf
+        vSQL = vSQL & "    CASE WHEN COALESCE(Item.AliPIS, Clas.AliPIS, 0) >= 0 THEN COALESCE(Item.AliPIS, Clas.AliPIS, Emp.AliPIS) ELSE 0 END AS ALIQ_PIS," & vbCrLf
+        vSQL = vSQL & "    CASE WHEN COALESCE(Item.AliPIS, Clas.AliPIS, 0) >= 0 THEN COALESCE(Item.AliPIS, Clas.AliPIS, Emp.AliPIS, 0) * Item.VlrTotal / 100 ELSE 0 END AS VL_PIS_ITEM," & vbCrLf
         vSQL = vSQL & vbCrLf
         ' This is the same mapping as CST_PIS, applied to the COFINS rates.
         vSQL = vSQL & "    CASE " & vbCrLf
@@ -1345,8 +1345,8 @@ Module modDBAtuaView
         vSQL = vSQL & "       ELSE '01' " & vbCrLf
         vSQL = vSQL & "    END AS CST_COFINS," & vbCrLf
         vSQL = vSQL & "    Item.VlrTotal AS VL_BC_COFINS," & vbCrLf
-        vSQL = vSQL & "    COALESCE(Item.AliCofins, Clas.AliCofins, Emp.AliCofins) AS ALIQ_COFINS," & vbCrLf
-        vSQL = vSQL & "    COALESCE(Item.AliCofins, Clas.AliCofins, Emp.AliCofins, 0) * Item.VlrTotal / 100 AS VL_COFINS_ITEM" & vbCrLf
+        vSQL = vSQL & "    CASE WHEN COALESCE(Item.AliCofins, Clas.AliCofins, 0) >= 0 THEN COALESCE(Item.AliCofins, Clas.AliCofins, Emp.AliCofins) ELSE 0 END AS ALIQ_COFINS," & vbCrLf
+        vSQL = vSQL & "    CASE WHEN COALESCE(Item.AliCofins, Clas.AliCofins, 0) >= 0 THEN COALESCE(Item.AliCofins, Clas.AliCofins, Emp.AliCofins, 0) * Item.VlrTotal / 100 ELSE 0 END AS VL_COFINS_ITEM" & vbCrLf
         vSQL = vSQL & "from " & vbCrLf
         vSQL = vSQL & "   stMovNotaVda Nota" & vbCrLf
         vSQL = vSQL & "   left join StCliente Cli on Cli.SeqReg = Nota.SeqCli" & vbCrLf
