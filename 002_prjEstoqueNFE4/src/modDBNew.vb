@@ -97,7 +97,7 @@ Module modDBNew
       vSQL = vSQL & "FROM  "
       vSQL = vSQL & "   SysObjects  "
       vSQL = vSQL & "   LEFT JOIN Syspermissions  "
-      vSQL = vSQL & "     ON Syspermissions.id = SysObjects.id  "
+      vSQL = vSQL & "     ON Syspermissions.id = SysObjects.id AND Syspermissions.grantee IN (SELECT uid FROM sysusers WHERE name = 'Operador') "
       vSQL = vSQL & "   LEFT JOIN sysusers "
       vSQL = vSQL & "     ON sysusers.uid = Syspermissions.grantee AND  "
       vSQL = vSQL & "        sysusers.name = 'Operador'  "
@@ -234,7 +234,7 @@ Module modDBNew
          vSQL = vSQL & "   name      = 'Operador' "
          '-----------------------------------
          vSQLUpd = ""
-         If gSubOpenDynaset(gdbsys, vSQL, vQuery) Then
+         If gSubOpenDynaset(gDBCep, vSQL, vQuery) Then
             '---------------------------------------
             If Not vQuery.Read() Then
                vSQLUpd = vSQLUpd & "sp_addrole @rolename = 'Operador' "
@@ -276,7 +276,7 @@ Module modDBNew
          vSQL = vSQL & "   SysObjects.name "
          '-----------------------------------
          vSQLUpd = ""
-         If gSubOpenDynaset(gdbsys, vSQL, vQuery) Then
+         If gSubOpenDynaset(gDBCep, vSQL, vQuery) Then
             '---------------------------------------
             Do While vQuery.Read()
                If gFunMostra(vQuery, "name", "") <> "" Then
@@ -544,7 +544,7 @@ Module modDBNew
          Exit Function
       End If
 
-      If VarType(vEmp) = vbError Then
+      If vEmp = Nothing Then
 
          vSQL = ""
          vSQL = vSQL & "SELECT "
@@ -1403,8 +1403,8 @@ Module modDBNew
          vSQL = vSQL & "     ON SysObjects.ID = SysIndexes.ID "
          vSQL = vSQL & "WHERE"
          vSQL = vSQL & "   SysObjects.Type = 'U' AND "
-         vSQL = vSQL & "   SysObjects.Name = 'StCliente' AND "
-         vSQL = vSQL & "   SysIndexes.Name = 'CodCli'    "
+         vSQL = vSQL & "   SysObjects.Name = '" & rsNomeTB & "' AND "
+         vSQL = vSQL & "   SysIndexes.Name = '" & rsNomeCampo & "'    "
       End If
       '--------------------------------------
       If gSubOpenDynaset(rDBNomeDB, vSQL, vQuery) Then
@@ -1602,7 +1602,6 @@ Module modDBNew
          sb.Append(vbCr & " Message   : " & err.Message)
          sb.Append(vbCr & " Source    : " & err.Source)
          gsErro = sb.ToString()
-         sb.Remove(0, sb.Length)
       Next err
    End Sub ' End ShowErrors.
 
@@ -1643,13 +1642,13 @@ Module modDBNew
 
    Function gFunMostra_tbl(ByVal vsQuery As DataTable, ByVal vCampo As String, ByVal vDefault As String)
 
-      If VarType(gPrtQuery.Rows(gPrtQuery_cur).Item(vCampo)) = vbNull Then
+      If VarType(vsQuery.Rows(gPrtQuery_cur).Item(vCampo)) = vbNull Then
          gFunMostra_tbl = vDefault
       Else
-         If VarType(gPrtQuery.Rows(gPrtQuery_cur).Item(vCampo)) = vbChar Or VarType(gPrtQuery.Rows(gPrtQuery_cur).Item(vCampo)) = vbString Then
-            gFunMostra_tbl = CStr(RTrim(gPrtQuery.Rows(gPrtQuery_cur).Item(vCampo)))
+         If VarType(vsQuery.Rows(gPrtQuery_cur).Item(vCampo)) = vbChar Or VarType(vsQuery.Rows(gPrtQuery_cur).Item(vCampo)) = vbString Then
+            gFunMostra_tbl = CStr(RTrim(vsQuery.Rows(gPrtQuery_cur).Item(vCampo)))
          Else
-            gFunMostra_tbl = gPrtQuery.Rows(gPrtQuery_cur).Item(vCampo)
+            gFunMostra_tbl = vsQuery.Rows(gPrtQuery_cur).Item(vCampo)
          End If
       End If
 
@@ -1709,7 +1708,7 @@ Module modDBNew
 
    End Function
 
-   Function gFunGetPathName(vFile As String, Optional ByVal vFileName As String = "") As String
+   Function gFunGetPathName(vFile As String, Optional ByRef vFileName As String = "") As String
 
       Dim vInd As Integer
       Dim vSeg As String
@@ -1798,6 +1797,7 @@ Module modDBNew
                   My.Computer.FileSystem.RenameFile(My.Application.Info.DirectoryPath & "\" & vNomArq, Mid(vNomArq, 1, Len(vNomArq) - 3) & "LS1")
                Else
                   MsgBox(gsErro)
+                  Microsoft.VisualBasic.FileClose(1)
                End If
             ElseIf Mid(vLinha, 10, 7) = "<<ADD>>" Then
                vLinha = Mid(vLinha, 17)
@@ -1902,7 +1902,11 @@ Module modDBNew
                   MsgBox(gsErro)
                   Microsoft.VisualBasic.FileClose(1)
                End If
+            Else
+               Microsoft.VisualBasic.FileClose(1)
             End If
+         Else
+            Microsoft.VisualBasic.FileClose(1)
          End If
          vNomArq = Dir()
       Loop
@@ -2287,7 +2291,7 @@ Module modDBNew
       vSQL = "SELECT * FROM SysListagem WHERE NomFile = '" & vNomArq & "' AND TAG = '" & vTipArq & "' "
       If gSubOpenDynaset(vConex, vSQL, vQuery) Then
          If vQuery.Read Then
-            If Format(gFunMostra(vQuery, "DtaFile", Now), "yyyyMMdd hh:mm") < Format(FileDate, "yyyyMMdd hh:mm") Then
+            If Format(gFunMostra(vQuery, "DtaFile", Now), "yyyyMMdd HH:mm") < Format(FileDate, "yyyyMMdd HH:mm") Then
                vFlaImpArq = True
             End If
          Else
@@ -2314,13 +2318,13 @@ Module modDBNew
          vSQL = ""
          vSQL = vSQL & "DECLARE @SeqReg INTEGER "
          vSQL = vSQL & "IF EXISTS(SELECT * FROM SysListagem WHERE NomFile = '" & vNomArq & "' AND TAG = '" & vTipArq & "' ) "
-         vSQL = vSQL & "   UPDATE SysListagem SET Descricao  = '" & vTitulo & "', NomFile = '" & vNomArq & "' , DtaFile = '" & Format(FileDate, "yyyyMMdd hh:mm.ss") & "'  "
+         vSQL = vSQL & "   UPDATE SysListagem SET Descricao  = '" & vTitulo & "', NomFile = '" & vNomArq & "' , DtaFile = '" & Format(FileDate, "yyyyMMdd HH:mm.ss") & "'  "
          vSQL = vSQL & "   WHERE NomFile = '" & vNomArq & "' AND TAG = '" & vTipArq & "' "
          vSQL = vSQL & "ELSE "
          vSQL = vSQL & "   INSERT INTO SysListagem  "
          vSQL = vSQL & "   (TAG, NomFile, Descricao, Hab, DtaFile ) "
          vSQL = vSQL & "      VALUES "
-         vSQL = vSQL & "   ('" & vTipArq & "', '" & vNomArq & "','" & vTitulo & "', '', '" & Format(FileDate, "yyyyMMdd hh:mm.ss") & "' ) "
+         vSQL = vSQL & "   ('" & vTipArq & "', '" & vNomArq & "','" & vTitulo & "', '', '" & Format(FileDate, "yyyyMMdd HH:mm.ss") & "' ) "
          '--------------------------------------------------
 
          If gFunExeSQL(vConex, vSQL) Then
@@ -2334,6 +2338,8 @@ Module modDBNew
          End If
 
          '------------------------------------------------------------------
+         vSQL = "DELETE SysListConf WHERE SeqLis = " & Str(vSeqTb) & " "
+         gFunExecutaSQL(vSQL)
          vSQL = ""
          vArrFil = 0
          Do
@@ -2344,8 +2350,9 @@ Module modDBNew
                gFunExecutaSQL(vSQL)
                vSQL = ""
             End If
+            If EOF(FreeFileHnd) Then Exit Do
             vLinha = LineInput(FreeFileHnd)
-         Loop Until EOF(FreeFileHnd)
+         Loop
          '--------------------------------------------------------
          If Trim(vSQL) <> "" Then
             gFunExecutaSQL(vSQL)
@@ -2353,6 +2360,9 @@ Module modDBNew
          End If
          Microsoft.VisualBasic.FileClose(FreeFileHnd)
       End If
+
+      vConex.Close()
+      vConex.Dispose()
 
    End Sub
 
