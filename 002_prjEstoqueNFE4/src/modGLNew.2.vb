@@ -112,6 +112,7 @@ Partial Module modGLNew
         Dim tagFontColor As String = ""
         Dim tagBold As String = ""
         Dim tagItalic As String = ""
+        Dim tagUnderline As String = ""
         Dim tagCenter As String = ""
         Dim tagHighligt As String = ""
 
@@ -169,24 +170,28 @@ Partial Module modGLNew
 
                                 ' 14 is the Windows clipboard format for enhanced metafiles; the
                                 ' copied object is read in that format and saved as a bitmap file.
-                                Dim metafile1 As New Metafile(GetClipboardData(CF_ENHMETAFILE), True)
-                                metafile1.Save(FileName, ImageFormat.Bmp)
+                                Using metafile1 As New Metafile(GetClipboardData(CF_ENHMETAFILE), True)
+                                    metafile1.Save(FileName, ImageFormat.Bmp)
+                                End Using
 
-                                Dim objPicture As New PictureBox
-                                objPicture.Image = New Bitmap(FileName)
+                                Using objPicture As New PictureBox
+                                    objPicture.Image = New Bitmap(FileName)
 
-                                Using ms As New MemoryStream
-                                    ' Re-encoded as JPEG and embedded as a data URI, so the page
-                                    ' does not depend on the temporary file.
-                                    objPicture.Image.Save(ms, ImageFormat.Jpeg)
-                                    Dim bytes As Byte() = ms.ToArray
-                                    Dim base64 As String = Convert.ToBase64String(bytes)
-                                    tempHTML = tempHTML + "<img src=""data:image/jpeg;base64," + base64 + """>"
+                                    Using ms As New MemoryStream
+                                        ' Re-encoded as JPEG and embedded as a data URI, so the page
+                                        ' does not depend on the temporary file.
+                                        objPicture.Image.Save(ms, ImageFormat.Jpeg)
+                                        Dim bytes As Byte() = ms.ToArray
+                                        Dim base64 As String = Convert.ToBase64String(bytes)
+                                        tempHTML = tempHTML + "<img src=""data:image/jpeg;base64," + base64 + """>"
+                                    End Using
+                                    objPicture.Image.Dispose()
                                 End Using
 
                                 BitmapCounter += 1
-                                CloseClipboard()
                             Catch ex As Exception
+                            Finally
+                                CloseClipboard()
                             End Try
                         End If
                         lastTextClose = j + 1
@@ -263,11 +268,11 @@ Partial Module modGLNew
                     tagTextOpen = True
                     startAlignement = True
                 ElseIf Trim(tagName) = "ul" Then
-                    tagItalic = "text-decoration: underline;"
+                    tagUnderline = "text-decoration: underline;"
                     tagTextOpen = True
                     startAlignement = True
                 ElseIf Trim(tagName) = "ulnone" Then
-                    tagItalic = ""
+                    tagUnderline = ""
                     tagTextOpen = True
                     startAlignement = True
                 ElseIf Trim(tagName) = "qc" Then
@@ -317,6 +322,7 @@ Partial Module modGLNew
                 If tagListOpened Then
                     tempHTML = tempHTML + "<ul><li>"
                     tagULOpened = True
+                    tagListOpened = False
                 End If
 
                 If tagTextOpened Then
@@ -329,13 +335,13 @@ Partial Module modGLNew
                 Dim tagTextHTML As String = ""
                 ' The class list matches the generated styles, e.g. "f0 cf1 highlight2" uses .f0,
                 ' .cf1 and .highlight2.
-                tagTextHTML = "<span " + Trim(tagCenter) + " class=" + """" & Trim(tagFont + " " + tagFontColor + " " + tagHighligt) & """" + " style=" + """" & Trim(tagFontSize + " " + tagBold + " " + tagItalic) & """>"
+                tagTextHTML = "<span " + Trim(tagCenter) + " class=" + """" & Trim(tagFont + " " + tagFontColor + " " + tagHighligt) & """" + " style=" + """" & Trim(tagFontSize + " " + tagBold + " " + tagItalic + " " + tagUnderline) & """>"
                 tempHTML = tempHTML + tagTextHTML
                 tagFontOpened = True
                 startAlignement = False
                 tagTextOpened = False
             Else
-                tempHTML = tempHTML + Mid$(TestRTF, i, 1)
+                tempHTML = tempHTML + Mid$(TestRTF, i, 1).Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
             End If
 
 
@@ -411,7 +417,9 @@ Partial Module modGLNew
             If String.Empty <> Base64String Then
                 ByteData = Convert.FromBase64String(Base64String)
                 Using ms As New System.IO.MemoryStream(ByteData)
-                    ObjBitmap = Image.FromStream(ms)
+                    Using img As Image = Image.FromStream(ms)
+                        ObjBitmap = New Bitmap(img)
+                    End Using
                     If Not IsNothing(ObjBitmap) Then
                         If Not System.IO.Directory.Exists("c:\Base64ImageViwer") Then
                             System.IO.Directory.CreateDirectory("c:\Base64ImageViwer")
@@ -558,7 +566,7 @@ Partial Module modGLNew
         For Each s As String In sArray
             Try
                 If indice Mod 2 = 1 AndAlso s.Length = 4 Then
-                    Dim simbolo As Char = Chr(Convert.ToUInt16(s, 16))
+                    Dim simbolo As Char = ChrW(Convert.ToUInt16(s, 16))
                     resultado += simbolo
                 Else
                     resultado += s
