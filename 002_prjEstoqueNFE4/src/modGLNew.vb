@@ -255,7 +255,7 @@ Partial Module modGLNew
                             Exit Function
                         End If
 
-                        vPESO = "8765432"
+                        vPESO = "87654302"
                         vMULTI = 7
 
                         If Not IE_Rotina_E(vNum, vPESO, vNUMDIG, vAUX, vPOSDIG, vMULTI) Then
