@@ -465,6 +465,7 @@ Module modImprime
 
             mSubInterpFiltro = True
         End If
+        vFiltro.Dispose()
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
@@ -528,18 +529,23 @@ Module modImprime
         Dim vValor As Object
         Dim vType As Integer
 
+        i = 1
 10:
-        If InStr(vSQL, "@") > 0 Then
+        If InStr(i, vSQL, "@") > 0 Then
 
-            vAStrSQL = Mid(vSQL, InStr(vSQL, "@") + 1)
+            vAStrSQL = Mid(vSQL, InStr(i, vSQL, "@") + 1)
             vVariavel = Mid(vAStrSQL, 1, InStr(vAStrSQL, " ") - 1)
-            vAStrI = Mid(vSQL, 1, InStr(vSQL, "@") - 1)
+            vAStrI = Mid(vSQL, 1, InStr(i, vSQL, "@") - 1)
             vAStrF = Mid(vAStrSQL, InStr(vAStrSQL, " ") + 1)
 
+            vValor = Nothing
+            vType = -1
             mSubRetornaValorVariavel(vVariavel, vValor, vType)
 
 
-            If vType = 1 Then
+            If vType = -1 Then
+                'variavel nao declarada: manter o texto original
+            ElseIf vType = 1 Then
                 If VarType(vValor) <> VariantType.Long And _
                     VarType(vValor) <> VariantType.Currency And _
                     VarType(vValor) <> VariantType.Decimal And _
@@ -556,6 +562,7 @@ Module modImprime
                 vSQL = vAStrI + "'" + Replace(vValor & "", "'", "''") + "'" + vAStrF
             End If
 
+            i = Len(vSQL) - Len(vAStrF) + 1
             GoTo 10
 
         End If
