@@ -16,9 +16,9 @@ Module modPrjEstoqueNFe
             t = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\SMSNFe", vChave, "")
             If t = "" Then
                 t = vDefault
+                My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\SMSNFe", vChave, "")
             End If
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\SMSNFe\" & vPath, vChave, t)
-            My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\SMSNFe", vChave, "")
         End If
         Return t
     End Function
