@@ -564,7 +564,7 @@ Module modVenda
         vVlrTmp = gFunArredonda(vVlrTmp * vNotaItem.FatorMult * vNotaItem.FatorMulPg, gParMatCasaDecVend)
         If (vNotaItem.FatorMult * vNotaItem.FatorMulPg) > 1 Then
             vStrDesc = vStrDesc & "- Acrescimo de : " & Trim(Str(((vNotaItem.FatorMult * vNotaItem.FatorMulPg) - 1) * 100)) & " % " & vbCrLf
-        ElseIf vNotaItem.FatorMult < 1 Then
+        ElseIf (vNotaItem.FatorMult * vNotaItem.FatorMulPg) < 1 Then
             vStrDesc = vStrDesc & "- Desconto de : " & Trim(Str((1 - (vNotaItem.FatorMult * vNotaItem.FatorMulPg)) * 100)) & " % " & vbCrLf
         End If
 
@@ -665,10 +665,11 @@ Module modVenda
             SQLConnect.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
-            gFunSprIncluiNovoItemVenda = False
+            gFunSprIncluiNovoItemVenda = ""
             Exit Function
         End Try
 
+        Try
         ' Empty text returns "" with no message.
         If Trim(vTextBox.Text) = "" Then
             Exit Function
@@ -1141,7 +1142,7 @@ Module modVenda
 
             Else
 
-                If (gParPrecoM2 Or gParPrecoCX) <> 0 Then
+                If CBool(gParPrecoM2) Then
                     vSQl = vSQl & "   COALESCE(StCadProMoe.VlrMoeVend, 0) AS VlrMoeda, "
                     vSQl = vSQl & "CASE "
                     vSQl = vSQl & "   WHEN COALESCE(StTabQtde.Preco_Vend, StCadPro.Preco_Vend, 0) = 0  THEN Math.Round(StCadProMoe.VlrMoeVend *" & Str(vCotacao) & " * StCadpro.DimAlt * StCadpro.DimLar * StCadpro.DimQtde , 2) "
@@ -1495,6 +1496,10 @@ Module modVenda
 
         vTextBox.Tag = ""
 
+        Finally
+            SQLConnect.Close()
+        End Try
+
     End Function
 
     ''' <summary>
@@ -1683,6 +1688,7 @@ Module modVenda
             End If
             rsQuery.Close()
         End If
+        SQLConnect.Close()
         gFunDetalheMaterialEst = vStr
 
     End Function
@@ -1789,6 +1795,8 @@ Module modVenda
                     vVersao = gFunPegaPalDelimitado(vLinha, ";")
 
                     If vChave = "" Then
+                        FileClose(1)
+                        FrmMsgBox.Hide()
                         MsgBox("Planilha inválida")
                         Exit Sub
                     End If
@@ -1847,6 +1855,7 @@ Module modVenda
                 'Executar de 5000 em 5000 bytes
                 If Len(vStrSQL) > 5000 Then
                     If gFunExecutaSQL(vStrSQL, True, "") = False Then
+                        FileClose(1)
                         FrmMsgBox.Hide()
                         Exit Sub
                     Else
