@@ -382,7 +382,7 @@ Partial Public Class LansavanCombo30
         Else
             mSQLTeste1 = mSQLTeste1 & mSELECT & " WHERE "
             If mFlaPesqAvanc Then
-                If txt_LansavanCombo_pesquisa.Text <> "" Then mSQLTeste1 = mSQLTeste1 & gFunLike(mCampoDes, txt_LansavanCombo_pesquisa.Text)
+                If txt_LansavanCombo_pesquisa.Text <> "" Then mSQLTeste1 = mSQLTeste1 & gFunLike(mCampoDes, txt_LansavanCombo_pesquisa.Text) Else mSQLTeste1 = mSQLTeste1 & " 1 = 1 "
             Else
                 mSQLTeste1 = mSQLTeste1 & mCampoDes & " >= '" & gFunTrataAspa(Trim(vPalavra)) & "' "
             End If
@@ -752,7 +752,11 @@ Partial Public Class LansavanCombo30
 
                         End If
                     Else
-                        vSQL = vSQL & mSELECT & " WHERE " & mCampoDes & " < '" & gFunTrataAspa(txt_LansavanCombo_pesquisa.Text) & "' " & mORDER & " DESC "
+                        If txt_LansavanCombo_pesquisa.Text <> "" Then
+                            vSQL = vSQL & mSELECT & " WHERE " & mCampoDes & " < '" & gFunTrataAspa(txt_LansavanCombo_pesquisa.Text) & "' " & mORDER & " DESC "
+                        Else
+                            vSQL = vSQL & mSELECT & " WHERE " & mCampoDes & " < " & "'ZZZZZZZZZZZZZZZZZZZZZ' " & mORDER & " DESC "
+                        End If
                     End If
                     vSQL = vSQL & "SET ROWCOUNT 0 "
                     If mSubOpenDynaset(mDBSys, vSQL, vQueryOrcamento) Then
@@ -1068,7 +1072,7 @@ Partial Public Class LansavanCombo30
                 vQueryOrcamento.Close()
             End If
 
-            mSubSelLinha(dbGrid1.SelectedRows(0).Index, True)
+            If dbGrid1.SelectedRows.Count > 0 Then mSubSelLinha(dbGrid1.SelectedRows(0).Index, True)
         ElseIf vKey = Keys.Up Then
             If dbGrid1.SelectedRows.Count = 0 Then
                 mRowOK = -1
@@ -1802,6 +1806,8 @@ vErro:
                     mPesq = ""
                 End If
 
+                If FindText = "" Then e.PaintContent(e.CellBounds)
+
                 While FindText <> ""
                     If Not String.IsNullOrEmpty(FindText) Then
 
@@ -1906,6 +1912,7 @@ vErro:
         oBrush = New LinearGradientBrush(oRect, Color.FromArgb(&HF5, &HF5, &HF5), Color.FromArgb(&HE8, &HE8, &HE8), LinearGradientMode.Horizontal)
 
         e.Graphics.FillRectangle(oBrush, oRect)
+        oBrush.Dispose()
 
     End Sub
 
