@@ -537,7 +537,7 @@ Partial Public Class modEnvia
                 ''Calculando COFINS''
                 Dim vValCOFINS As Decimal
                 If vAliCOFINSClaFis = -1 Then
-                    vValCOFINS = Round((CSng(vValorBase) * vAliCOFINS) / 100, 2)
+                    vValCOFINS = Round((vValorBase * CDec(vAliCOFINS)) / 100, 2)
                     xmlNFe.WriteStartElement("pCOFINS")
                     xmlNFe.WriteString(gFunStrSubstitui(Format(vAliCOFINS, "0.00"), ",", "."))
                     xmlNFe.WriteEndElement()
@@ -548,7 +548,7 @@ Partial Public Class modEnvia
                     vVlrCOFINS += CSng(vValCOFINS)
                 Else
                     ' Example: base 100.00 at 7.60 gives 7.60.
-                    vValCOFINS = Round((CSng(vValorBase) * vAliCOFINSClaFis) / 100, 2)
+                    vValCOFINS = Round((vValorBase * CDec(vAliCOFINSClaFis)) / 100, 2)
                     xmlNFe.WriteStartElement("pCOFINS")
                     xmlNFe.WriteString(gFunStrSubstitui(Format(vAliCOFINSClaFis, "0.00"), ",", "."))
                     xmlNFe.WriteEndElement()
