@@ -213,7 +213,7 @@ Partial Public Class modEnvia
 
         Dim sw As StreamWriter
         If vErro = 0 Then
-            Dim vxID As String = Trim(Format(Now(), "yyyyMMddhhmmss"))
+            Dim vxID As String = Trim(Format(Now(), "yyyyMMddHHmmss"))
             vCarta_Correcao = Trim(vChaveAcesso) & Format(vNSeqEvento, "00") & "-env-cce-lote.xml"
             ' This overwrites the unsigned event file with the signed one.
             sw = File.CreateText(vPath & "\Temporario\" & vXML)
