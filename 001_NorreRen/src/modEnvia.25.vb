@@ -79,9 +79,10 @@ Partial Public Class modEnvia
                 ' Opens the parameters dialog on its e-mail tab and re-reads the settings after it
                 ' closes. If they are still incomplete the Sub exits with no further message. The
                 ' port is only checked later, per recipient.
-                Dim vfrmParametro As New frmParametro()
-                vfrmParametro.TabControl1.SelectedTab = vfrmParametro.TabPage3
-                vfrmParametro.ShowDialog()
+                Using vfrmParametro As New frmParametro()
+                    vfrmParametro.TabControl1.SelectedTab = vfrmParametro.TabPage3
+                    vfrmParametro.ShowDialog()
+                End Using
                 SMTP_SERVER = gFunPegaRegistro("SMTP_SERVER", "", gnSeqEmp)
                 SMTP_PORT = gFunPegaRegistro("SMTP_PORT", "", gnSeqEmp)
                 SMTP_LOGIN = gFunPegaRegistro("SMTP_LOGIN", "", gnSeqEmp)
