@@ -215,6 +215,46 @@ Public Class tstNFe
         Assert.Equal("102", lcProc.GetElementsByTagName("cStat")(0).InnerText)
     End Sub
 
+    ''' <summary>
+    ''' The dest group the transmission writes from the invoice's row: a CNPJ customer ISENTO is an
+    ''' exempt contributor (2), one with no registration a non-contributor (9); a foreign buyer's
+    ''' registration goes in idEstrangeiro.
+    ''' </summary>
+    <Fact>
+    Public Sub Destinatario_IndIEDestEIdEstrangeiro()
+        Dim lcSQL As String = "SELECT '{0}' AS EndUF, '{1}' AS CodCgcCpf, '{2}' AS CodReg, 'Cliente Teste S/A' AS RazSoc, 'Av.' AS EndLog, 'Brasil' AS EndNom, '500' AS EndNum, " &
+                              "'Jardim' AS EndBai, 'Sao Paulo' AS EndCid, '3550308' AS CodMun, '01430000' AS EndCEP, '1058' AS CodPais, 'Brasil' AS NomPais, '11' AS DDD, " &
+                              "'33330000' AS NumTel, '5102' AS CfoOpr, '' AS Suframa"
+        NorreRen.modGL.mnVersao = "4.00"
+        Dim lcGrava As Action(Of Xml.XmlWriter, SqlClient.SqlDataReader) = Sub(w, r) Call New NorreRen.modEnvia().gFunTransmiteNFE_dest(w, r)
+
+        Assert.Contains("<indIEDest>2</indIEDest>", mFunGrupo(String.Format(lcSQL, "SP", "33444555000172", "ISENTO"), lcGrava))
+        Assert.Contains("<indIEDest>9</indIEDest>", mFunGrupo(String.Format(lcSQL, "SP", "33444555000172", ""), lcGrava))
+        Assert.Contains("<idEstrangeiro>AR20123456</idEstrangeiro>", mFunGrupo(String.Format(lcSQL, "EX", "", "AR20123456"), lcGrava))
+    End Sub
+
+    ''' <summary>An item with FCP (2%) and no FCP-ST: ICMS20 and ICMS51 carry vBCFCP, pFCP and vFCP.</summary>
+    <Fact>
+    Public Sub ICMS_ComFCPSemFCPST_GravaFCP()
+        Dim lcSQL As String = "SELECT '020' AS SitTrib, 0 AS FlaNaoICMS, 0 AS pRedBC, 1000 AS vlrBase, 18 AS PerIcms, 180 AS VlrIcms, 0 AS pDif, 0 AS vICMSOp, 0 AS vICMSDif, " &
+                              "1000 AS vBCFCP, 2 AS pFCP, 20 AS vFCP, 0 AS pFCPST"
+        NorreRen.modGL.mnVersao = "4.00"
+
+        Assert.Contains("<vBCFCP>1000.00</vBCFCP><pFCP>2.00</pFCP><vFCP>20.00</vFCP>", mFunGrupo(lcSQL, Sub(w, r) Call New NorreRen.modEnvia().gFunTransmiteNFE_ICMS20(w, r)))
+        Assert.Contains("<vBCFCP>1000.00</vBCFCP><pFCP>2.00</pFCP><vFCP>20.00</vFCP>", mFunGrupo(lcSQL, Sub(w, r) Call New NorreRen.modEnvia().gFunTransmiteNFE_ICMS51(w, r)))
+    End Sub
+
+    ''' <summary>PIS and COFINS (NF-e and NFC-e) at the general rates of an item with a base of six figures: the values to the cent.</summary>
+    <Fact>
+    Public Sub PISCOFINS_BaseGrande_CentavosCertos()
+        Dim lcSQL As String = "SELECT 100066.97 AS VlrTotal, 100066.97 AS VlrBasePIS, 123456.78 AS VlrBaseCOFINS"
+
+        Assert.Contains("<vPIS>1651.11</vPIS>", mFunGrupo(lcSQL, Sub(w, r) Call New NorreRen.modEnvia().gFunTransmiteNFE_nItem_PIS(1.65F, 0, -1, -1, True, "1", False, True, w, r)))
+        Assert.Contains("<vCOFINS>9382.72</vCOFINS>", mFunGrupo(lcSQL, Sub(w, r) Call New NorreRen.modEnvia().gFunTransmiteNFE_nItem_COFINS(7.6F, 0, -1, -1, True, "1", False, True, w, r)))
+        Assert.Contains("<vPIS>1651.11</vPIS>", mFunGrupo(lcSQL, Sub(w, r) Call New NorreRen.modEnvia().gFunTransmiteNFCe_nItem_PIS(1.65F, 0, -1, True, "1", 100066.97D, w)))
+        Assert.Contains("<vCOFINS>9382.72</vCOFINS>", mFunGrupo(lcSQL, Sub(w, r) Call New NorreRen.modEnvia().gFunTransmiteNFCe_nItem_COFINS(7.6F, 0, -1, True, "1", 123456.78D, w)))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If IO.Directory.Exists(mPasta) Then IO.Directory.Delete(mPasta, True)
     End Sub
@@ -296,6 +336,23 @@ Public Class tstNFe
                         "IF @p3 = 99 INSERT INTO StMovNotaVdaNFe (SeqReg, ArqNFeAut) SELECT MAX(SeqReg), @p5 FROM stMovNotaVda",
                         mnSeqEmp, lcNumero, If(vChave = "", DBNull.Value, CObj(vChave)), vStatus, If(vStatus = 99, CObj(mnProt), DBNull.Value), lcProc)
         Return lcNumero
+    End Function
+
+    ''' <summary>A group of the NF-e as the transmission writes it: vGrava with a writer and the one row of vSQL.</summary>
+    Private Function mFunGrupo(ByVal vSQL As String, ByVal vGrava As Action(Of Xml.XmlWriter, SqlClient.SqlDataReader)) As String
+        Dim lcXml As New Text.StringBuilder
+        Using lcCon As New SqlClient.SqlConnection("server=127.0.0.1," & mBase.mPorta & ";User ID=sa;Password=" & mBase.mSenhaSa & ";Initial Catalog=" & mBase.mDatabase)
+            lcCon.Open()
+            Using lcCmd As New SqlClient.SqlCommand(vSQL, lcCon)
+                Using lcLeitor As SqlClient.SqlDataReader = lcCmd.ExecuteReader()
+                    Assert.True(lcLeitor.Read())
+                    Using lcW As Xml.XmlWriter = Xml.XmlWriter.Create(lcXml, New Xml.XmlWriterSettings With {.OmitXmlDeclaration = True})
+                        vGrava(lcW, lcLeitor)
+                    End Using
+                End Using
+            End Using
+        End Using
+        Return lcXml.ToString()
     End Function
 
     ''' <summary>Movimento → Nota Fiscal de venda, and the invoice by its number (Enter in the search box).</summary>
