@@ -264,6 +264,22 @@ Public Class tstCliente
         Assert.Empty(mBase.mMensagens)
     End Sub
 
+    ''' <summary>The statement of a customer with no movement before the month opens with the account's initial balance, and a negative balance after a debit shows one trailing minus.</summary>
+    <Fact>
+    Public Sub Extrato_SemMovimentoAnterior_AbreComOSaldoInicial()
+        Dim lnCli As Integer = mFunGravaCliente("SIGMA TINTAS", "Santos")
+        mBase.gSubGrava("INSERT INTO SysContas (CodCta, CodGrp, SaldoIni) VALUES (@p0, '09', 150)", lnCli)
+        mBase.gSubGrava("INSERT INTO FinMovFinanceiro (CodGrpCta, CodCta, CodSeq, DtaEfet, FlaDC, VlrTotal) VALUES ('09', @p0, 1, getdate(), 'D', 200)", lnCli)
+        mSubAbreTela()
+        mBase.gSubExecuta(Sub()
+                              mCli.gSubMostraTela(lnCli)
+                              mCli.gSubCarregaExtrato()
+                              Assert.Equal(Format(150D, "#,##0.00") & " ", CStr(mCli.sprExtrato.Item(5, 0).Value))
+                              Assert.Equal(Format(50D, "#,##0.00") & "-", CStr(mCli.sprExtrato.Item(5, 1).Value))
+                          End Sub)
+        Assert.Empty(mBase.mMensagens)
+    End Sub
+
     ' The customer screen opened from its menu (Tabelas → Clientes) of a fresh start.
     Private Sub mSubAbreTela()
         Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
