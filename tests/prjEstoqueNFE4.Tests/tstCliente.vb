@@ -264,6 +264,27 @@ Public Class tstCliente
         Assert.Empty(mBase.mMensagens)
     End Sub
 
+    ''' <summary>With the code apart from the CNPJ/CPF (gParCodigoClienteCGC 0), Salvar checks the CPF and the code for duplicates and saves the customer.</summary>
+    <Fact>
+    Public Sub Adiciona_CodigoAparteDoCpf_GravaOCliente()
+        mBase.gSubGrava("DELETE SysParametro WHERE Parametro = 'gParCodigoClienteCGC' INSERT INTO SysParametro (Parametro, Valor, Descricao) VALUES ('gParCodigoClienteCGC', '0', '')")
+        Try
+            mSubAbreTela()
+            mBase.gSubExecuta(Sub()
+                                  mCli.cmdAdiciona.PerformClick()
+                                  mCli.txtNomCli.Text = "RHO ACOS"
+                                  mCli.txtCodCli.Text = "501"
+                                  mCli.txtCodCgcCpf.Text = "12345678909"
+                                  mCli.cmdOk.PerformClick()
+                                  Assert.False(mCli.cmdOk.Visible Or mCli.mnModoEdt)
+                              End Sub)
+        Finally
+            mBase.gSubGrava("UPDATE SysParametro SET Valor = '-1' WHERE Parametro = 'gParCodigoClienteCGC'")
+        End Try
+        Assert.Empty(mBase.mMensagens)
+        Assert.Equal("501|12345678909", mBase.gFunLeValor("SELECT CodCli + '|' + CodCgcCpf FROM StCliente WHERE NomCli = 'RHO ACOS'"))
+    End Sub
+
     ''' <summary>The statement of a customer with no movement before the month opens with the account's initial balance, and a negative balance after a debit shows one trailing minus.</summary>
     <Fact>
     Public Sub Extrato_SemMovimentoAnterior_AbreComOSaldoInicial()
