@@ -83,11 +83,11 @@ Partial Public Class frmTABNatureza
             End If
             sCampo = sCampo & "|" & IIf(.msLabel <> "", .msLabel, .msCampo & ":") & "|" & .msMostra
         End With
-        ' Text before the caret is kept and the selection replaced; at the start it goes in front.
+        ' Text before the caret is kept and the selection replaced, also at the start.
         If vTxt.SelectionStart > 0 Then
             vTxt.Text = Mid(vTxt.Text, 1, vTxt.SelectionStart) & "<<" & sCampo & ">>" & Mid(vTxt.Text, vTxt.SelectionStart + vTxt.SelectionLength + 1)
         Else
-            vTxt.Text = "<<" & sCampo & ">>" & vTxt.Text
+            vTxt.Text = "<<" & sCampo & ">>" & Mid(vTxt.Text, vTxt.SelectionLength + 1)
         End If
     End Sub
 
