@@ -457,7 +457,7 @@ Public Module modGL
     ''' <summary>
     ''' Folder part of a file name ("C:\NFe\a.xml" gives "C:\NFe"); "" when it has none.
     ''' </summary>
-    Public Function gFunGetPathName(ByVal vFile As String, Optional ByVal vFileName As String = "") As String
+    Public Function gFunGetPathName(ByVal vFile As String, Optional ByRef vFileName As String = "") As String
         Dim vInd As Integer
 
         vFile = Trim(vFile & "")
