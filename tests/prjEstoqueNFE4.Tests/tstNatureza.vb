@@ -163,6 +163,36 @@ Public Class tstNatureza
         Assert.Empty(mBase.mMensagens)
     End Sub
 
+    ''' <summary>A CST 70 default refused as a duplicate code leaves the old default; saved under a new code it replaces it.</summary>
+    <Fact>
+    Public Sub Adiciona_PadraoCST70_DuplicadoMantemOPadraoEGravadoOTroca()
+        mBase.gSubGrava("INSERT INTO SysNatOperacao (CodCfo, NomCfo, CST, FlaSubTrib, FlaPadrao, FlaOutUF, FlaModoVenda, FlaRegTrib) VALUES ('540170', 'ST antiga', '70', 1, 1, 0, 0, 0)")
+        Dim lcLista As frmTALGenerico = mFunAbreLista()
+        Dim lcNat As frmTABNatureza = Nothing
+        Dim lcEditor As Task = mFunAbreDialogo(Sub() lcLista.cmdAdic.PerformClick(), Function() MyProject.Forms.frmTABNatureza)
+
+        mBase.gSubExecuta(Sub()
+                              lcNat = MyProject.Forms.frmTABNatureza
+                              lcNat.txtCodHis.Focus()
+                              lcNat.txtCodHis.Text = "5.401-70"
+                              lcNat.txtDesHis.Text = "ST nova"
+                              lcNat.cboTipoOpe.SelectedIndex = 13
+                              lcNat.cboModoVenda.SelectedIndex = 0
+                              lcNat.CboRegTrib.SelectedIndex = 0
+                              lcNat.chkPadrao.Checked = True
+                              lcNat.cmdOk.PerformClick()
+                          End Sub)
+        Assert.Equal({"Código já existente"}, mBase.mMensagens)
+        Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT FlaPadrao FROM SysNatOperacao WHERE CodCfo = '540170'")))
+
+        mBase.gSubExecuta(Sub()
+                              lcNat.txtCodHis.Text = "5.401-71"
+                              lcNat.cmdOk.PerformClick()
+                          End Sub)
+        Assert.True(lcEditor.Wait(10000))
+        Assert.Equal("0|1", mBase.gFunLeValor("SELECT CONVERT(varchar, O.FlaPadrao) + '|' + CONVERT(varchar, N.FlaPadrao) FROM SysNatOperacao O, SysNatOperacao N WHERE O.CodCfo = '540170' AND N.CodCfo = '540171'"))
+    End Sub
+
     ''' <summary>An empty code is refused with the code's message; Cancela then closes without saving.</summary>
     <Fact>
     Public Sub CodigoVazio_Recusado_CancelaFechaSemGravar()
