@@ -34,4 +34,16 @@ Public Class tstBanco
         Assert.Empty(mBase.mMensagens)
     End Sub
 
+    ''' <summary>VW_NFE: an item without its own PIS/COFINS rate whose fiscal class holds a marker rate (-4) gets 0, as the invoice's total does.</summary>
+    <Fact>
+    Public Sub VwNFe_ClasseComAliquotaMarcador_ItemSemPISECofins()
+        Assert.True(mBase.gFunEntra("sa", mBase.mSenhaSa))
+        mBase.gSubGrava("INSERT INTO SysClasFiscal (CodClas, AliPIS, AliCofins) VALUES ('PIS04', -4, -4) " &
+                        "INSERT INTO StCadPro (CodPrd, Descricao, ClasFis) VALUES ('PRDPIS04', 'Isento', 'PIS04') " &
+                        "INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, CodNot, DtaEnt) VALUES (1, 1, 9104, '009104', getdate()) " &
+                        "INSERT INTO StMovItemVda (TipMov, SeqEmp, CodLoj, CodMov, CodMovSeq, CodMat, ClasFis, VlrTotal) VALUES ('VEND', 1, 1, 9104, 1, 'PRDPIS04', 'PIS04', 200)")
+
+        Assert.Equal("0.00|0.00|0.00|0.00|0.00|0.00", mBase.gFunLeValor("SELECT CONVERT(varchar, CONVERT(decimal(9,2), ALIQ_PIS)) + '|' + CONVERT(varchar, CONVERT(decimal(9,2), VL_PIS_ITEM)) + '|' + CONVERT(varchar, CONVERT(decimal(9,2), ALIQ_COFINS)) + '|' + CONVERT(varchar, CONVERT(decimal(9,2), VL_COFINS_ITEM)) + '|' + CONVERT(varchar, CONVERT(decimal(9,2), VL_PIS)) + '|' + CONVERT(varchar, CONVERT(decimal(9,2), VL_COFINS)) FROM VW_NFE WHERE NUM_DOC = '009104'"))
+    End Sub
+
 End Class
