@@ -101,4 +101,17 @@ Public Class tstInicio
                           End Sub)
     End Sub
 
+    ''' <summary>Backup with the folder box left empty (or cancelled): refused as an invalid folder, no backup runs.</summary>
+    <Fact>
+    Public Sub Backup_PastaVazia_Recusada()
+        Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        Assert.True(mBase.gFunEspera(Function() Not prjEstoqueNFE4.My.MyProject.Forms.frmEntra.Visible))
+        mBase.mMensagens.Clear()
+
+        mBase.mEntrada = ""
+        mBase.gSubExecuta(Sub() lcMain.mnuAdmBackup.PerformClick())
+
+        Assert.Equal({"Diretorio inválido"}, mBase.mMensagens)
+    End Sub
+
 End Class
