@@ -21,6 +21,7 @@ Public Class frmAbout
         Dim thisRect As Rectangle = New Rectangle(0, 0, ctl.Width, ctl.Height)
         Dim b As Brush = New Drawing2D.LinearGradientBrush(thisRect, Color.FromArgb(0, 103, 52), Color.FromArgb(0, 215, 107), Drawing2D.LinearGradientMode.ForwardDiagonal)
         e.Graphics.FillRectangle(b, thisRect)
+        b.Dispose()
     End Sub
 
     Private Sub pnlComando_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlComando.Paint
@@ -28,5 +29,6 @@ Public Class frmAbout
         Dim thisRect As Rectangle = New Rectangle(0, 0, ctl.Width, ctl.Height)
         Dim b As Brush = New Drawing2D.LinearGradientBrush(thisRect, Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(b, thisRect)
+        b.Dispose()
     End Sub
 End Class
