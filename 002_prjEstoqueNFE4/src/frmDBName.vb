@@ -50,6 +50,7 @@ Public Class frmDBName
         Dim thisRect As Rectangle = New Rectangle(0, 0, ctl.Width, ctl.Height)
         Dim b As Brush = New Drawing2D.LinearGradientBrush(thisRect, Color.FromArgb(134, 134, 134), Color.FromArgb(245, 245, 245), Drawing2D.LinearGradientMode.ForwardDiagonal)
         e.Graphics.FillRectangle(b, thisRect)
+        b.Dispose()
     End Sub
 
     Private Sub pnlComando_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlComando.Paint
@@ -57,5 +58,6 @@ Public Class frmDBName
         Dim thisRect As Rectangle = New Rectangle(0, 0, ctl.Width, ctl.Height)
         Dim b As Brush = New Drawing2D.LinearGradientBrush(thisRect, Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(b, thisRect)
+        b.Dispose()
     End Sub
 End Class
