@@ -12,5 +12,6 @@ Public Class frmEntra
         Dim thisRect As Rectangle = New Rectangle(0, 0, Me.ClientSize.Width, Me.ClientSize.Height)
         Dim b As Brush = New Drawing2D.LinearGradientBrush(thisRect, Color.FromArgb(0, 103, 52), Color.FromArgb(0, 215, 107), Drawing2D.LinearGradientMode.ForwardDiagonal)
         e.Graphics.FillRectangle(b, thisRect)
+        b.Dispose()
     End Sub
 End Class
