@@ -76,5 +76,6 @@ Public Class frmMatCadNotaVdaInu
         f = New Drawing.Drawing2D.LinearGradientBrush(p, _
             Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), Drawing.Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(f, p)
+        f.Dispose()
     End Sub
 End Class
