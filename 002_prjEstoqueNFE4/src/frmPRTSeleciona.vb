@@ -36,6 +36,8 @@ Public Class frmPRTSeleciona
 
     Private Sub PnlComando_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PnlComando.Paint
         Dim p As New Drawing.Rectangle(0, 0, CType(sender, Control).Width, CType(sender, Control).Height)
-        e.Graphics.FillRectangle(New Drawing.Drawing2D.LinearGradientBrush(p, Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), Drawing.Drawing2D.LinearGradientMode.Vertical), p)
+        Using br As Brush = New Drawing.Drawing2D.LinearGradientBrush(p, Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), Drawing.Drawing2D.LinearGradientMode.Vertical)
+            e.Graphics.FillRectangle(br, p)
+        End Using
     End Sub
 End Class
