@@ -40,6 +40,7 @@ Public Class frmTABImportaIBPT
         Dim vRetangulo As New Rectangle(0, 0, vControle.Width, vControle.Height)
         Dim vPincel As Brush = New System.Drawing.Drawing2D.LinearGradientBrush(vRetangulo, Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(vPincel, vRetangulo)
+        vPincel.Dispose()
 
     End Sub
 
