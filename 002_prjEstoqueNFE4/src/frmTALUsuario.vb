@@ -256,5 +256,6 @@ Public Class frmTALUsuario
         Dim rBrush As Rectangle = New Rectangle(0, 0, objSender.Width, objSender.Height)
         Dim orangeBrush As Brush = New Drawing2D.LinearGradientBrush(rBrush, Color.FromArgb(255, 232, 187), Color.FromArgb(253, 202, 64), Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(orangeBrush, rBrush)
+        orangeBrush.Dispose()
     End Sub
 End Class
