@@ -68,5 +68,6 @@ Public Class frmUSUAlteraSenha
         f = New Drawing.Drawing2D.LinearGradientBrush(p, _
             Color.FromArgb(245, 245, 245), Color.FromArgb(134, 134, 134), Drawing.Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(f, p)
+        f.Dispose()
     End Sub
 End Class
