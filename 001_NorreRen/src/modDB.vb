@@ -955,7 +955,7 @@ Public Module modDB
         ' no error is raised.
         SqlText = SqlText & "IF EXISTS (SELECT * FROM StMovPedVenda_Evento WHERE SeqRegPed = " & Trim(vSeqReg) & ") "
         SqlText = SqlText & "   UPDATE StMovPedVenda_Evento SET ArqXML = @arqNfe "
-        SqlText = SqlText & "   WHERE SeqRegPed = " & Trim(vSeqReg) & " "
+        SqlText = SqlText & "   WHERE SeqRegPed = " & Trim(vSeqReg) & " AND descEvento = 'Cancelamento' "
 
 
         SmtGrava.CommandText = SqlText
