@@ -2873,7 +2873,7 @@ Partial Public Class modEnvia
                 End If
                 If Assinou = 0 Then
                     ' idLote and the batch file name both come from the current time.
-                    vidLote = Trim(Format(Now, "yyyyMMddhhmmss"))
+                    vidLote = Trim(Format(Now, "yyyyMMddHHmmss"))
                     vArquivoEnv = vidLote & "-env-lote.xml"
 
                     'Salva Arquivo XML na Pasta Gerados
