@@ -296,7 +296,7 @@ Partial Public Class modEnvia
                 sResultado = oAsinaNFe.Assinar(textoArq, "infEvento", cert, "")
                 If sResultado = 0 Then
                     ' idLote is 14 digits built from the current local time.
-                    idLote = Trim(Format(Now, "yyyyMMddhhmmss"))
+                    idLote = Trim(Format(Now, "yyyyMMddHHmmss"))
                     arquivoRet = Trim(chaveNFe) & Format(nSeqEventoCanc, "00") & "-evtCancNFe-lote.xml"
                     ' Overwrites the unsigned temp file with the signed text. The batch file gets
                     ' the same signed text wrapped in envEvento with idLote.
