@@ -336,7 +336,7 @@ Partial Public Class modEnvia
                         r = Sign.Assinar(xStr, "infEvento", oCert, "")
                         If r = 0 Then
                             ' The lot id is 14 digits taken from the local clock.
-                            sDhEvento = Trim(Format(Now(), "yyyyMMddhhmmss"))
+                            sDhEvento = Trim(Format(Now(), "yyyyMMddHHmmss"))
                             sNumLot = Trim(sChaveNFe) & Format(nSeqNFe, "00") & "-evtCancNFe-lote.xml"
                             Dim objWriter As New StreamWriter(sPth & "\Temporario\" & sArq)
                             objWriter.Write(Sign.XMLStringAssinado)
