@@ -188,7 +188,7 @@ Module modImpXML
             'Informação da Contingencia
             If gFunRetText(lNode, "dhCont") <> "" Then
                 vSQL &= "ContxJust = '" & gFunRetText(lNode, "xJust") & "' ;" & vbNullChar
-                vSQL &= "ContdhCont = '" & Format(DateValue(gFunRetText(lNode, "dhCont")), "yyyyMMdd") & " " & Format(TimeValue(gFunRetText(lNode, "dhCont")), "hh:mm.ss") & "' ;" & vbNullChar
+                vSQL &= "ContdhCont = '" & Format(DateValue(gFunRetText(lNode, "dhCont")), "yyyyMMdd") & " " & Format(TimeValue(gFunRetText(lNode, "dhCont")), "HH:mm.ss") & "' ;" & vbNullChar
             End If
 
             'Informação do local de entrega e Retirada
@@ -2437,14 +2437,14 @@ Module modImpXML
                 vQuery &= "   VALUES "
                 vQuery &= "       (" & Trim(vSeqRegNota) & ", "
                 vQuery &= "        " & Trim(vNSeqEvento) & ", "
-                vQuery &= "        '" & Format(DateTime.Parse(vDtaEvento), "yyyyMMdd hh:mm") & "', "
+                vQuery &= "        '" & Format(DateTime.Parse(vDtaEvento), "yyyyMMdd HH:mm") & "', "
                 vQuery &= "        '" & gFunTrataAspa(vXCorrecao) & "', "
                 vQuery &= "        '" & gFunTrataAspa(vDescEvento) & "', "
                 vQuery &= "        '" & vTpEvento & "', "
                 vQuery &= "        '" & vCStat & "', "
                 vQuery &= "        '" & vXMotivo & "', "
                 vQuery &= "        '" & vNProt & "', "
-                vQuery &= "        '" & Format(DateTime.Parse(vDhRegEvento), "yyyyMMdd hh:mm") & "', "
+                vQuery &= "        '" & Format(DateTime.Parse(vDhRegEvento), "yyyyMMdd HH:mm") & "', "
                 vQuery &= "        1)"
 
                 gFunExeSQL(vConex, vQuery, True, vMSGErro)
@@ -2623,7 +2623,7 @@ Module modImpXML
             vQuery &= "   VALUES "
             vQuery &= "       ('" & Trim(vChaveAcessoID) & "', "
             vQuery &= "        " & Trim(vNSeqEvento) & ", "
-            vQuery &= "        '" & Format(DateTime.Parse(vDtaEvento), "yyyyMMdd hh:mm") & "', "
+            vQuery &= "        '" & Format(DateTime.Parse(vDtaEvento), "yyyyMMdd HH:mm") & "', "
 
             vQuery = vQuery & "        '" & gFunTrataAspa(vINFCpl) & "', "
             vQuery = vQuery & "        '" & gFunTrataAspa(vDescEvento) & "', "
@@ -2632,7 +2632,7 @@ Module modImpXML
             vQuery = vQuery & "        '" & vXMotivo & "', "
             vQuery = vQuery & "        '" & vNProt & "', "
             If vDhRegEvento <> "" Then
-                vQuery = vQuery & "        '" & Format(DateTime.Parse(vDhRegEvento), "yyyyMMdd hh:mm") & "', "
+                vQuery = vQuery & "        '" & Format(DateTime.Parse(vDhRegEvento), "yyyyMMdd HH:mm") & "', "
             End If
             vQuery &= "        1)"
 
