@@ -85,6 +85,22 @@ Public Class tstNorreRen
         Assert.Equal(lnErros, mBase.gFunErrosSQL().Count)
     End Sub
 
+    ''' <summary>SAT: 3 screws for 20.00 (unit 6.6667): the items the device totals stay within the cash paid, and the coupon is issued.</summary>
+    <Fact>
+    Public Sub SAT_VendaUnitarioDizima_PagamentoCobreTotal()
+        Dim lcPorta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-sat3.prn")
+        Dim lcMsg As String = ""
+        Dim lnSeqPed As Integer = mFunPedido(103)
+        mBase.gSubGrava("UPDATE StMovItemPed SET Qtde = 3, VlrUnit = 6.6667, VlrTotal = 20 WHERE CodMov = 103")
+        mSubRegistroSAT("Path", Environment.GetEnvironmentVariable("SATSTUB_DIR"))
+        mSubRegistroSAT("Modelo_SAT", "1")
+        mSubRegistroSAT("ModImpressora", "1")
+        mSubRegistroSAT("PrtPort", "\" & Replace(lcPorta, "/", "\"))
+
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunTransmiteSAT(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqPed, lcMsg, mnSeqEmp)), lcMsg)
+        Assert.Equal(5, CInt(mBase.gFunLeValor("SELECT SAT_Status FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed)))
+    End Sub
+
     ''' <summary>SAT: a sale the device refuses (its shop has no CNPJ yet): the refusal code and reason reach the caller and the order keeps status 4 for a new try.</summary>
     <Fact>
     Public Sub SAT_VendaRecusadaPeloSAT_Status4()
@@ -147,6 +163,22 @@ Public Class tstNorreRen
         Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunCancelaNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqPed, "Venda registrada em duplicidade", "4.00", lcMsg, mnSeqEmp)), lcMsg)
         Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT FlaOK FROM StMovPedVenda_Evento WHERE descEvento = 'Cancelamento' AND SeqRegPed = " & lnSeqPed)))
         Assert.Equal(lnErros, mBase.gFunErrosSQL().Count)
+    End Sub
+
+    ''' <summary>NFC-e with a 10.00 discount on the sale: the cash payment sent is the note's total (vNF), not the products' sum.</summary>
+    <Fact>
+    Public Sub NFCe_Desconto_PagamentoIgualAoTotal()
+        Dim lcPasta As String = mFunRegistroNFCe()
+        Dim lcMsg As String = ""
+        Dim lnSeqPed As Integer = mFunPedido(203)
+        mBase.gSubGrava("UPDATE StMovPedVenda SET VlrDesc = 10 WHERE SeqReg = @p0", lnSeqPed)
+
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunTransmiteNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqPed, "4.00", "1", lcMsg, True, mnSeqEmp)), lcMsg)
+
+        Dim lcProc As New Xml.XmlDocument
+        lcProc.Load(IO.Path.Combine(lcPasta, "Autorizados", mBase.gFunLeValor("SELECT ChaveAcesso FROM StMovPedVenda WHERE SeqReg = " & lnSeqPed) & "-nfe.xml"))
+        Assert.Equal("240.00", lcProc.GetElementsByTagName("vNF")(0).InnerText)
+        Assert.Equal("240.00", lcProc.GetElementsByTagName("vPag")(0).InnerText)
     End Sub
 
     ''' <summary>A cancel reason shorter than 15 characters is refused with the code's message; nothing is sent.</summary>
