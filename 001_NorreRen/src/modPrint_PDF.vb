@@ -125,6 +125,7 @@ Module modPrint_PDF
         Dim Texto As String = vTexto
         Dim Frase As String
         Dim vSize As New XSize
+        Dim vBaseX As Double = vPos.X
 
         If vWidth <> 0 Then Texto = mSubQuebraTexto_PDF(Texto, vWidth, vFont, e)
         While Texto <> ""
@@ -139,9 +140,9 @@ Module modPrint_PDF
             vSize = e.MeasureString(Frase, vFont)
 
             If vAlign = "C" Then
-                vPos.X = vPos.X + (vWidth - vSize.Width) / 2
+                vPos.X = vBaseX + (vWidth - vSize.Width) / 2
             ElseIf vAlign = "R" Then
-                vPos.X = vPos.X + (vWidth - vSize.Width)
+                vPos.X = vBaseX + (vWidth - vSize.Width)
             End If
 
             If Texto <> "" Then vPos.Y = vPos.Y + vSize.Height
