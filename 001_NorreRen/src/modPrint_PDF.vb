@@ -99,7 +99,7 @@ Module modPrint_PDF
 
             ' Y advances only when another line follows, so a single-line call leaves vPos.Y
             ' unchanged.
-            If Texto <> "" Then vPos.Y = vPos.Y + vSize.Height
+            If Texto <> "" And vTruncate = False Then vPos.Y = vPos.Y + vSize.Height
 
             ' With vTruncate only the first line is drawn and the rest is ignored.
             If vTruncate Then
@@ -145,7 +145,7 @@ Module modPrint_PDF
                 vPos.X = vBaseX + (vWidth - vSize.Width)
             End If
 
-            If Texto <> "" Then vPos.Y = vPos.Y + vSize.Height
+            If Texto <> "" And vTruncate = False Then vPos.Y = vPos.Y + vSize.Height
 
             If vTruncate Then
 
