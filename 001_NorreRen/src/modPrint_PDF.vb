@@ -322,6 +322,8 @@ Module modPrint_PDF
         vHeight = vPB.Height
         vWidth = vPB.Width
 
+        vRect.Height = vHeight
+        vRect.Width = vWidth
 
         If vMaxHeight <> 0 Then
             ' A taller image is scaled to vMaxHeight keeping its proportions. For example, 400x200
