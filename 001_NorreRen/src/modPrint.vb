@@ -368,17 +368,13 @@ Module modPrint
         End If
 
         If vMaxWidth <> 0 Then
-            ' The width rule runs after the height rule and replaces both sides when vMaxWidth is
-            ' set. It scales only when the image is wider than 2.8 * gCen2Pix (109.2), not when it
-            ' exceeds vMaxWidth. For example, 300x150 with vMaxWidth 150 prints 150x75.
-            If vWidth > (2.8 * gCen2Pix) Then
+            ' The width rule runs after the height rule and shrinks its result further when it is
+            ' still wider than vMaxWidth, so both limits are kept. For example, 300x150 with
+            ' vMaxWidth 150 prints 150x75.
+            If printRect.Width > vMaxWidth Then
                 'PRESERVAR PROPORCAO DA IMAGEM DO PICTURE
+                printRect.Height = (printRect.Height * vMaxWidth) / printRect.Width
                 printRect.Width = vMaxWidth
-                printRect.Height = (vHeight * vMaxWidth) / vWidth
-            Else
-                'PRESERVAR PROPORCAO DA IMAGEM DO PICTURE
-                printRect.Width = LocalPictureBox.Width
-                printRect.Height = LocalPictureBox.Height
             End If
         End If
 
