@@ -1171,18 +1171,21 @@ Public Module modDB
         SmtGrava.CommandText = SqlText
         SmtGrava.Connection = vConnect
 
-        obj = SmtGrava.ExecuteScalar
-        vBuffer = DirectCast(obj, String)
+        Try
+            obj = SmtGrava.ExecuteScalar
+            vBuffer = TryCast(obj, String)
 
-        If Not vBuffer Is Nothing Then
-            Dim objWriter As StreamWriter = File.CreateText(vNomArq)
-            objWriter.Write(vBuffer)
-            objWriter.Close()
-        End If
+            If Not vBuffer Is Nothing Then
+                Dim objWriter As StreamWriter = File.CreateText(vNomArq)
+                objWriter.Write(vBuffer)
+                objWriter.Close()
+            End If
+        Finally
+            vConnect.Close()
+        End Try
 
         SmtGrava = Nothing
         vBuffer = Nothing
-        vConnect.Close()
 
 
     End Sub
@@ -1220,18 +1223,21 @@ Public Module modDB
         SmtGrava.CommandText = SqlText
         SmtGrava.Connection = vConnect
 
-        obj = SmtGrava.ExecuteScalar
-        vBuffer = DirectCast(obj, String)
+        Try
+            obj = SmtGrava.ExecuteScalar
+            vBuffer = TryCast(obj, String)
 
-        If Not vBuffer Is Nothing Then
-            Dim objWriter As StreamWriter = File.CreateText(vNomArq)
-            objWriter.Write(vBuffer)
-            objWriter.Close()
-        End If
+            If Not vBuffer Is Nothing Then
+                Dim objWriter As StreamWriter = File.CreateText(vNomArq)
+                objWriter.Write(vBuffer)
+                objWriter.Close()
+            End If
+        Finally
+            vConnect.Close()
+        End Try
 
         SmtGrava = Nothing
         vBuffer = Nothing
-        vConnect.Close()
 
 
     End Sub
@@ -1269,18 +1275,21 @@ Public Module modDB
         SmtGrava.CommandText = SqlText
         SmtGrava.Connection = vConnect
 
-        obj = SmtGrava.ExecuteScalar
-        vBuffer = DirectCast(obj, String)
+        Try
+            obj = SmtGrava.ExecuteScalar
+            vBuffer = TryCast(obj, String)
 
-        If Not vBuffer Is Nothing Then
-            Dim objWriter As StreamWriter = File.CreateText(vNomArq)
-            objWriter.Write(vBuffer)
-            objWriter.Close()
-        End If
+            If Not vBuffer Is Nothing Then
+                Dim objWriter As StreamWriter = File.CreateText(vNomArq)
+                objWriter.Write(vBuffer)
+                objWriter.Close()
+            End If
+        Finally
+            vConnect.Close()
+        End Try
 
         SmtGrava = Nothing
         vBuffer = Nothing
-        vConnect.Close()
 
     End Sub
     ''' <summary>
