@@ -353,7 +353,7 @@ Module modImpXML
                 Dim lNodeCobr As Xml.XmlNode = lXML.GetElementsByTagName("cobr").Item(0)
                 If Not lNodeCobr Is Nothing Then
 
-                    Dim vValFatura As Single = 0
+                    Dim vValFatura As Double = 0
 
                     '*********************************************
                     'Grava as Faturas/Cobrancas em FinOprRecCobr
@@ -432,7 +432,7 @@ Module modImpXML
                 Dim vCST As String = ""
                 Dim vOrigem As String = ""
 
-                Dim vTotProduto As Single = 0
+                Dim vTotProduto As Double = 0
                 Dim vBaseSubCpa As Single = 0
                 Dim vIcmsSubCpa As Single = 0
                 Dim vAliICMSSN As Single = 0
