@@ -818,6 +818,7 @@ Module modDBNew
          If Trim(UCase(gsUserId)) = "SA" Then
             gnSeqUsu = 0
          Else
+            gnSeqUsu = -1
             vSQL = "EXEC sp_helpuser '" & gFunTrataAspa(gsUserId) & "'"
             '---------------------------------------------------
             If gSubOpenDynaset(gdbsys, vSQL, vQuery) Then
