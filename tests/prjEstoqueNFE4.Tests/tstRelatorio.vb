@@ -164,6 +164,49 @@ Public Class tstRelatorio
     End Sub
 
     ''' <summary>
+    ''' The import screen as a caller opens it with a folder (mSubImportaNFe), two NF-e imported in
+    ''' one go: no error box, and the one of 123.456,78 is listed and stored to the cent, the
+    ''' product total as well as the invoice total.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportaNFe_TotalDeSeisDigitos_ListaEGravaOsCentavos()
+        Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-xml6")
+        Dim lcChave As String = mFunChave("11222333000181", "000000322")
+        Dim lcChave2 As String = mFunChave("11222333000181", "000000323")
+        IO.Directory.CreateDirectory(lcPasta)
+        IO.File.WriteAllText(IO.Path.Combine(lcPasta, lcChave & "-procNFe.xml"), mFunNFe("11222333000181", lcChave).Replace("250.00", "123456.78").Replace("<nNF>321</nNF>", "<nNF>322</nNF>"))
+        IO.File.WriteAllText(IO.Path.Combine(lcPasta, lcChave2 & "-procNFe.xml"), mFunNFe("11222333000181", lcChave2).Replace("<nNF>321</nNF>", "<nNF>323</nNF>"))
+        mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        ' A parameter the library reads once a file and the program never writes: missing, as on a new database.
+        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', EndUFE = 'SP' DELETE FROM SysParametro WHERE Parametro = 'gParFlaTiara'")
+        mBase.mMensagens.Clear()
+
+        Dim lcTela As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() Call New NorreRen.modEnvia().mSubImportaNFe("127.0.0.1," & mBase.mPorta, mBase.mDatabase, "sa", mBase.mSenhaSa, lcPasta)))
+        Dim lcForm As NorreRen.frmImportaXML = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcForm = Application.OpenForms.OfType(Of NorreRen.frmImportaXML).FirstOrDefault(Function(f) f.Visible)
+                                         Return lcForm IsNot Nothing
+                                     End Function))
+        mBase.gSubExecuta(Sub()
+                              Dim lcItem As ListViewItem = mFunCtl(Of ListView)(lcForm, "lstArquivos").Items.Cast(Of ListViewItem).Single(Function(i) i.Text.StartsWith(lcChave))
+                              Assert.Equal(Format(123456.78, "#,##0.00") & "|" & Format(123456.78, "#,##0.00"), lcItem.SubItems(6).Text & "|" & lcItem.SubItems(7).Text)
+                              mBase.mMensagens.Clear()
+                              mFunCtl(Of Button)(lcForm, "cmdImpBase").PerformClick()
+                          End Sub)
+        Assert.Equal({"Importação efetuada com sucesso"}, mBase.mMensagens)
+        Assert.Equal(2, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StMovNotaVda WHERE ChaveAcesso IN ('" & lcChave & "', '" & lcChave2 & "')")))
+        Assert.Equal("123456.78|123456.78", mBase.gFunLeValor("SELECT CONVERT(varchar, VlrProduto) + '|' + CONVERT(varchar, VlrTotal) FROM StMovNotaVda WHERE ChaveAcesso = '" & lcChave & "'"))
+        mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "Button1").PerformClick())
+        Assert.True(lcTela.Wait(10000))
+        mBase.gSubExecuta(Sub() lcForm.Dispose())
+        IO.Directory.Delete(lcPasta, True)
+        ' The class's other tests read every invoice: the two imported ones go.
+        mBase.gSubGrava("DELETE FROM stMovItemVda WHERE EXISTS (SELECT * FROM stMovNotaVda N WHERE N.SeqEmp = stMovItemVda.SeqEmp AND N.CodLoj = stMovItemVda.CodLoj AND N.CodMov = stMovItemVda.CodMov AND N.ChaveAcesso IN (@p0, @p1)) " &
+                        "DELETE FROM StMovNotaVdaNFe WHERE SeqReg IN (SELECT SeqReg FROM stMovNotaVda WHERE ChaveAcesso IN (@p0, @p1)) " &
+                        "DELETE FROM stMovNotaVda WHERE ChaveAcesso IN (@p0, @p1)", lcChave, lcChave2)
+    End Sub
+
+    ''' <summary>
     ''' Gera arquivo Contador behind the menu's licence check (the screen the menu opens), a period
     ''' and a ZIP name: mSubGeraLoteNFe asks the licence service, which refuses; no ZIP, the
     ''' screen stays.
