@@ -165,6 +165,20 @@ Public Class tstNFe
         Assert.Equal(lcChave, lcTexto)
     End Sub
 
+    ''' <summary>The XML folder button's look-up (gFunPegaPath) of a note whose row holds only the cancellation XML: no file, no path, no error.</summary>
+    <Fact>
+    Public Sub PastaXml_SoComXmlDeCancelamento_SemArquivo()
+        Dim lcChave As String = mFunChave(mnNumero + 97, DateTime.Now)
+        mFunNota(lcChave, 99)
+        mBase.gSubGrava("UPDATE StMovNotaVdaNFe SET ArqNFeAut = NULL, ArqNFeCan = '<procEventoNFe/>'")
+        Dim lnSeqReg As Integer = CInt(mBase.gFunLeValor("SELECT MAX(SeqReg) FROM stMovNotaVda"))
+
+        Dim lcArq As String = mBase.gFunExecuta(Function() CStr(New NorreRen.modEnvia().gFunPegaPath(gServerName, gDtabaseName, gsUserId, gsSenhaUsuario, lnSeqReg, mnSeqEmp, 0)))
+
+        Assert.Equal("", lcArq)
+        Assert.False(IO.File.Exists(IO.Path.Combine(mPasta, "Autorizados", lcChave & "-nfe.xml")))
+    End Sub
+
     ''' <summary>
     ''' Inutilização (behind the menu's licence check): a range whose first number is above its
     ''' last is refused by the dialog; a good one is voided by the authority, kept in
