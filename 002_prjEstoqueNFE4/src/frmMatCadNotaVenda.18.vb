@@ -789,7 +789,7 @@ Partial Public Class frmMatCadNotaVenda
             vSql = vSql & "   StMovItemRel.VlrTotal AS VlrTotalOld, " & vbCrLf
             vSql = vSql & "   StMovItemRel.VlrBase AS VlrBaseOld, " & vbCrLf
             vSql = vSql & "   COALESCE(StMovItemRel.VlrBase,0) * COALESCE(StMovItemRel.PerICMS,0) / 100 AS VlrIcmsOld, " & vbCrLf
-            vSql = vSql & "   COALESCE(StMovItemRel.VlrBase,0) * COALESCE(StMovItemRel.PerIPI,0) / 100 AS VlrIPIOld, " & vbCrLf
+            vSql = vSql & "   ROUND((COALESCE(StMovItemRel.VlrTotal,0) + COALESCE(StMovItemRel.VlrFreteIPI,0)) * COALESCE(StMovItemRel.PerIPI,0) / 100, 2) AS VlrIPIOld, " & vbCrLf
             vSql = vSql & "   StMovItemRel.VlrBaseSub AS VlrBaseSubOld, " & vbCrLf
             vSql = vSql & "   StMovItemRel.VlrIcmsSub AS VlrIcmsSubOld, " & vbCrLf
         End If
@@ -983,7 +983,7 @@ Partial Public Class frmMatCadNotaVenda
             vSql = vSql & "   StMovItemRel.VlrTotal AS VlrTotalOld, " & vbCrLf
             vSql = vSql & "   StMovItemRel.VlrBase AS VlrBaseOld, " & vbCrLf
             vSql = vSql & "   COALESCE(StMovItemRel.VlrBase,0) * COALESCE(StMovItemRel.PerICMS,0) / 100 AS VlrIcmsOld, " & vbCrLf
-            vSql = vSql & "   COALESCE(StMovItemRel.VlrBase,0) * COALESCE(StMovItemRel.PerIPI,0) / 100 AS VlrIPIOld, " & vbCrLf
+            vSql = vSql & "   ROUND((COALESCE(StMovItemRel.VlrTotal,0) + COALESCE(StMovItemRel.VlrFreteIPI,0)) * COALESCE(StMovItemRel.PerIPI,0) / 100, 2) AS VlrIPIOld, " & vbCrLf
             vSql = vSql & "   StMovItemRel.VlrBaseSub AS VlrBaseSubOld, " & vbCrLf
             vSql = vSql & "   StMovItemRel.VlrIcmsSub AS VlrIcmsSubOld, " & vbCrLf
         End If
