@@ -508,4 +508,59 @@ Public Class tstNotaVenda
         Return lcLido
     End Function
 
+    ''' <summary>
+    ''' Issue 31: the operation's note has a placeholder, the note box retyped by the user without
+    ''' its markers: the save fills the placeholder at the end of the text (no error) and stores it.
+    ''' </summary>
+    <Fact>
+    Public Sub Observacao_RedigitadaSemMarcas_GravaANota()
+        Dim f As frmMatCadNotaVenda = mFunAbreTela()
+        mBase.gSubGrava("UPDATE SysNatOperacao SET Observacao = 'Pedido <<CodPed||Pedido:|1>>' WHERE CodCfo = '510201'")
+        Try
+            mBase.gSubExecuta(Sub()
+                                  f.cmdAdiciona.PerformClick()
+                                  mSubDigita(f.txtCodCli, "11444777000161")
+                                  mSubItem(f, "000001", 1, 100, 0)
+                                  Assert.True(f.txtObsNatOpe.Text.Contains(Chr(3)))
+                                  f.txtObsNatOpe.Text = "Entrega urgente"
+                                  f.cmdOk.PerformClick()
+                              End Sub)
+        Finally
+            mBase.gSubGrava("UPDATE SysNatOperacao SET Observacao = NULL WHERE CodCfo = '510201'")
+        End Try
+        Assert.Empty(mBase.mMensagens)
+        Assert.Equal("Entrega urgente" & Chr(3) & Chr(4), mBase.gFunLeValor("SELECT ObsNatOpe FROM stMovNotaVda WHERE SeqReg = (SELECT MAX(SeqReg) FROM stMovNotaVda)"))
+    End Sub
+
+    ''' <summary>
+    ''' Issue 31: a complementary invoice of IPI only (the original items, 100 and 50, had none): the
+    ''' IPI typed is shared by the items' original totals, 6 and 3, not evenly.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaComplementar_IPI_RateadoPelosTotaisDosItens()
+        Dim f As frmMatCadNotaVenda = mFunAbreTela()
+        mBase.gSubExecuta(Sub()
+                              f.cmdAdiciona.PerformClick()
+                              mSubDigita(f.txtCodCli, "11444777000161")
+                              mSubItem(f, "000001", 1, 100, 0)
+                              mSubItem(f, "000002", 1, 50, 0)
+                              f.cmdOk.PerformClick()
+                          End Sub)
+        Assert.Empty(mBase.mMensagens)
+        Dim lcNota As String = Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = (SELECT MAX(SeqReg) FROM stMovNotaVda)"))
+
+        mBase.gSubExecuta(Sub()
+                              f.cmdAdiciona.PerformClick()
+                              f.cboTipoEmissao.SelectedIndex = 1
+                              f.cboTipoEmissao.GetType.GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.cboTipoEmissao, {EventArgs.Empty})
+                              mSubDigita(f.txtCodPedCli, lcNota)
+                              mSubDigita(f.txtVlrIPI, 9D)
+                              f.cmdOk.PerformClick()
+                          End Sub)
+
+        Dim lcSQL As String = "SELECT CAST(I.VlrIPI AS float) FROM stMovItemVda I JOIN stMovNotaVda N ON N.SeqEmp = I.SeqEmp AND N.CodLoj = I.CodLoj AND N.CodMov = I.CodMov " &
+                              "WHERE N.SeqReg = (SELECT MAX(SeqReg) FROM stMovNotaVda) AND I.CodMat = "
+        Assert.Equal("6|3", CDec(mBase.gFunLeValor(lcSQL & "'000001'")).ToString("0.##") & "|" & CDec(mBase.gFunLeValor(lcSQL & "'000002'")).ToString("0.##"))
+    End Sub
+
 End Class
