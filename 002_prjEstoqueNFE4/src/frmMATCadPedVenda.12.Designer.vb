@@ -1,4 +1,0 @@
-Partial Class frmMATCadPedVenda
-    Inherits System.Windows.Forms.Form
-
-End Class
