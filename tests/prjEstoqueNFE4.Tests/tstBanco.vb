@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 4: the program's database. The first sa login on a fresh database creates it (the
+''' The program's database. The first sa login on a fresh database creates it (the
 ''' stand-in runs the program's script), runs every upgrade step and loads cities and countries.
 ''' </summary>
 Public Class tstBanco

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 16: the customer screen frmCLICadastraMDI (Tabelas → Clientes) driven as a user does:
+''' The customer screen frmCLICadastraMDI (Tabelas → Clientes) driven as a user does:
 ''' its buttons pressed, its fields filled, the address picked through the combos over the CEP
 ''' database (made by the SQL Server stand-in from stubs/Cep/CriaCep.sql), then the database read.
 ''' Finding by part of the name is in tstCombo.

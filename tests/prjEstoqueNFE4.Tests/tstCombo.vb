@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 9: the lookup combo (ixdeZa.LansavanCombo30) as the customer search of frmCLICadastraMDI
+''' The lookup combo (ixdeZa.LansavanCombo30) as the customer search of frmCLICadastraMDI
 ''' (Tabelas → Clientes) uses it, and on a form over StCliente: keys typed into its text box as a
 ''' user types them, the list it shows, the row that arrows and Enter pick, and its Change event.
 ''' </summary>

@@ -1,9 +1,9 @@
 Imports System.Threading.Tasks
 
 ''' <summary>
-''' Issue 8: the DANFE of an authorised invoice (mSubPrintDanfe_PDF, what gSubPrintDanfe runs after
+''' The DANFE of an authorised invoice (mSubPrintDanfe_PDF, what gSubPrintDanfe runs after
 ''' its licence check) opens as a PDF and its access-key bars read as Code 128 of the 44-digit key.
-''' Issue 13: the invoice screen's DANFE button stops at the licence check (the licence service's
+''' The invoice screen's DANFE button stops at the licence check (the licence service's
 ''' stand-in refuses), and so does the accountant ZIP, the other caller of mSubPrintDanfe_PDF.
 ''' </summary>
 Public Class tstDanfe

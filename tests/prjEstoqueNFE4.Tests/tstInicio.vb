@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 5: the start of the program (splash, login, database, company and licence, menus) and
+''' The start of the program (splash, login, database, company and licence, menus) and
 ''' the menu jobs Logout and Sair, driven as a user does: the main window opens, the login dialog
 ''' is answered, menu items are clicked.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports System.Threading.Tasks
 
 ''' <summary>
-''' Issue 13: Ajuda → Licença de uso and Ajuda → Verifica Atualização against the licence/update
+''' Ajuda → Licença de uso and Ajuda → Verifica Atualização against the licence/update
 ''' service (its stand-in, started by .ci/test, always refuses).
 ''' </summary>
 Public Class tstLicenca

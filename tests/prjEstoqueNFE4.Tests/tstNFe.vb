@@ -1,7 +1,7 @@
 Imports System.Threading.Tasks
 
 ''' <summary>
-''' Issue 14: the invoice screen's NF-e buttons and the voiding of a number range, against the tax
+''' The invoice screen's NF-e buttons and the voiding of a number range, against the tax
 ''' authority's stand-in (SEFAZ_PORT), the test certificate (NFE_CERT) and the e-mail stand-in
 ''' (SMTP_PORT, SMTP_DIR) that .ci/test starts. An authorised note is a test input: the invoice's
 ''' row, the signed note in Path\Gerados and, at the stand-in, the note authorised by a signed

@@ -2,7 +2,7 @@ Imports System.Threading.Tasks
 Imports prjEstoqueNFE4.My
 
 ''' <summary>
-''' Issue 18: the CFOP editor (frmTABNatureza) as the program opens it: Tabelas → Natureza de
+''' The CFOP editor (frmTABNatureza) as the program opens it: Tabelas → Natureza de
 ''' operação (frmTALGenerico) → Adiciona / Altera, with its per-state rows (frmTABNatUF) and the
 ''' field picker (frmGenSelCampo).
 ''' </summary>

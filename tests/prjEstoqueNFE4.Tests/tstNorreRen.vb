@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' Issue 19: NorreRen's entry points that the program itself does not call, each called as a caller
+''' NorreRen's entry points that the program itself does not call, each called as a caller
 ''' would (a New NorreRen.modEnvia with the server, database, login and password) against the
 ''' program's database and the stand-ins that .ci/test starts.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Issue 15: the sales invoice screen (Movimento → Nota Fiscal de venda) driven as a user does:
+''' The sales invoice screen (Movimento → Nota Fiscal de venda) driven as a user does:
 ''' buttons pressed, fields typed (their Enter, GotFocus, Validating and Leave events raised as a
 ''' focus change raises them), the database read after the save.
 ''' </summary>
@@ -167,7 +167,7 @@ Public Class tstNotaVenda
     End Sub
 
     ''' <summary>
-    ''' Issue 28: the Frete box entered, then Sair; Adiciona, the Qtde of the first row entered, X
+    ''' The Frete box entered, then Sair; Adiciona, the Qtde of the first row entered, X
     ''' (refused), the customer box entered, X (refused), Cancela, Sair. A close validates only the
     ''' box being left, not every box against the value of the one entered last: no error, the form closed.
     ''' </summary>

@@ -1,7 +1,7 @@
 Imports System.Threading.Tasks
 
 ''' <summary>
-''' Issue 17: the reports and files of the program — the shipped listing (Clientes.LST) on the
+''' The reports and files of the program — the shipped listing (Clientes.LST) on the
 ''' Listagens menu and the customer sheet (relCliente.PRT) printed to the CUPS PDF queue, the
 ''' Sintegra file, the NF-e XML import, the accountant ZIP behind the licence service and the
 ''' invoice screen's print buttons.
