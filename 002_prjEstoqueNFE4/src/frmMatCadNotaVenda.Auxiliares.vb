@@ -444,17 +444,17 @@ Partial Public Class frmMatCadNotaVenda
         If vLin <= UBound(mNotaItem) Then
             With mNotaItem(vLin)
                 txtColSeq.Text = Trim(vLin + 1)
-                txtColCodigo.Tag = "NaoProcura" : txtColCodigo.Text = sprItens.Item(0, vLin).Value & "" : txtColCodigo.Tag = ""
-                txtColDesc.Tag = "NaoProcura" : txtColDesc.Text = sprItens.Item(1, vLin).Value & "" : txtColDesc.Tag = ""
-                txtColDescGen.Text = sprItens.Item(1, vLin).Value & ""
-                txtColClasFis.Text = sprItens.Item(2, vLin).Value & ""
-                txtColST.Text = sprItens.Item(3, vLin).Value & ""
-                txtColCFO.Text = sprItens.Item(4, vLin).Value & ""
-                txtColUN.Text = sprItens.Item(5, vLin).Value & ""
+                txtColCodigo.Tag = "NaoProcura" : txtColCodigo.Text = sprItens.Item(mColCod, vLin).Value & "" : txtColCodigo.Tag = ""
+                txtColDesc.Tag = "NaoProcura" : txtColDesc.Text = sprItens.Item(mColDes, vLin).Value & "" : txtColDesc.Tag = ""
+                txtColDescGen.Text = sprItens.Item(mColDes, vLin).Value & ""
+                txtColClasFis.Text = sprItens.Item(mColCLA, vLin).Value & ""
+                txtColST.Text = sprItens.Item(mColST, vLin).Value & ""
+                txtColCFO.Text = sprItens.Item(mColCFO, vLin).Value & ""
+                txtColUN.Text = sprItens.Item(mColUN, vLin).Value & ""
                 mSubPoeNum(txtColQtd, .Qtde)
                 mSubPoeNum(txtColVlrUnitario, .VlrVenda)
                 txtColPerDesc.Tag = "" : mSubPoeNum(txtColPerDesc, .PerDesc) : txtColPerDesc.Tag = "Recalcula"
-                txtColVlrLiq.Text = sprItens.Item(9, vLin).Value & ""
+                txtColVlrLiq.Text = sprItens.Item(mColLiq, vLin).Value & ""
                 mSubPoeNum(txtColPerICMS, .AliICMS)
                 mSubPoeNum(txtColPerIPI, .AliIPI)
                 mSubPoeNum(txtColBASIcms, .VlrBase)
@@ -749,7 +749,7 @@ Partial Public Class frmMatCadNotaVenda
                 sprItens.Item(mColBasST, i).Value = Format(.VlrBaseSub, "0.00")
                 sprItens.Item(mColICMST, i).Value = Format(.VlrIcmsSub, "0.00")
                 If vFlaTodos Then
-                    sprItens.Item(9, i).Value = Format(vProd, "0." & New String("0", Val(gParVenCasaDec)))
+                    sprItens.Item(mColLiq, i).Value = Format(vProd, "0." & New String("0", Val(gParVenCasaDec)))
                     sprItens.Item(mColIPI, i).Value = Format(.AliIPI, "0.00")
                 End If
             End With

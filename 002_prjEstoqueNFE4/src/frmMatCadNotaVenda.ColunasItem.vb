@@ -310,8 +310,8 @@ Partial Public Class frmMatCadNotaVenda
             mNotaItem(tmItemNota).nItemPed = Trim(Str(tmNxtItem))
             txtColSeqPed.Text = Trim(Str(tmNxtItem))
             sprItens.Item(mColPDN, tmItemNota).Value = txtColCodPed.Text
-            ' Column 22 holds the order item number, next to the order number in mColPDN.
-            sprItens.Item(22, tmItemNota).Value = Trim(Str(tmNxtItem))
+            ' mColPDQ holds the order item number, next to the order number in mColPDN.
+            sprItens.Item(mColPDQ, tmItemNota).Value = Trim(Str(tmNxtItem))
 
             For tmItem As Integer = tmItemNota + 1 To sprItens.Rows.Count - 2
                 If mNotaItem(tmItem).xPed = mValorOld Then
@@ -319,7 +319,7 @@ Partial Public Class frmMatCadNotaVenda
                     mNotaItem(tmItem).xPed = txtColCodPed.Text
                     mNotaItem(tmItem).nItemPed = Trim(Str(tmNxtItem))
                     sprItens.Item(mColPDN, tmItem).Value = txtColCodPed.Text
-                    sprItens.Item(22, tmItem).Value = Trim(Str(tmNxtItem))
+                    sprItens.Item(mColPDQ, tmItem).Value = Trim(Str(tmNxtItem))
                 End If
             Next
         End If
@@ -364,7 +364,7 @@ Partial Public Class frmMatCadNotaVenda
             Dim tmItemNota As Integer
 
             tmItemNota = sprItens.CurrentCell.RowIndex
-            sprItens.Item(22, tmItemNota).Value = Trim(Val(txtColSeqPed.Text))
+            sprItens.Item(mColPDQ, tmItemNota).Value = Trim(Val(txtColSeqPed.Text))
             mNotaItem(tmItemNota).nItemPed = Trim(Val(txtColSeqPed.Text))
         End If
     End Sub

@@ -361,7 +361,7 @@ Partial Public Class frmMatCadNotaVenda
                 sprItens.Item(mColIra, tLinha).Value = Format(.AliICMSEst, "0.00")
             ElseIf vEditor Is txtColFCP Then
                 .pFCP = txtColFCP.Value
-                sprItens.Item(20, tLinha).Value = Format(.pFCP, "0.00")
+                sprItens.Item(mColFCP, tLinha).Value = Format(.pFCP, "0.00")
             End If
         End With
         mValorOld = vEditor.Value

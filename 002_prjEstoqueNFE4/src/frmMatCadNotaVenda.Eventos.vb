@@ -509,13 +509,13 @@ Partial Public Class frmMatCadNotaVenda
                         ' written to column 22.
                         If mNotaItem(liCont).nItemPed = "" Then
                             mNotaItem(liCont).nItemPed = Trim(liCont)
-                            sprItens.Item(22, liCont).Value = Trim(liCont)
+                            sprItens.Item(mColPDQ, liCont).Value = Trim(liCont)
                         End If
 
                         ' Keeps the edit boxes of the current row in step with the grid.
                         If liCont = sprItens.CurrentCell.RowIndex Then
                             txtColCodPed.Text = sprItens.Item(mColPDN, liCont).Value
-                            txtColSeqPed.Text = sprItens.Item(22, liCont).Value
+                            txtColSeqPed.Text = sprItens.Item(mColPDQ, liCont).Value
                         End If
 
                     End If

@@ -179,11 +179,11 @@ Partial Public Class frmMatCadNotaVenda
                 ' The grid cell, mNotaItem and txtColVlrLiq must all get the same rounded value.
                 ' Column 9 displays the total with exactly gParVenCasaDec decimals, for example
                 ' "0.00" when the setting is 2.
-                Me.sprItens.Item(9, vLin).Value = Format(xVlrTot, "0." & New String("0", Val(gParVenCasaDec)))
+                Me.sprItens.Item(mColLiq, vLin).Value = Format(xVlrTot, "0." & New String("0", Val(gParVenCasaDec)))
                 mNotaItem(vLin).VlrTotal = xVlrTot
                 txtColVlrLiq.Text = Format(xVlrTot, "0." & New String("0", Val(gParVenCasaDec)))
             Else
-                Me.sprItens.Item(9, vLin).Value = Format(Math.Round(xVlrVenda * CDbl(txtColQtd.Value), gParVenCasaDec), "0." & New String("0", Val(gParVenCasaDec)))
+                Me.sprItens.Item(mColLiq, vLin).Value = Format(Math.Round(xVlrVenda * CDbl(txtColQtd.Value), gParVenCasaDec), "0." & New String("0", Val(gParVenCasaDec)))
                 mNotaItem(vLin).VlrTotal = Math.Round(xVlrVenda * CDbl(txtColQtd.Value), gParVenCasaDec)
                 txtColVlrLiq.Text = Format(Math.Round(xVlrVenda * CDbl(txtColQtd.Value), gParVenCasaDec), "0." & New String("0", Val(gParVenCasaDec)))
             End If

@@ -274,7 +274,7 @@ Partial Public Class frmMatCadNotaVenda
 
                     sprItens.Item(mColIra, Lnind).Value = Format(mNotaItem(Lnind).AliICMSEst, "0.00")
 
-                    sprItens.Item(20, Lnind).Value = Format(mNotaItem(Lnind).pFCP, "0.00")
+                    sprItens.Item(mColFCP, Lnind).Value = Format(mNotaItem(Lnind).pFCP, "0.00")
 
                     ' Services and vFlaNaoCalc skip the MVA step, so the MVA cell keeps whatever
                     ' it had.
