@@ -11,7 +11,7 @@ export MONO_IOMAP=all
 SQL_PORT=${SQL_PORT:-14330}
 SA_PASSWORD=${SA_PASSWORD:-<DEFAULT_PASSWORD>}
 DATA_DIR=${DATA_DIR:-$ROOT/data}
-BIN=002_prjEstoqueNFE4/src/bin/Debug/net48
+BIN=prjEstoqueNFE4/src/bin/Debug/net48
 [ -f $BIN/prjEstoqueNFE4.exe ] || dotnet build prjEstoqueNFE4.sln -c Debug -nologo -v:q
 [ -f stubs/SqlServer/bin/SqlServer.dll ] || dotnet build stubs/SqlServer/SqlServer.vbproj -c Release -nologo -v:q
 [ -f stubs/Licenca/bin/Licenca.dll ] || dotnet build stubs/Licenca/Licenca.vbproj -c Release -nologo -v:q
