@@ -54,19 +54,13 @@ Public Class frmUSUValida
         Else
             ' Doubling quotes keeps the name inside one string literal.
             lcquery = "sp_helpuser '" & Replace(Trim(txtIdeUsu.Text), "'", "''") & "'"
-            Dim lbAchou As Boolean = False
+            mnSeqUsu = -1
             If gSubOpenDynaset(gdbsys, lcquery, lcdtrUsuario, CommandBehavior.Default) Then
-                ' With no row returned, the login is refused.
+                ' With no row returned, mnSeqUsu stays -1: no user, no rights.
                 If lcdtrUsuario.Read Then
                     mnSeqUsu = lcdtrUsuario.Item("UserID")
-                    lbAchou = True
                 End If
                 lcdtrUsuario.Close()
-            End If
-            If Not lbAchou Then
-                mnCancel = True
-                MsgBox("Usuário ou senha invalido")
-                Exit Sub
             End If
         End If
 
