@@ -26,7 +26,7 @@ Partial Public Class modEnvia
                 msErroStrCen = String.Format("Error: {0}", e.Message)
             Case System.Xml.Schema.XmlSeverityType.Warning
                 mbErrCen = True
-                msErroStrCen = String.Format("Warning {0}:", e.Message)
+                msErroStrCen = String.Format("Warning: {0}", e.Message)
         End Select
 
     End Sub
