@@ -509,7 +509,7 @@ Public Class tstNotaVenda
     End Function
 
     ''' <summary>
-    ''' Issue 31: the operation's note has a placeholder, the note box retyped by the user without
+    ''' The operation's note has a placeholder, the note box retyped by the user without
     ''' its markers: the save fills the placeholder at the end of the text (no error) and stores it.
     ''' </summary>
     <Fact>
@@ -533,7 +533,7 @@ Public Class tstNotaVenda
     End Sub
 
     ''' <summary>
-    ''' Issue 31: a complementary invoice of IPI only (the original items, 100 and 50, had none): the
+    ''' A complementary invoice of IPI only (the original items, 100 and 50, had none): the
     ''' IPI typed is shared by the items' original totals, 6 and 3, not evenly.
     ''' </summary>
     <Fact>
