@@ -3066,7 +3066,7 @@ Partial Public Class modEnvia
                         vComando = vComando & "   ChaveAcesso   = '" & mChaveAcesso & "', "
                         vComando = vComando & "   tpEmis        = '" & gFunTrataAspa(vtpEmis) & "', "
                         vComando = vComando & "   nRec          = '" & gFunTrataAspa(vnRec) & "', "
-                        vComando = vComando & "   dtaRec        = '" & Format(DateValue(NFeAutorizacaoResult.GetElementsByTagName("dhRecbto").Item(0).InnerText), "yyyyMMdd") & " " & Format(TimeValue(NFeAutorizacaoResult.GetElementsByTagName("dhRecbto").Item(0).InnerText), "HH:mm.ss") & "', "
+                        vComando = vComando & "   dtaRec        = '" & Format(DateValue(NFeAutorizacaoResult.GetElementsByTagName("dhRecbto").Item(0).InnerText), "yyyyMMdd") & " " & Format(TimeValue(NFeAutorizacaoResult.GetElementsByTagName("dhRecbto").Item(0).InnerText), "HH:mm:ss") & "', "
                         vComando = vComando & "   tMed          = " & Trim(vtMed) & ", "
                         vComando = vComando & "   idLote        = '" & Trim(vidLote) & "', "
                         vComando = vComando & "   VersaoXML     = '" & mnVersao & "' "
