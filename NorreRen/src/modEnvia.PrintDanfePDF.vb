@@ -2474,6 +2474,9 @@ Partial Public Class modEnvia
                                 vGraph.DrawLine(vPenCmp, mePrtX1, meLinY, mePrtX2, meLinY)
                                 meLinY = meFimY + 0.4 * gCen2Pix_PDF
                             End While
+                            ' Every grouped row is printed: the key moves past the last one, so notes that
+                            ' go to the next page do not bring that row back.
+                            msDescComp = msDescComp & ChrW(255)
                             rsTmp.Close()
                         End If
                     End If
@@ -2526,6 +2529,7 @@ Partial Public Class modEnvia
                 msSQL = msSQL & "   A.nSeqEvento > " & Trim(CStr(mnSeqEvento)) & " AND "
                 msSQL = msSQL & "   A.tpEvento = '110110' AND "
                 msSQL = msSQL & "   A.FlaOK = 1 "
+                msSQL = msSQL & "ORDER BY A.nSeqEvento "
 
                 If gSubOpenDynaset(gDbSys, msSQL, rsTmp) Then
                     If rsTmp.Read() Then
