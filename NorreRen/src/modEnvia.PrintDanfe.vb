@@ -2821,6 +2821,9 @@ Partial Public Class modEnvia
                                 'Não permite o próximo item antes da linha simples
                                 lPrtVerSUB = lPrtVerAtu + (0.4 * gCen2Pix())
                             Loop
+                            ' Every grouped row is printed: the key moves past the last one, so notes that
+                            ' go to the next page do not bring that row back.
+                            msDescComp = msDescComp & ChrW(255)
                             oDynPag1.Close()
                         End If
                     End If
@@ -2878,12 +2881,13 @@ Partial Public Class modEnvia
                 lSQL = lSQL & "   StMovNotaVdaEvento A "
                 lSQL = lSQL & "WHERE "
                 lSQL = lSQL & "   A.SeqRegNFe = " & Trim(mnSeqRegImp) & " AND "
-                ' Correction letters print one per page. Each page reads the first returned
+                ' Correction letters print one per page. Each page reads the lowest-numbered
                 ' accepted letter whose nSeqEvento is above mnSeqEvento, the number of the last
                 ' one printed. mnSeqEvento must start below the first letter's number.
                 lSQL = lSQL & "   A.nSeqEvento > " & Trim(mnSeqEvento) & " AND "
                 lSQL = lSQL & "   A.tpEvento = '110110' AND "
                 lSQL = lSQL & "   A.FlaOK = 1 "
+                lSQL = lSQL & "ORDER BY A.nSeqEvento "
                 '
                 If gSubOpenDynaset(gDbSys, lSQL, oDynPag1) Then
                     If oDynPag1.Read Then
@@ -2891,12 +2895,12 @@ Partial Public Class modEnvia
                         mnSeqEvento = gFunMostra(oDynPag1, "nSeqEvento", 99999)
 
                         oFonte = New System.Drawing.Font(cFonteGrd, 8, System.Drawing.FontStyle.Bold)
-                        lPrtTexto = "110110" & "-" & Trim(gFunMostra(oDynPag1, "nSeqEvento", 0)) & " - " & "Carta de Correção - " & Format(gFunMostra(oDynPag1, "dhEvento", Now), "dd/MM/yyyy hh:mm.ss")
+                        lPrtTexto = "110110" & "-" & Trim(gFunMostra(oDynPag1, "nSeqEvento", 0)) & " - " & "Carta de Correção - " & Format(gFunMostra(oDynPag1, "dhEvento", Now), "dd/MM/yyyy HH:mm.ss")
                         oPonto.Y = cPrtVerLin + (9.78 * gCen2Pix())
                         oPonto.X = cPrtHorLin + (0.28 * gCen2Pix())
                         gfunPrintTexto(lPrtTexto, oPonto, (8 * gCen2Pix()), oFonte, Brushes.Black, "L", e, False)
                         '
-                        lPrtTexto = (Trim(gFunMostra(oDynPag1, "nProt", "")) & " - " & Format(gFunMostra(oDynPag1, "dhRegEvento", ""), "dd/MM/yyyy hh:mm.ss") & " - ") + gFunMostra(oDynPag1, "xMotivo", "")
+                        lPrtTexto = (Trim(gFunMostra(oDynPag1, "nProt", "")) & " - " & Format(gFunMostra(oDynPag1, "dhRegEvento", ""), "dd/MM/yyyy HH:mm.ss") & " - ") + gFunMostra(oDynPag1, "xMotivo", "")
                         oPonto.X = cPrtHorLin + (7.78 * gCen2Pix())
                         gfunPrintTexto(lPrtTexto, oPonto, (12 * gCen2Pix()), oFonte, Brushes.Black, "C", e, False)
                         '
