@@ -5,6 +5,7 @@ Imports System.Threading.Tasks
 ''' its licence check) opens as a PDF and its access-key bars read as Code 128 of the 44-digit key.
 ''' The invoice screen's DANFE button stops at the licence check (the licence service's
 ''' stand-in refuses), and so does the accountant ZIP, the other caller of mSubPrintDanfe_PDF.
+''' Correction letters and notes that go on to a next page, in the PDF and as printed (mSubPrintDanfe).
 ''' </summary>
 Public Class tstDanfe
     Implements IClassFixture(Of clsBaseTeste)
@@ -48,35 +49,61 @@ Public Class tstDanfe
         mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
         Dim lcChave As String = mFunNotaAutorizada(lcPasta)
         Dim lcPdf As String = IO.Path.Combine(lcPasta, "PDF", lcChave & "-nfe.PDF")
-        Dim lnSeqReg As Integer = CInt(mBase.gFunLeValor("SELECT SeqReg FROM stMovNotaVda WHERE CodNot = '000000123'"))
-
-        ' What gSubPrintDanfe sets before its check (the invoice screen's connection, its company, the
-        ' print options' defaults), then what it runs after it.
-        mBase.gSubExecuta(Sub()
-                              Dim lcNFe As New NorreRen.modEnvia
-                              NorreRen.modDB.gServerName = gServerName : NorreRen.modDB.gDtabaseName = gDtabaseName
-                              NorreRen.modDB.gsUserId = gsUserId : NorreRen.modDB.gsSenhaUsuario = gsSenhaUsuario
-                              NorreRen.modDB.gnSeqEmp = gnSeqEmp
-                              NorreRen.modGL.mnTipAmb = "2" : NorreRen.modGL.mnContig = False
-                              NorreRen.modGL.mnFlaImpFatura = 1 : NorreRen.modGL.mnFlaFaturaVista = 1 : NorreRen.modGL.mnFlaPrtDtaSai = 1 : NorreRen.modGL.mnFlaPrtSYDEVIK = 1
-                              GetType(NorreRen.modEnvia).GetField("mnSeqRegImp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(lcNFe, lnSeqReg)
-                              Dim lcDoc As New PdfSharp.Pdf.PdfDocument
-                              IO.Directory.CreateDirectory(IO.Path.Combine(lcPasta, "PDF"))
-                              lcNFe.mSubBeginPrintDanfe_PDF()
-                              Do While lcNFe.mSubPrintDanfe_PDF(lcDoc)
-                              Loop
-                              lcNFe.mSubEndPrintDanfe_PDF()
-                              lcDoc.Save(lcPdf)
-                          End Sub)
+        Dim lcTexto As String = mFunDanfePdf(IO.Path.Combine(lcPasta, "PDF"), lcChave & "-nfe.PDF")
         Assert.Empty(mBase.mMensagens)
 
         ' A PDF of one A4 page with the protocol (24-hour time) whose bars read as the key.
         Assert.Matches("Pages:\s+1\s", clsBaseTeste.gFunExecutaProcesso("pdfinfo", """" & lcPdf & """"))
         Assert.Matches("Page size:\s+595(\.\d+)? x 842(\.\d+)? pts \(A4\)", clsBaseTeste.gFunExecutaProcesso("pdfinfo", """" & lcPdf & """"))
-        Assert.Contains("135240000000001 10/03/2024 15:05", clsBaseTeste.gFunExecutaProcesso("pdftotext", """" & lcPdf & """ -"))
+        Assert.Contains("135240000000001 10/03/2024 15:05", lcTexto)
         clsBaseTeste.gFunExecutaProcesso("pdftoppm", "-r 300 -gray -png """ & lcPdf & """ """ & IO.Path.Combine(lcPasta, "danfe") & """")
         Assert.Equal("CODE-128:" & lcChave, clsBaseTeste.gFunExecutaProcesso("zbarimg", "-q -Sdisable -Scode128.enable """ & IO.Path.Combine(lcPasta, "danfe-1.png") & """").Trim())
         IO.Directory.Delete(lcPasta, True)
+    End Sub
+
+    ''' <summary>
+    ''' Two correction letters of invoice 123 stored out of order (2 before 1), in the afternoon: the
+    ''' DANFE, as PDF and on the printer, has a page for each letter, with 24-hour times.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaFiscal_Danfe_CartasDeCorrecaoForaDeOrdem()
+        Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase)
+        mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mFunNotaAutorizada(lcPasta)
+        Dim lcCCe As String = "INSERT INTO StMovNotaVdaEvento (SeqRegNFe, nSeqEvento, dhEvento, tpEvento, descEvento, xCorrecao, cStat, xMotivo, nProt, dhRegEvento, FlaOK) " &
+                              "SELECT SeqReg, @p0, @p1, '110110', 'Carta de Correcao', @p2, '135', 'Evento registrado', '135240000000009', @p1, 1 FROM stMovNotaVda WHERE CodNot = '000000123'"
+        mBase.gSubGrava(lcCCe, 2, "20240311 16:20:00", "Segunda correcao")
+        mBase.gSubGrava(lcCCe, 1, "20240311 14:10:00", "Primeira correcao")
+        Try
+            For Each lcTexto As String In {mFunDanfePdf(lcPasta, "cce.pdf"), mFunDanfeImpressa()}
+                Assert.Matches("110110-1 - Carta de Corre..o -\s+11/03/2024 14:10", lcTexto)
+                Assert.Matches("110110-2 - Carta de Corre..o -\s+11/03/2024 16:20", lcTexto)
+                Assert.Contains("135240000000009 - 11/03/2024 16:20.00", lcTexto)
+            Next
+        Finally
+            mBase.gSubGrava("DELETE FROM StMovNotaVdaEvento")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Invoice 123 with its item grouped (the operation's FlaComp 1) and notes too long for the first
+    ''' page: the notes go to the next page, and the grouped item is not printed again there.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaFiscal_Danfe_ObservacaoNaPaginaSeguinte_ItemAgrupadoUmaVez()
+        Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase)
+        mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mFunNotaAutorizada(lcPasta)
+        mBase.gSubGrava("INSERT INTO SysNatOperacao (CodCfo, FlaComp) VALUES ('5102', 1) UPDATE stMovItemVda SET CodMovSeq = 1 WHERE CodMat = 'P1' " &
+                        "UPDATE stMovNotaVda SET ObsCorpNota = @p0 WHERE CodNot = '000000123'", String.Join(vbCrLf, Enumerable.Range(1, 30).Select(Function(n) "Observacao " & n)))
+        Try
+            For Each lcTexto As String In {mFunDanfePdf(lcPasta, "obs.pdf"), mFunDanfeImpressa()}
+                Assert.Contains("Observacao 30", lcTexto)
+                Assert.Equal(1, Text.RegularExpressions.Regex.Matches(lcTexto, "Parafuso sextavado").Count)
+            Next
+        Finally
+            mBase.gSubGrava("DELETE FROM SysNatOperacao WHERE CodCfo = '5102' UPDATE stMovItemVda SET CodMovSeq = 0 UPDATE stMovNotaVda SET ObsCorpNota = NULL")
+        End Try
     End Sub
 
     ''' <summary>Without a licence "Gera arquivo Contador" (the ZIP of XML and DANFE) refuses and opens nothing.</summary>
@@ -90,6 +117,63 @@ Public Class tstDanfe
         Assert.Equal({"Operação não permitida, licença de uso vencida!"}, mBase.mMensagens)
         mBase.gSubExecuta(Sub() Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) TypeOf f Is frmGerRemessa))
     End Sub
+
+    ''' <summary>
+    ''' What gSubPrintDanfe sets before its licence check for invoice 123 (the invoice screen's
+    ''' connection, its company, the print options' defaults): the modEnvia that prints its DANFE.
+    ''' </summary>
+    Private Function mFunEnvia() As NorreRen.modEnvia
+        Dim lcNFe As New NorreRen.modEnvia
+        NorreRen.modDB.gServerName = gServerName : NorreRen.modDB.gDtabaseName = gDtabaseName
+        NorreRen.modDB.gsUserId = gsUserId : NorreRen.modDB.gsSenhaUsuario = gsSenhaUsuario
+        NorreRen.modDB.gnSeqEmp = gnSeqEmp
+        NorreRen.modGL.mnTipAmb = "2" : NorreRen.modGL.mnContig = False
+        NorreRen.modGL.mnFlaImpFatura = 1 : NorreRen.modGL.mnFlaFaturaVista = 1 : NorreRen.modGL.mnFlaPrtDtaSai = 1 : NorreRen.modGL.mnFlaPrtSYDEVIK = 1
+        GetType(NorreRen.modEnvia).GetField("mnSeqRegImp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(lcNFe, CInt(mBase.gFunLeValor("SELECT SeqReg FROM stMovNotaVda WHERE CodNot = '000000123'")))
+        Return lcNFe
+    End Function
+
+    ''' <summary>The DANFE PDF of invoice 123 as gSubPrintDanfe makes it after its check (Begin, Print while True, End), saved in vPasta as vNome: its text.</summary>
+    Private Function mFunDanfePdf(ByVal vPasta As String, ByVal vNome As String) As String
+        mBase.gSubExecuta(Sub()
+                              Dim lcNFe As NorreRen.modEnvia = mFunEnvia()
+                              Dim lcDoc As New PdfSharp.Pdf.PdfDocument
+                              IO.Directory.CreateDirectory(IO.Path.Combine(vPasta, "PDF"))
+                              lcNFe.mSubBeginPrintDanfe_PDF()
+                              Do While lcNFe.mSubPrintDanfe_PDF(lcDoc)
+                              Loop
+                              lcNFe.mSubEndPrintDanfe_PDF()
+                              lcDoc.Save(IO.Path.Combine(vPasta, vNome))
+                          End Sub)
+        Return clsBaseTeste.gFunExecutaProcesso("pdftotext", """" & IO.Path.Combine(vPasta, vNome) & """ -")
+    End Function
+
+    ''' <summary>The DANFE of invoice 123 printed as DanfeEmailSys prints it (BeginPrint, PrintPage, EndPrint) on the CUPS PDF queue: the text of the PDF written.</summary>
+    Private Function mFunDanfeImpressa() As String
+        Dim lcPasta As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        IO.Directory.CreateDirectory(lcPasta)
+        Dim lcAntes As New HashSet(Of String)(IO.Directory.GetFiles(lcPasta, "*.pdf"))
+        mBase.gSubExecuta(Sub()
+                              Dim lcNFe As NorreRen.modEnvia = mFunEnvia()
+                              Dim lcDoc As New Drawing.Printing.PrintDocument
+                              AddHandler lcDoc.BeginPrint, AddressOf lcNFe.mSubBeginPrintDanfe
+                              AddHandler lcDoc.PrintPage, AddressOf lcNFe.mSubPrintDanfe
+                              AddHandler lcDoc.EndPrint, AddressOf lcNFe.mSubEndPrintDanfe
+                              lcDoc.Print()
+                          End Sub)
+        ' cups-pdf names every job of Mono "Untitled": the new PDF with the invoice's protocol.
+        For lnI As Integer = 1 To 300
+            Threading.Thread.Sleep(100)
+            For Each lcPdf As String In IO.Directory.GetFiles(lcPasta, "*.pdf").Where(Function(f) Not lcAntes.Contains(f))
+                Threading.Thread.Sleep(300)
+                Dim lcTexto As String = clsBaseTeste.gFunExecutaProcesso("pdftotext", """" & lcPdf & """ -")
+                If lcTexto.Contains("135240000000001") Then Return lcTexto
+                lcAntes.Add(lcPdf)
+            Next
+        Next
+        Assert.True(False, "DANFE not printed")
+        Return Nothing
+    End Function
 
     ''' <summary>
     ''' The company's NF-e folder vPasta, as the NF-e parameters screen keeps it, and (once) invoice
