@@ -60,6 +60,7 @@ Friend Class ImpFiscal
                 vQRCode &= New String(" ", (vPH + 1) * 256 - Len(vQRCode))
                 vTamanho = Len(vQRCode)
                 vPH = Int(vTamanho / 256)
+                vPL = vTamanho Mod 256
             End If
 
             vSeq = ""
@@ -111,9 +112,10 @@ Friend Class ImpFiscal
                 sfh = New SafeFileHandle(fh, True)
                 FS = New FileStream(sfh, FileAccess.Write)
                 FS.Flush()
-                vPRT = New StreamWriter(FS)
+                vPRT = New StreamWriter(FS, Encoding.GetEncoding(1252))
             Else
                 vPRT = My.Computer.Ports.OpenSerialPort(vCom, 115200)
+                vPRT.Encoding = Encoding.GetEncoding(1252)
                 vPRT.Handshake = Handshake.RequestToSend
                 vPRT.WriteTimeout = 5000
                 vPRT.ReadTimeout = 10000
