@@ -26,6 +26,7 @@ Partial Public Class modEnvia
             Exit Function
         End Try
 
+        Try
         gURL_ConsultaNFCe = gFunPegaRegistro("NFCeConsultaNFCe", "https://homologacao.nfe.fazenda.sp.gov.br/ConsultaNFe/consulta/publica/ConsultarNFe.aspx", 1)
 
         Dim vPathFile As String
@@ -421,6 +422,9 @@ Partial Public Class modEnvia
         Call Finaliza(CImp)
 
         gFunImprimeNFCe = True
+        Finally
+            ConnA1.Close()
+        End Try
 
     End Function
 
