@@ -82,6 +82,10 @@ Public Class tstNorreRen
         Assert.Contains("CUPOM FISCAL ELETRONICO - SAT", lcCupom)
         Assert.Contains("Parafuso sextavado", lcCupom)
         Assert.Contains(Mid(lcChave, 4), lcCupom)
+        ' The QR text (over 256 characters, padded) is followed by the separator's command (ESC SI) right after the length its command declares.
+        Dim lcBytes As String = Text.Encoding.GetEncoding(28591).GetString(IO.File.ReadAllBytes(lcPorta))
+        Dim lnQR As Integer = lcBytes.IndexOf(ChrW(&H1D) & "kQ" & ChrW(0) & ChrW(8) & vbLf & ChrW(1)) + 9
+        Assert.Equal(ChrW(27) & ChrW(15), Mid(lcBytes, lnQR + 1 + AscW(lcBytes(lnQR - 2)) + 256 * AscW(lcBytes(lnQR - 1)), 2))
         Assert.Equal(lnErros, mBase.gFunErrosSQL().Count)
     End Sub
 
@@ -163,6 +167,36 @@ Public Class tstNorreRen
         Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunCancelaNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqPed, "Venda registrada em duplicidade", "4.00", lcMsg, mnSeqEmp)), lcMsg)
         Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT FlaOK FROM StMovPedVenda_Evento WHERE descEvento = 'Cancelamento' AND SeqRegPed = " & lnSeqPed)))
         Assert.Equal(lnErros, mBase.gFunErrosSQL().Count)
+    End Sub
+
+    ''' <summary>
+    ''' NFC-e already authorised, printed again (twice) on an ESC/POS printer at a "\\" port (a file here): the QR
+    ''' command's length bytes go out as one byte each, so the blank lines and the cut (ESC i) follow the declared
+    ''' length; and each print gives back its database connection (the second opens no new one at the server).
+    ''' </summary>
+    <Fact>
+    Public Sub NFCe_ReimprimeNaImpressoraESCPOS_QRCodeEConexao()
+        Dim lcPorta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-nfce.prn")
+        Dim lcMsg As String = ""
+        Dim lcChave As String = mFunNotaAutorizada(204)
+        Dim lnSeqPed As Integer = CInt(mBase.gFunLeValor("SELECT SeqReg FROM StMovPedVenda WHERE ChaveAcesso = '" & lcChave & "'"))
+        Dim lfLogins As Func(Of Integer) = Function() IO.File.ReadAllLines(Environment.GetEnvironmentVariable("SQLSTUB_LOG")).Count(Function(l) l.Contains("login sa -> "))
+        NorreRen.modGL.gFunGravaRegistro("ModImpressora", "1", 1)
+        NorreRen.modGL.gFunGravaRegistro("PrtPort", "\" & Replace(lcPorta, "/", "\"), 1)
+        Try
+            Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunTransmiteNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqPed, "4.00", "1", lcMsg, True, mnSeqEmp)), lcMsg)
+            Dim lnLogins As Integer = lfLogins()
+            Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunTransmiteNFCe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, lnSeqPed, "4.00", "1", lcMsg, True, mnSeqEmp)), lcMsg)
+            Assert.Equal(lnLogins, lfLogins())
+        Finally
+            NorreRen.modGL.gFunGravaRegistro("ModImpressora", "3", 1)
+            NorreRen.modGL.gFunGravaRegistro("PrtPort", "", 1)
+        End Try
+
+        Dim lcBytes As String = Text.Encoding.GetEncoding(28591).GetString(IO.File.ReadAllBytes(lcPorta))
+        Dim lnQR As Integer = lcBytes.IndexOf(ChrW(&H1D) & "kQ" & ChrW(0) & ChrW(8) & vbLf & ChrW(1)) + 9
+        Assert.Contains("p=" & lcChave & "|2|", lcBytes.Substring(lnQR))
+        Assert.Equal(StrDup(4, vbLf) & ChrW(27) & "i", Mid(lcBytes, lnQR + 1 + AscW(lcBytes(lnQR - 2)) + 256 * AscW(lcBytes(lnQR - 1))))
     End Sub
 
     ''' <summary>NFC-e with a 10.00 discount on the sale: the cash payment sent is the note's total (vNF), not the products' sum.</summary>
