@@ -421,12 +421,12 @@ Partial Public Class frmCLICadastraMDI
         vQryStr = vQryStr & "     WHERE " & vQuebra
         vQryStr = vQryStr & "        TipDoc = 'ORCA' AND " & vQuebra
         vQryStr = vQryStr & "        CodDoc = " & Str(vSeqReg) & " ) " & vQuebra
-        ' The update rewrites only DesPro and DtaFec. FlaFec, CodPro and DtaAbe are set only on
-        ' insert.
+        ' The update rewrites DesPro, FlaFec and DtaFec. CodPro and DtaAbe are set only on insert.
         vQryStr = vQryStr & "   UPDATE " & vQuebra
         vQryStr = vQryStr & "      EveProcesso " & vQuebra
         vQryStr = vQryStr & "   SET " & vQuebra
         vQryStr = vQryStr & "      DesPro  = @Descricao , " & vQuebra
+        vQryStr = vQryStr & "      FlaFec  = @FlaFec , " & vQuebra
         vQryStr = vQryStr & "      DtaFec  = @DtaFec " & vQuebra
         vQryStr = vQryStr & "   WHERE " & vQuebra
         vQryStr = vQryStr & "      TipDoc = 'ORCA' AND " & vQuebra

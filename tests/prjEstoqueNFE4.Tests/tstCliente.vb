@@ -301,6 +301,20 @@ Public Class tstCliente
         Assert.Empty(mBase.mMensagens)
     End Sub
 
+    ''' <summary>A quote whose process row exists is approved later: the process row is closed (FlaFec 1) with the quote's closing date.</summary>
+    <Fact>
+    Public Sub Processo_OrcamentoAprovadoDepois_FechaOProcesso()
+        Dim lnCli As Integer = mFunGravaCliente("TAU FERRAGENS", "Santos")
+        mBase.gSubGrava("INSERT INTO StMovPedVenda (SeqCli, FlaOrc, CodOrc) VALUES (@p0, 1, 'ORC7')", lnCli)
+        Dim lnOrc As Integer = CInt(mBase.gFunLeValor("SELECT MAX(SeqReg) FROM StMovPedVenda"))
+        mSubAbreTela()
+        mBase.gSubExecuta(Sub() mCli.mSubAdicionaProcesso(lnOrc))
+        mBase.gSubGrava("UPDATE StMovPedVenda SET FlaOrcApro = 1, DtaFec = '20240305' WHERE SeqReg = @p0", lnOrc)
+        mBase.gSubExecuta(Sub() mCli.mSubAdicionaProcesso(lnOrc))
+        Assert.Equal("1|1|20240305", mBase.gFunLeValor("SELECT CONVERT(varchar, COUNT(*)) + '|' + CONVERT(varchar, MAX(FlaFec)) + '|' + CONVERT(varchar, MAX(DtaFec), 112) FROM EveProcesso WHERE TipDoc = 'ORCA' AND CodDoc = " & lnOrc))
+        Assert.Empty(mBase.mMensagens)
+    End Sub
+
     ' The customer screen opened from its menu (Tabelas → Clientes) of a fresh start.
     Private Sub mSubAbreTela()
         Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
