@@ -92,8 +92,7 @@ Partial Public Class frmMainNFE
         ' The default name is SINT followed by the current date as yyyyMMdd, with the extension
         ' .TXT.
         SaveFileDialog1.FileName = "SINT" & Format(gDataCorrente, "yyyyMMdd") & ".TXT"
-        SaveFileDialog1.ShowDialog()
-        If SaveFileDialog1.FileName = "" Then
+        If SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK OrElse SaveFileDialog1.FileName = "" Then
             MsgBox("Operação cancelada")
             Exit Sub
         End If

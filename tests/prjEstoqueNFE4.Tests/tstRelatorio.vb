@@ -106,6 +106,27 @@ Public Class tstRelatorio
         IO.File.Delete(lcArq)
     End Sub
 
+    ''' <summary>Exporta Sintegra, Cancel in the save dialog: nothing is exported, the proposed file is not written.</summary>
+    <Fact>
+    Public Sub Sintegra_CancelaNoDialogo_NaoExporta()
+        Dim lcMain As frmMainNFE = mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        Dim lcArq As String = IO.Path.GetFullPath("SINT" & Format(NorreRen.modDB.gDataCorrente, "yyyyMMdd") & ".TXT")
+        mBase.mMensagens.Clear()
+
+        Dim lcTarefa As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() lcMain.mnuAdmExpSint.PerformClick()))
+        Assert.True(mBase.gFunEspera(Function() prjEstoqueNFE4.My.MyProject.Forms.frmGENPeriodo.Visible))
+        mBase.gSubExecuta(Sub() prjEstoqueNFE4.My.MyProject.Forms.frmGENPeriodo.BotOK.PerformClick())
+        Dim lcCancela As Button = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcCancela = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso mFunControles(f).OfType(Of Button).Any(Function(b) b.Text.Replace("&", "") = "Save")).SelectMany(Function(f) mFunControles(f)).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Cancel")
+                                         Return lcCancela IsNot Nothing
+                                     End Function))
+        mBase.gSubExecuta(Sub() lcCancela.PerformClick())
+        Assert.True(lcTarefa.Wait(30000))
+        Assert.Equal({"Operação cancelada"}, mBase.mMensagens)
+        Assert.False(IO.File.Exists(lcArq))
+    End Sub
+
     ''' <summary>
     ''' Administrador → Importa NFe, a folder with two authorised NF-e (nfeProc): the company's is
     ''' offered and imported (invoice, item, customer, product, authorised XML); the other CNPJ's
