@@ -11,9 +11,9 @@ Partial Module modDBAtua
 
       ' On Error GoTo 0 clears any earlier handler, and Resume Next then makes every failing
       ' statement fall through to the next line. A DROP of an object that does not exist and a
-      ' CREATE of one that already does are passed over, so a step can be re-run. A failing step
-      ' is also passed over silently, and its version number is still written afterwards, so the
-      ' step will not run again.
+      ' CREATE of one that already does are passed over, so a step can be re-run. Any other
+      ' failing statement sets gFlaErroAtualiza: that step and every later one leave their version
+      ' number unwritten, so they run again at the next sa login.
       On Error GoTo 0
       On Error Resume Next
 
@@ -80,7 +80,7 @@ Partial Module modDBAtua
          ' through a step then repeats that whole step next time. Each step must stamp its own
          ' xVer, and the steps must stay in ascending order.
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -93,7 +93,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -127,7 +127,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -346,7 +346,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -359,7 +359,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -380,7 +380,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -503,7 +503,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -794,7 +794,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -1191,7 +1191,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -1214,7 +1214,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -1225,7 +1225,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -1642,7 +1642,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -1656,7 +1656,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -1719,7 +1719,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -1752,7 +1752,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -1828,7 +1828,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -1845,7 +1845,7 @@ Partial Module modDBAtua
          '      Apos Rodar os comandos atualiza a versao do banco
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -1976,7 +1976,7 @@ Partial Module modDBAtua
 
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
       xSql = ""
@@ -2103,7 +2103,7 @@ Partial Module modDBAtua
 
          xSql = ""
          xSql = "UPDATE SysParametro   SET Valor = '" & xVer & "' WHERE Parametro = 'gVersaoDB' "
-         Call ExecutaSQL(xSql)
+         If Not gFlaErroAtualiza Then Call ExecutaSQL(xSql)
       End If
 
    End Sub

@@ -60,7 +60,7 @@ Partial Module modDBAtua
             xSql = "UPDATE SysParametro SET Valor = @Valor WHERE Parametro = 'gVersaoDB' "
             Dim vCmd As New SqlClient.SqlCommand(xSql, gdbsys)
             vCmd.Parameters.AddWithValue("@Valor", xVer)
-            vCmd.ExecuteNonQuery()
+            If Not gFlaErroAtualiza Then vCmd.ExecuteNonQuery()
         End If
 
         xVer = "100826"
@@ -71,7 +71,7 @@ Partial Module modDBAtua
             xSql = "UPDATE SysParametro SET Valor = @Valor WHERE Parametro = 'gVersaoDB' "
             Dim vCmd As New SqlClient.SqlCommand(xSql, gdbsys)
             vCmd.Parameters.AddWithValue("@Valor", xVer)
-            vCmd.ExecuteNonQuery()
+            If Not gFlaErroAtualiza Then vCmd.ExecuteNonQuery()
         End If
 
     End Sub

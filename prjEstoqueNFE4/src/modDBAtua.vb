@@ -19,9 +19,9 @@ Partial Module modDBAtua
 
         On Error GoTo 0
         ' From here on, every runtime error in this Sub is passed over and execution continues
-        ' with the next statement. If ExecutaSQL raises, the step carries on and still records its
-        ' version. The DROP TRIGGER calls also do not stop the upgrade on a database where the
-        ' trigger is absent.
+        ' with the next statement. A statement that fails in ExecutaSQL sets gFlaErroAtualiza, and
+        ' from then on no step records its version. The DROP TRIGGER calls do not stop the upgrade
+        ' on a database where the trigger is absent.
         On Error Resume Next
 
         vSql = ""
@@ -545,7 +545,7 @@ Partial Module modDBAtua
             ' value to decide whether it runs.
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -749,7 +749,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -772,7 +772,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -789,7 +789,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
 
         End If
         vSql = ""
@@ -804,7 +804,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
         vSql = ""
         vVersao = "100684"
@@ -952,7 +952,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vVersao = "100685"
@@ -965,7 +965,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vVersao = "100686"
@@ -977,7 +977,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
         vSql = ""
         vVersao = "100690"
@@ -997,7 +997,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -1011,7 +1011,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -1028,7 +1028,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -1451,7 +1451,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
         vSql = ""
         vVersao = "100707"
@@ -1506,7 +1506,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -1536,7 +1536,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -1550,7 +1550,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -1571,7 +1571,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -1618,7 +1618,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -1632,7 +1632,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
         vSql = ""
@@ -1672,7 +1672,7 @@ Partial Module modDBAtua
             vSql = ""
             vSql = "UPDATE SysParametro   SET Valor = '" & vVersao & "' WHERE Parametro = 'gVersaoDB' "
 
-            ExecutaSQL(vSql)
+            If Not gFlaErroAtualiza Then ExecutaSQL(vSql)
         End If
 
     End Sub

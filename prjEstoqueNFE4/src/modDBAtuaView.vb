@@ -26,7 +26,8 @@ Module modDBAtuaView
         End If
 
         ' From here on, an error raised by ExecutaSQL does not stop the method. A DROP of a view
-        ' that does not exist yet is passed over, and so is any failure of the CREATE.
+        ' that does not exist yet is passed over; a failure of the CREATE is too, but it keeps the
+        ' step's version from being written (ExecutaSQL).
         On Error Resume Next
 
         ' CREATE VIEW must be the first statement in its batch, so the DROP is sent as a separate

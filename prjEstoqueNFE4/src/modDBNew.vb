@@ -32,6 +32,7 @@ Module modDBNew
    Public gConnectAlt           As String
    Public gConnectCep           As String
    Public gdbsys                As SqlConnection
+   Public gFlaErroAtualiza      As Boolean
    Public gDBCep                As SqlConnection
    Public gDBAlt                As SqlConnection
    Public gFlaCep               As Boolean
@@ -414,6 +415,9 @@ Module modDBNew
       CmmSql.ExecuteNonQuery()
       If Err.Number <> 0 Then
          Debug.Print(Err.Description)
+         ' A DROP of a missing object (3701) or a CREATE of an existing one (2714) is passed over, so a step can run again;
+         ' any other failure keeps the upgrade steps from writing their version (gVersaoDB): the next sa login runs them again.
+         If Not (TypeOf Err.GetException() Is SqlException AndAlso {3701, 2714}.Contains(CType(Err.GetException(), SqlException).Number)) Then gFlaErroAtualiza = True
       End If
    End Sub
 
@@ -1000,6 +1004,7 @@ Module modDBNew
       sSql = sSql & "      ('0001', 1, 'Empresa') "
       gFunExecutaSQL(sSql)
 
+      gFlaErroAtualiza = False
       mSubAtualizaDB14()
 
       mSubAtualizaDB15()

@@ -34,6 +34,30 @@ Public Class tstBanco
         Assert.Empty(mBase.mMensagens)
     End Sub
 
+    ''' <summary>
+    ''' A statement of an upgrade step fails (its table is missing): neither that step nor a later one
+    ''' writes its version, and once the table is back the next sa login runs the step again.
+    ''' </summary>
+    <Fact>
+    Public Sub Atualizacao_EtapaComFalha_NaoGravaAVersaoERepete()
+        ' The first login loads the shipped files into this class's database; the failure is made in a database of its own.
+        Assert.True(mBase.gFunEntra("sa", mBase.mSenhaSa))
+        Dim lcBase As String = mBase.mDatabase
+        mBase.mDatabase = lcBase & "b"
+        Try
+            Assert.True(mBase.gFunEntra("sa", mBase.mSenhaSa))
+            mBase.gSubGrava("UPDATE SysParametro SET Valor = '100824' WHERE Parametro = 'gVersaoDB' DROP TABLE StMovNotaVdaEvento")
+            Assert.True(mBase.gFunEntra("sa", mBase.mSenhaSa))
+            Assert.Equal("100824", mBase.gFunLeValor("SELECT Valor FROM SysParametro WHERE Parametro = 'gVersaoDB'"))
+
+            mBase.gSubGrava("CREATE TABLE StMovNotaVdaEvento (SeqReg int)")
+            Assert.True(mBase.gFunEntra("sa", mBase.mSenhaSa))
+            Assert.Equal("100826|1", mBase.gFunLeValor("SELECT Valor + '|' + CONVERT(varchar, (SELECT COUNT(*) FROM syscolumns WHERE id = OBJECT_ID('StMovNotaVdaEvento') AND name = 'ArqXML')) FROM SysParametro WHERE Parametro = 'gVersaoDB'"))
+        Finally
+            mBase.mDatabase = lcBase
+        End Try
+    End Sub
+
     ''' <summary>VW_NFE: an item without its own PIS/COFINS rate whose fiscal class holds a marker rate (-4) gets 0, as the invoice's total does.</summary>
     <Fact>
     Public Sub VwNFe_ClasseComAliquotaMarcador_ItemSemPISECofins()
