@@ -158,7 +158,7 @@ Module modImpXML
             End If
             vSQL &= "cNF = '" & gFunRetText(lNode, "cNF") & "' ;" & vbNullChar
             vSQL &= "NatOperacao = '" & gFunRetText(lNode, "natOp") & "' ;" & vbNullChar
-            If vVersaoXML > "3.10" Then
+            If vVersaoXML >= "3.10" Then
                 vSQL &= "IndPres = " & gFunRetText(lNode, "indPres") & "  ;" & vbNullChar
                 vSQL &= "DtaEnt = '" & Format(DateValue(gFunRetText(lNode, "dhEmi")), "yyyyMMdd") & " ' ;" & vbNullChar
                 If gFunRetText(lNode, "dhSaiEnt") <> "" Then
@@ -193,12 +193,12 @@ Module modImpXML
 
             'Informação do local de entrega e Retirada
             '-----------------------------------------
-            lNode = lXML.GetElementsByTagName("dest").Item(0)
+            lNode = lXML.GetElementsByTagName("infNFe").Item(0)
 
             lNode = gFunRetXML(lNode, "entrega")
             If lNode Is Nothing Then
                 'Caso não exista a entrega pode haver a retirada
-                lNode = lXML.GetElementsByTagName("dest").Item(0)
+                lNode = lXML.GetElementsByTagName("infNFe").Item(0)
                 lNode = gFunRetXML(lNode, "retirada")
                 If lNode Is Nothing Then
                     vSQL &= "FlaRetira = 0 ;" & vbNullChar
@@ -260,7 +260,7 @@ Module modImpXML
             If Not lNode Is Nothing Then
                 vSQL &= "FreCGCCPF = '" & gFunRetText(lNode, "CNPJ") & "' ;" & vbNullChar
                 vSQL &= "FreNom = '" & Mid(gFunRetText(lNode, "xNome"), 1, 50) & "' ;" & vbNullChar
-                vSQL &= "FreIE = '" & gFunRetText(lNode, "FreIE") & "' ;" & vbNullChar
+                vSQL &= "FreIE = '" & gFunRetText(lNode, "IE") & "' ;" & vbNullChar
                 vSQL &= "FreRazSoc = '" & gFunRetText(lNode, "xNome") & "' ;" & vbNullChar
                 vSQL &= "FreEndNom = '" & Mid(gFunRetText(lNode, "xEnder"), 1, 40) & "' ;" & vbNullChar
                 vSQL &= "FreEndMun = '" & gFunRetText(lNode, "xMun") & "' ;" & vbNullChar
@@ -445,6 +445,10 @@ Module modImpXML
                 For vdup As Integer = 0 To lNodeInfNFe.ChildNodes.Count - 1
                     If lNodeInfNFe.ChildNodes(vdup).Name = "det" Then
 
+                        'IPI e MVA de cada item
+                        vPerIPI = 0
+                        vPerMVA = 0
+
                         lNode = lNodeInfNFe.ChildNodes(vdup)
                         lNode = gFunRetXML(lNode, "prod")
                         vNCM = gFunRetText(lNode, "NCM")
@@ -627,10 +631,10 @@ Module modImpXML
                         vSQL &= "VlrTotal = " & Str(Val(gFunRetText(lNode, "vProd"))) & " ;" & vbNullChar
                         vSQL &= "Descricao = '" & gFunRetText(lNode, "xProd") & "' ;" & vbNullChar
                         vSQL &= "ClasFis = @ClaFis ;" & vbNullChar
-                        vSQL &= "VlrDesconto = " & Str(Val(gFunRetText(lNode, "VlrDesconto"))) & " ;" & vbNullChar
-                        vSQL &= "VlrFrete = " & Str(Val(gFunRetText(lNode, "VlrFrete"))) & " ;" & vbNullChar
-                        vSQL &= "VlrSeguro = " & Str(Val(gFunRetText(lNode, "VlrSeguro"))) & " ;" & vbNullChar
-                        vSQL &= "VlrOutro = " & Str(Val(gFunRetText(lNode, "VlrOutro"))) & " ;" & vbNullChar
+                        vSQL &= "VlrDesconto = " & Str(Val(gFunRetText(lNode, "vDesc"))) & " ;" & vbNullChar
+                        vSQL &= "VlrFrete = " & Str(Val(gFunRetText(lNode, "vFrete"))) & " ;" & vbNullChar
+                        vSQL &= "VlrSeguro = " & Str(Val(gFunRetText(lNode, "vSeg"))) & " ;" & vbNullChar
+                        vSQL &= "VlrOutro = " & Str(Val(gFunRetText(lNode, "vOutro"))) & " ;" & vbNullChar
                         vSQL &= "CodCfo = '" & vCFOP & "' ;" & vbNullChar
                         If gFunRetText(lNode, "indTot") <> "" Then
                             If Val(gFunRetText(lNode, "indTot")) = 1 Then
@@ -679,7 +683,7 @@ Module modImpXML
                             lNode = gFunRetXML(lNode, "adi")
                             vSQL &= "ImpNumAdi = '" & gFunRetText(lNode, "nAdicao") & "' ;" & vbNullChar
                             vSQL &= "ImpNumSeq = '" & gFunRetText(lNode, "nSeqAdic") & "' ;" & vbNullChar
-                            vSQL &= "ImpDesDI = " & Str(Val(gFunRetText(lNode, "ImpDesDI"))) & " ;" & vbNullChar
+                            vSQL &= "ImpDesDI = " & Str(Val(gFunRetText(lNode, "vDescDI"))) & " ;" & vbNullChar
                             vSQL &= "ImpCodFab = '" & gFunRetText(lNode, "cFabricante") & "' ;" & vbNullChar
 
                         End If
