@@ -226,7 +226,7 @@ Public Module modDB
     Public Const gCtaFornec = "03"
 
 
-    Public Function gSubOpenDynaset(ByVal vDbSys As SqlConnection, ByVal vSQL As String, ByRef vQuery As SqlDataReader) As Boolean
+    Public Function gSubOpenDynaset(ByVal vDbSys As SqlConnection, ByVal vSQL As String, ByRef vQuery As SqlDataReader, Optional ByVal vValores As List(Of Object) = Nothing) As Boolean
         Dim vCommand As SqlCommand = Nothing     'Cria um objeto "Command"
 
         ' A SqlConnection allows one open reader at a time. The reader passed in is closed before
@@ -240,6 +240,8 @@ Public Module modDB
         gSubOpenDynaset = True
         Try
             vCommand = New SqlCommand(vSQL, vDbSys)
+            ' vValores(i), when given, is the value of @pi in vSQL.
+            If vValores IsNot Nothing Then vValores.ForEach(Sub(v) vCommand.Parameters.AddWithValue("@p" & vCommand.Parameters.Count, v))
             vQuery = vCommand.ExecuteReader
         Catch EExc As SqlClient.SqlException
             ShowErrors(EExc)
@@ -1296,7 +1298,7 @@ Public Module modDB
     ''' vFlaErro here works the opposite way from gSubExecutaSQL. True returns the message in
     ''' vMsgErro without a box, and False shows a box.
     ''' </summary>
-    Public Function gFunExeSQL(ByVal vConnect As SqlConnection, ByVal vSQL As String, Optional ByVal vFlaErro As Boolean = False, Optional ByRef vMsgErro As String = "") As Boolean
+    Public Function gFunExeSQL(ByVal vConnect As SqlConnection, ByVal vSQL As String, Optional ByVal vFlaErro As Boolean = False, Optional ByRef vMsgErro As String = "", Optional ByVal vValores As List(Of Object) = Nothing) As Boolean
         Dim vCommand As SqlCommand = Nothing     'Cria um objeto "Command"
 
         gFunExeSQL = True
@@ -1305,6 +1307,8 @@ Public Module modDB
             ' 2400 seconds is 40 minutes, against the 30-second default, so long scripts are not
             ' cut off.
             vCommand.CommandTimeout = 2400
+            ' vValores(i), when given, is the value of @pi in vSQL.
+            If vValores IsNot Nothing Then vValores.ForEach(Sub(v) vCommand.Parameters.AddWithValue("@p" & vCommand.Parameters.Count, v))
             vCommand.ExecuteNonQuery()
         Catch EExc As SqlException
             Try

@@ -21,6 +21,7 @@ Module modImpXML
         Dim vIDLoja As Integer
         Dim vFlaModoVenda As Integer = 0
         Dim vFlaTiara As String
+        Dim lPar As New List(Of Object)
 
         'Verifica se a empresa é cadastrada por loja
         vFlaTiara = gFunPegaParametro("gParFlaTiara", "0")
@@ -49,21 +50,23 @@ Module modImpXML
         Dim vCNPJEmp As String = gFunRetText(lNode, "CNPJ")
 
         If vFlaTiara = 1 Then
-            vQuery = "SELECT 1 AS SeqReg, CodLoj AS SeqCtaPri FROM SysEmpresa_loja WHERE DocCGC = '" & vCNPJEmp & "' "
+            vQuery = "SELECT 1 AS SeqReg, CodLoj AS SeqCtaPri FROM SysEmpresa_loja WHERE DocCGC = " & mFunPar(lPar, vCNPJEmp) & " "
         Else
-            vQuery = "SELECT SeqReg, SeqCtaPri FROM SysEmpresa WHERE DocCGC = '" & vCNPJEmp & "' "
+            vQuery = "SELECT SeqReg, SeqCtaPri FROM SysEmpresa WHERE DocCGC = " & mFunPar(lPar, vCNPJEmp) & " "
         End If
-        If gSubOpenDynaset(vConex, vQuery, lReader) Then
+        If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
             If lReader.Read Then
                 vIDNota = gFunMostra(lReader, "SeqReg", 0)
                 vIDLoja = gFunMostra(lReader, "SeqCtaPri", 0)
             Else
                 vMSGErro = "CNPJ [" & vCNPJEmp & "] Divergente do CNPJ do Emissor"
+                vConex.Close()
                 Return False
             End If
             lReader.Close()
         Else
             vMSGErro = vMSGErro
+            vConex.Close()
             Return False
         End If
 
@@ -90,12 +93,13 @@ Module modImpXML
         vNomCli = gFunRetText(lNode, "xNome")
 
         vSQL = ""
-        vSQL &= "CodCgcCpf = '" & vCodCgcCpf & "';" & vbNullChar
-        vSQL &= "NomCli = '" & Mid(vNomCli, 1, 50) & "';" & vbNullChar
-        vSQL &= "RazSoc = '" & vNomCli & "';" & vbNullChar
-        vSQL &= "CodReg = '" & gFunRetText(lNode, "IE") & "';" & vbNullChar
+        lPar.Clear()
+        vSQL &= "CodCgcCpf = " & mFunPar(lPar, vCodCgcCpf) & ";" & vbNullChar
+        vSQL &= "NomCli = " & mFunPar(lPar, Mid(vNomCli, 1, 50)) & ";" & vbNullChar
+        vSQL &= "RazSoc = " & mFunPar(lPar, vNomCli) & ";" & vbNullChar
+        vSQL &= "CodReg = " & mFunPar(lPar, gFunRetText(lNode, "IE")) & ";" & vbNullChar
         If gFunRetText(lNode, "ISUF") <> "" Then
-            vSQL &= "Suframa = '" & gFunRetText(lNode, "ISUF") & "';" & vbNullChar
+            vSQL &= "Suframa = " & mFunPar(lPar, gFunRetText(lNode, "ISUF")) & ";" & vbNullChar
         End If
 
         If gFunRetText(lNode, "IE") = "" Then
@@ -105,33 +109,34 @@ Module modImpXML
         lNode = gFunRetXML(lNode, "enderDest")
 
         If Len(gFunRetText(lNode, "xLgr")) > 40 Then
-            vSQL &= "EndNom = '" & Mid(gFunRetText(lNode, "xLgr"), 1, 40) & "';" & vbNullChar
-            vSQL &= "EndNum = '" & Mid(gFunRetText(lNode, "xLgr"), 41) & " " & gFunRetText(lNode, "nro") & "';" & vbNullChar
+            vSQL &= "EndNom = " & mFunPar(lPar, Mid(gFunRetText(lNode, "xLgr"), 1, 40)) & ";" & vbNullChar
+            vSQL &= "EndNum = " & mFunPar(lPar, Mid(gFunRetText(lNode, "xLgr"), 41) & " " & gFunRetText(lNode, "nro")) & ";" & vbNullChar
         Else
-            vSQL &= "EndNom = '" & gFunTrataAspa(Trim(gFunRetText(lNode, "xLgr"))) & "';" & vbNullChar
-            vSQL &= "EndNum = '" & gFunRetText(lNode, "nro") & "';" & vbNullChar
+            vSQL &= "EndNom = " & mFunPar(lPar, Trim(gFunRetText(lNode, "xLgr"))) & ";" & vbNullChar
+            vSQL &= "EndNum = " & mFunPar(lPar, gFunRetText(lNode, "nro")) & ";" & vbNullChar
         End If
-        vSQL &= "EndBai = '" & gFunRetText(lNode, "xBairro") & "';" & vbNullChar
-        vSQL &= "EndCid = '" & gFunRetText(lNode, "xMun") & "';" & vbNullChar
-        vSQL &= "EndUF  = '" & gFunRetText(lNode, "UF") & "';" & vbNullChar
-        vSQL &= "EndCEP = '" & gFunRetText(lNode, "CEP") & "';" & vbNullChar
+        vSQL &= "EndBai = " & mFunPar(lPar, gFunRetText(lNode, "xBairro")) & ";" & vbNullChar
+        vSQL &= "EndCid = " & mFunPar(lPar, gFunRetText(lNode, "xMun")) & ";" & vbNullChar
+        vSQL &= "EndUF  = " & mFunPar(lPar, gFunRetText(lNode, "UF")) & ";" & vbNullChar
+        vSQL &= "EndCEP = " & mFunPar(lPar, gFunRetText(lNode, "CEP")) & ";" & vbNullChar
         If gFunRetText(lNode, "cPais") <> "1058" Then
-            vSQL &= "EndPai = '" & gFunRetText(lNode, "xPais") & "';" & vbNullChar
-            vSQL &= "CodPais = '" & gFunRetText(lNode, "cPais") & "';" & vbNullChar
+            vSQL &= "EndPai = " & mFunPar(lPar, gFunRetText(lNode, "xPais")) & ";" & vbNullChar
+            vSQL &= "CodPais = " & mFunPar(lPar, gFunRetText(lNode, "cPais")) & ";" & vbNullChar
         End If
-        vSQL &= "NumTel = '" & gFunRetText(lNode, "fone") & "';" & vbNullChar
+        vSQL &= "NumTel = " & mFunPar(lPar, gFunRetText(lNode, "fone")) & ";" & vbNullChar
         vUFDest = gFunRetText(lNode, "UF")
 
         vQuery = ""
         If vCodCgcCpf = "" Then
-            vQuery &= "IF NOT EXISTS (SELECT * FROM StCliente WHERE RazSoc = '" & vNomCli & "') "
+            vQuery &= "IF NOT EXISTS (SELECT * FROM StCliente WHERE RazSoc = " & mFunPar(lPar, vNomCli) & ") "
         Else
-            vQuery &= "IF NOT EXISTS (SELECT * FROM StCliente WHERE CodCgcCpf = '" & vCodCgcCpf & "') "
+            vQuery &= "IF NOT EXISTS (SELECT * FROM StCliente WHERE CodCgcCpf = " & mFunPar(lPar, vCodCgcCpf) & ") "
         End If
         vQuery &= "INSERT INTO StCliente " & gFunInsertUpdate2(vSQL, 0)
         'Aqui inclui todos campos do XML
-        If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
+        If Not gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
             vMSGErro = "Importa XML (StCliente) " & vMSGErro
+            vConex.Close()
             Return False
         End If
 
@@ -145,21 +150,22 @@ Module modImpXML
             vDtaEmissao = gFunRetText(lNode, "dhEmi")
 
             vSQL = ""
+            lPar.Clear()
             vSQL &= "SeqEmp = " & Str(vIDNota) & " ;" & vbNullChar
             vSQL &= "CodLoj = " & Str(vIDLoja) & " ;" & vbNullChar
             vSQL &= "CodMov = @CodMov ;" & vbNullChar
             vSQL &= "SeqAlt = 0 ;" & vbNullChar
             vSQL &= "CodNot = '" & Format(Val(gFunRetText(lNode, "nNF")), "000000") & "' ;" & vbNullChar
-            vSQL &= "ChaveAcesso = '" & vChaveAcesso & "' ;" & vbNullChar
+            vSQL &= "ChaveAcesso = " & mFunPar(lPar, vChaveAcesso) & " ;" & vbNullChar
             If Val(gFunRetText(lNode, "serie")) = 0 Then
                 vSQL &= "CodSerie = '' ;" & vbNullChar
             Else
                 vSQL &= "CodSerie = '" & Format(Val(gFunRetText(lNode, "serie")), "000") & "' ;" & vbNullChar
             End If
-            vSQL &= "cNF = '" & gFunRetText(lNode, "cNF") & "' ;" & vbNullChar
-            vSQL &= "NatOperacao = '" & gFunRetText(lNode, "natOp") & "' ;" & vbNullChar
+            vSQL &= "cNF = " & mFunPar(lPar, gFunRetText(lNode, "cNF")) & " ;" & vbNullChar
+            vSQL &= "NatOperacao = " & mFunPar(lPar, gFunRetText(lNode, "natOp")) & " ;" & vbNullChar
             If vVersaoXML >= "3.10" Then
-                vSQL &= "IndPres = " & gFunRetText(lNode, "indPres") & "  ;" & vbNullChar
+                vSQL &= "IndPres = " & mFunPar(lPar, gFunRetText(lNode, "indPres")) & "  ;" & vbNullChar
                 vSQL &= "DtaEnt = '" & Format(DateValue(gFunRetText(lNode, "dhEmi")), "yyyyMMdd") & " ' ;" & vbNullChar
                 If gFunRetText(lNode, "dhSaiEnt") <> "" Then
                     vSQL &= "DtaSai = '" & Format(DateValue(gFunRetText(lNode, "dhSaiEnt")), "yyyyMMdd") & " ' ;" & vbNullChar
@@ -187,7 +193,7 @@ Module modImpXML
 
             'Informação da Contingencia
             If gFunRetText(lNode, "dhCont") <> "" Then
-                vSQL &= "ContxJust = '" & gFunRetText(lNode, "xJust") & "' ;" & vbNullChar
+                vSQL &= "ContxJust = " & mFunPar(lPar, gFunRetText(lNode, "xJust")) & " ;" & vbNullChar
                 vSQL &= "ContdhCont = '" & Format(DateValue(gFunRetText(lNode, "dhCont")), "yyyyMMdd") & " " & Format(TimeValue(gFunRetText(lNode, "dhCont")), "HH:mm.ss") & "' ;" & vbNullChar
             End If
 
@@ -212,15 +218,15 @@ Module modImpXML
 
             If Not lNode Is Nothing Then
                 If gFunRetText(lNode, "CNPJ") <> "" Then
-                    vSQL &= "CodCgcCpfPEnt = '" & gFunRetText(lNode, "CNPJ") & "' ;" & vbNullChar
+                    vSQL &= "CodCgcCpfPEnt = " & mFunPar(lPar, gFunRetText(lNode, "CNPJ")) & " ;" & vbNullChar
                 ElseIf gFunRetText(lNode, "CPF") <> "" Then
-                    vSQL &= "CodCgcCpfPEnt = '" & gFunRetText(lNode, "CPF") & "' ;" & vbNullChar
+                    vSQL &= "CodCgcCpfPEnt = " & mFunPar(lPar, gFunRetText(lNode, "CPF")) & " ;" & vbNullChar
                 End If
-                vSQL &= "EndNomPEnt = '" & gFunRetText(lNode, "xLgr") & "' ;" & vbNullChar
-                vSQL &= "EndNumPEnt = '" & gFunRetText(lNode, "nro") & "' ;" & vbNullChar
-                vSQL &= "EndBaiPEnt = '" & gFunRetText(lNode, "xBairro") & "' ;" & vbNullChar
-                vSQL &= "EndCidPEnt = '" & gFunRetText(lNode, "xMun") & "' ;" & vbNullChar
-                vSQL &= "EndUFPEnt = '" & gFunRetText(lNode, "UF") & "' ;" & vbNullChar
+                vSQL &= "EndNomPEnt = " & mFunPar(lPar, gFunRetText(lNode, "xLgr")) & " ;" & vbNullChar
+                vSQL &= "EndNumPEnt = " & mFunPar(lPar, gFunRetText(lNode, "nro")) & " ;" & vbNullChar
+                vSQL &= "EndBaiPEnt = " & mFunPar(lPar, gFunRetText(lNode, "xBairro")) & " ;" & vbNullChar
+                vSQL &= "EndCidPEnt = " & mFunPar(lPar, gFunRetText(lNode, "xMun")) & " ;" & vbNullChar
+                vSQL &= "EndUFPEnt = " & mFunPar(lPar, gFunRetText(lNode, "UF")) & " ;" & vbNullChar
 
             End If
 
@@ -258,13 +264,13 @@ Module modImpXML
 
             lNode = gFunRetXML(lNode, "transporta")
             If Not lNode Is Nothing Then
-                vSQL &= "FreCGCCPF = '" & gFunRetText(lNode, "CNPJ") & "' ;" & vbNullChar
-                vSQL &= "FreNom = '" & Mid(gFunRetText(lNode, "xNome"), 1, 50) & "' ;" & vbNullChar
-                vSQL &= "FreIE = '" & gFunRetText(lNode, "IE") & "' ;" & vbNullChar
-                vSQL &= "FreRazSoc = '" & gFunRetText(lNode, "xNome") & "' ;" & vbNullChar
-                vSQL &= "FreEndNom = '" & Mid(gFunRetText(lNode, "xEnder"), 1, 40) & "' ;" & vbNullChar
-                vSQL &= "FreEndMun = '" & gFunRetText(lNode, "xMun") & "' ;" & vbNullChar
-                vSQL &= "FreEndUF = '" & gFunRetText(lNode, "UF") & "' ;" & vbNullChar
+                vSQL &= "FreCGCCPF = " & mFunPar(lPar, gFunRetText(lNode, "CNPJ")) & " ;" & vbNullChar
+                vSQL &= "FreNom = " & mFunPar(lPar, Mid(gFunRetText(lNode, "xNome"), 1, 50)) & " ;" & vbNullChar
+                vSQL &= "FreIE = " & mFunPar(lPar, gFunRetText(lNode, "IE")) & " ;" & vbNullChar
+                vSQL &= "FreRazSoc = " & mFunPar(lPar, gFunRetText(lNode, "xNome")) & " ;" & vbNullChar
+                vSQL &= "FreEndNom = " & mFunPar(lPar, Mid(gFunRetText(lNode, "xEnder"), 1, 40)) & " ;" & vbNullChar
+                vSQL &= "FreEndMun = " & mFunPar(lPar, gFunRetText(lNode, "xMun")) & " ;" & vbNullChar
+                vSQL &= "FreEndUF = " & mFunPar(lPar, gFunRetText(lNode, "UF")) & " ;" & vbNullChar
             End If
             '-----------------------------------------
 
@@ -272,8 +278,8 @@ Module modImpXML
             lNode = lXML.GetElementsByTagName("transp").Item(0)
             lNode = gFunRetXML(lNode, "veicTransp")
             If Not lNode Is Nothing Then
-                vSQL &= "FrePlaca = '" & gFunRetText(lNode, "placa") & "' ;" & vbNullChar
-                vSQL &= "FreUfPlaca = '" & gFunRetText(lNode, "UF") & "' ;" & vbNullChar
+                vSQL &= "FrePlaca = " & mFunPar(lPar, gFunRetText(lNode, "placa")) & " ;" & vbNullChar
+                vSQL &= "FreUfPlaca = " & mFunPar(lPar, gFunRetText(lNode, "UF")) & " ;" & vbNullChar
             End If
             '-----------------------------------------
 
@@ -282,9 +288,9 @@ Module modImpXML
             lNode = gFunRetXML(lNode, "vol")
             If Not lNode Is Nothing Then
                 vSQL &= "FreQtd = " & Str(Val(gFunRetText(lNode, "qVol"))) & " ;" & vbNullChar
-                vSQL &= "FreEsp = '" & Mid(gFunRetText(lNode, "esp"), 1, 30) & "' ;" & vbNullChar
-                vSQL &= "FreMarca = '" & Mid(gFunRetText(lNode, "marca"), 1, 30) & "' ;" & vbNullChar
-                vSQL &= "FreNum = '" & Mid(gFunRetText(lNode, "nVol"), 1, 30) & "' ;" & vbNullChar
+                vSQL &= "FreEsp = " & mFunPar(lPar, Mid(gFunRetText(lNode, "esp"), 1, 30)) & " ;" & vbNullChar
+                vSQL &= "FreMarca = " & mFunPar(lPar, Mid(gFunRetText(lNode, "marca"), 1, 30)) & " ;" & vbNullChar
+                vSQL &= "FreNum = " & mFunPar(lPar, Mid(gFunRetText(lNode, "nVol"), 1, 30)) & " ;" & vbNullChar
                 vSQL &= "PesLiq = " & Str(Val(gFunRetText(lNode, "pesoL"))) & " ;" & vbNullChar
                 vSQL &= "PesBru = " & Str(Val(gFunRetText(lNode, "pesoB"))) & " ;" & vbNullChar
             End If
@@ -293,17 +299,17 @@ Module modImpXML
             'Grava a Observação
             lNode = lXML.GetElementsByTagName("infAdic").Item(0)
             If Not lNode Is Nothing Then
-                vSQL &= "ObsNota = '" & gFunRetText(lNode, "infCpl") & "' ;" & vbNullChar
+                vSQL &= "ObsNota = " & mFunPar(lPar, gFunRetText(lNode, "infCpl")) & " ;" & vbNullChar
             End If
 
             'Grava informação do protocolo de autorizacao de uso
             lNode = lXML.GetElementsByTagName("infProt").Item(0)
             vSQL &= "StatusNFE = 99 ;" & vbNullChar
-            vSQL &= "MotivoNFE = '" & gFunRetText(lNode, "cStat") & "-" & gFunRetText(lNode, "xMotivo") & "' ;" & vbNullChar
-            vSQL &= "vnProt = '" & gFunRetText(lNode, "nProt") & "' ;" & vbNullChar
-            vSQL &= "digVal = '" & gFunRetText(lNode, "digVal") & "' ;" & vbNullChar
+            vSQL &= "MotivoNFE = " & mFunPar(lPar, gFunRetText(lNode, "cStat") & "-" & gFunRetText(lNode, "xMotivo")) & " ;" & vbNullChar
+            vSQL &= "vnProt = " & mFunPar(lPar, gFunRetText(lNode, "nProt")) & " ;" & vbNullChar
+            vSQL &= "digVal = " & mFunPar(lPar, gFunRetText(lNode, "digVal")) & " ;" & vbNullChar
             vSQL &= "dhRecbto = '" & Format(DateValue(gFunRetText(lNode, "dhRecbto")), "yyyyMMdd") & " " & Format(TimeValue(gFunRetText(lNode, "dhRecbto")), "HH:mm.ss") & "' ;" & vbNullChar
-            vSQL &= "versaoXML = '" & vVersaoXML & "' ;" & vbNullChar
+            vSQL &= "versaoXML = " & mFunPar(lPar, vVersaoXML) & " ;" & vbNullChar
 
             vSQL &= "DtaEdt = getdate() ;" & vbNullChar
             vSQL &= "DtaAdi = getdate() ;" & vbNullChar
@@ -311,21 +317,22 @@ Module modImpXML
 
 
             vQuery = ""
-            vQuery &= "IF NOT EXISTS (SELECT * FROM StMovNotaVda WHERE ChaveAcesso = '" & vChaveAcesso & "' ) "
+            vQuery &= "IF NOT EXISTS (SELECT * FROM StMovNotaVda WHERE ChaveAcesso = " & mFunPar(lPar, vChaveAcesso) & " ) "
             vQuery &= "   BEGIN "
             vQuery &= "   DECLARE @CodMov int "
             vQuery &= "   DECLARE @SeqCli int "
             vQuery &= "   SELECT @CodMov = MAX(CodMov) FROM StMovNotaVda WHERE SeqEmp = " & Str(vIDNota) & " AND CodLoj = " & Str(vIDLoja) & " "
             vQuery &= "   SELECT @CodMov = COALESCE(@CodMov,0) + 1 "
             If vCodCgcCpf = "" Then
-                vQuery &= "  SELECT @SeqCli = SeqReg FROM StCliente WHERE RazSoc = '" & vNomCli & "' "
+                vQuery &= "  SELECT @SeqCli = SeqReg FROM StCliente WHERE RazSoc = " & mFunPar(lPar, vNomCli) & " "
             Else
-                vQuery &= "  SELECT @SeqCli = SeqReg FROM StCliente WHERE CodCgcCpf = '" & vCodCgcCpf & "' "
+                vQuery &= "  SELECT @SeqCli = SeqReg FROM StCliente WHERE CodCgcCpf = " & mFunPar(lPar, vCodCgcCpf) & " "
             End If
             vQuery &= "   INSERT INTO StMovNotaVda " & gFunInsertUpdate2(vSQL, 0)
             vQuery &= "   END "
-            If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
+            If Not gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
                 vMSGErro = "Importa XML (StCliente) " & vMSGErro
+                vConex.Close()
                 Return False
             End If
 
@@ -335,8 +342,8 @@ Module modImpXML
             Dim SeqRegMov As Integer = 0
             Dim CodMov As Integer = 0
 
-            vQuery = "SELECT SeqReg, CodMov FROM StMovNotaVda WHERE ChaveAcesso = '" & vChaveAcesso & "' "
-            If gSubOpenDynaset(vConex, vQuery, lReader) Then
+            vQuery = "SELECT SeqReg, CodMov FROM StMovNotaVda WHERE ChaveAcesso = " & mFunPar(lPar, vChaveAcesso) & " "
+            If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
                 If lReader.Read Then
                     SeqRegMov = gFunMostra(lReader, "SeqReg", 0)
                     CodMov = gFunMostra(lReader, "CodMov", 0)
@@ -363,6 +370,7 @@ Module modImpXML
 
                             lNode = lNodeCobr.ChildNodes(vdup)
                             vSQL = ""
+                            lPar.Clear()
                             vSQL &= "SeqEmp = " & Str(vIDNota) & " ;" & vbNullChar
                             vSQL &= "CodLoj = " & Str(vIDLoja) & " ;" & vbNullChar
                             vSQL &= "CodRec = 'NF" & Format(SeqRegMov, "00000000") & "' ;" & vbNullChar
@@ -370,7 +378,7 @@ Module modImpXML
 
                             If lNodeCobr.ChildNodes(vdup).Name = "dup" Then 'Duplicata
 
-                                vSQL &= "SeuNum = '" & gFunRetText(lNode, "nDup") & "' ;" & vbNullChar
+                                vSQL &= "SeuNum = " & mFunPar(lPar, gFunRetText(lNode, "nDup")) & " ;" & vbNullChar
 
                                 If gFunRetText(lNode, "dVenc") = "" Then
                                     vSQL &= "Data   = '" & Format(DateValue(vDtaEmissao), "yyyyMMdd") & "' ;" & vbNullChar
@@ -384,7 +392,7 @@ Module modImpXML
 
                             ElseIf lNodeCobr.ChildNodes(vdup).Name = "fat" Then  'Fatura
 
-                                vSQL &= "SeuNum = '" & gFunRetText(lNode, "nFat") & "' ;" & vbNullChar
+                                vSQL &= "SeuNum = " & mFunPar(lPar, gFunRetText(lNode, "nFat")) & " ;" & vbNullChar
 
                                 vSQL &= "Data   = '" & Format(DateValue(vDtaEmissao), "yyyyMMdd") & "' ;" & vbNullChar
 
@@ -402,14 +410,15 @@ Module modImpXML
                             vQuery &= "   BEGIN "
                             vQuery &= "   DECLARE @SeqCli int "
                             If vCodCgcCpf = "" Then
-                                vQuery &= "  SELECT @SeqCli = SeqReg FROM StCliente WHERE RazSoc = '" & vNomCli & "' "
+                                vQuery &= "  SELECT @SeqCli = SeqReg FROM StCliente WHERE RazSoc = " & mFunPar(lPar, vNomCli) & " "
                             Else
-                                vQuery &= "  SELECT @SeqCli = SeqReg FROM StCliente WHERE CodCgcCpf = '" & vCodCgcCpf & "' "
+                                vQuery &= "  SELECT @SeqCli = SeqReg FROM StCliente WHERE CodCgcCpf = " & mFunPar(lPar, vCodCgcCpf) & " "
                             End If
                             vQuery &= "   INSERT INTO FinOprRecCobr " & gFunInsertUpdate2(vSQL, 0)
                             vQuery &= "   END "
-                            If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
+                            If Not gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
                                 vMSGErro = "Importa XML (FinOprRecCobr) " & vMSGErro
+                                vConex.Close()
                                 Return False
                             End If
 
@@ -419,6 +428,7 @@ Module modImpXML
                     vQuery = "UPDATE StMovNotaVda SET VlrFatura = " & Str(vValFatura) & " WHERE SeqReg = " & Trim(SeqRegMov) & " "
                     If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
                         vMSGErro = "Importa XML (StMovNotaVda2) " & vMSGErro
+                        vConex.Close()
                         Return False
                     End If
                 End If
@@ -476,14 +486,15 @@ Module modImpXML
                             End If
 
                             vSQL = ""
+                            lPar.Clear()
                             vSQL &= "CodClas = @dig1+@dig2 ;" & vbNullChar
-                            vSQL &= "CodClasExt = '" & vNCM & "' ;" & vbNullChar
+                            vSQL &= "CodClasExt = " & mFunPar(lPar, vNCM) & " ;" & vbNullChar
                             If vPerIPI <> 0 Then
                                 vSQL &= "AliIPI = " & Str(vPerIPI) & " ;" & vbNullChar
                             End If
 
                             vQuery = ""
-                            vQuery &= "IF NOT EXISTS (SELECT * FROM SysClasFiscal WHERE CodClasExt = '" & vNCM & "') "
+                            vQuery &= "IF NOT EXISTS (SELECT * FROM SysClasFiscal WHERE CodClasExt = " & mFunPar(lPar, vNCM) & ") "
                             vQuery &= "   BEGIN "
                             vQuery &= "   DECLARE @dig1 char(1) "
                             vQuery &= "   DECLARE @dig2 char(1) "
@@ -503,8 +514,9 @@ Module modImpXML
                             vQuery &= "      END "
                             vQuery &= "   INSERT INTO SysClasFiscal " & gFunInsertUpdate2(vSQL, 0)
                             vQuery &= "   END "
-                            If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
+                            If Not gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
                                 vMSGErro = "Importa XML (SysClasFiscal) " & vMSGErro
+                                vConex.Close()
                                 Return False
                             End If
 
@@ -519,14 +531,15 @@ Module modImpXML
 
                         'Inclui cadastro de materiais
                         vSQL = ""
+                        lPar.Clear()
                         vSQL &= "CodPrd = @CodPrd ;" & vbNullChar
-                        vSQL &= "Descricao = '" & Mid(gFunRetText(lNode, "xProd"), 1, 100) & "';" & vbNullChar
-                        vSQL &= "UN = '" & Mid(gFunRetText(lNode, "uTrib"), 1, 3) & "';" & vbNullChar
+                        vSQL &= "Descricao = " & mFunPar(lPar, Mid(gFunRetText(lNode, "xProd"), 1, 100)) & ";" & vbNullChar
+                        vSQL &= "UN = " & mFunPar(lPar, Mid(gFunRetText(lNode, "uTrib"), 1, 3)) & ";" & vbNullChar
                         vSQL &= "Preco_Vend = " & Str(Val(gFunRetText(lNode, "vUnTrib"))) & ";" & vbNullChar
                         vSQL &= "DtPreco_Vend = getdate() ;" & vbNullChar
                         vSQL &= "DT_INC = getdate() ;" & vbNullChar
                         vSQL &= "PesoUnit = 0 ;" & vbNullChar
-                        vSQL &= "CodInt = '" & vCodigoInterno & "';" & vbNullChar
+                        vSQL &= "CodInt = " & mFunPar(lPar, vCodigoInterno) & ";" & vbNullChar
                         vSQL &= "FlaInt = 0 ;" & vbNullChar
                         vSQL &= "ClasFis = @CodFis ;" & vbNullChar
                         vSQL &= "FlaNaoMov = 0 ;" & vbNullChar
@@ -552,32 +565,33 @@ Module modImpXML
                         End If
 
                         If vCST = "00" Or vCST = "10" Or vCST = "20" Or vCST = "60" Or vCST = "101" Or vCST = "102" Or vCST = "201" Or vCST = "202" Or vCST = "500" Then
-                            vSQL &= "SitTrib = '" & vOrigem & vCST & "' ;" & vbNullChar
+                            vSQL &= "SitTrib = " & mFunPar(lPar, vOrigem & vCST) & " ;" & vbNullChar
                         Else
                             vSQL &= "SitTrib = '' ;" & vbNullChar
                         End If
 
                         vQuery = ""
-                        vQuery &= "IF NOT EXISTS (SELECT * FROM StCadPro WHERE CodInt = '" & vCodigoInterno & "') "
+                        vQuery &= "IF NOT EXISTS (SELECT * FROM StCadPro WHERE CodInt = " & mFunPar(lPar, vCodigoInterno) & ") "
                         vQuery &= "  BEGIN "
                         vQuery &= "  DECLARE @CodPrd char(10) "
                         vQuery &= "  DECLARE @CodFis char(2) "
                         vQuery &= "  select @CodPrd = MAX(CodPrd) from StCadPro "
                         vQuery &= "  select @CodPrd = dbo.gFunPreencheZero(COALESCE(CAST(@CodPrd AS INT),0)+1,7) "
                         If vNCM <> "" Then
-                            vQuery &= "  select @CodFis = CodClas from SysClasFiscal WHERE CodClasExt = '" & vNCM & "' "
+                            vQuery &= "  select @CodFis = CodClas from SysClasFiscal WHERE CodClasExt = " & mFunPar(lPar, vNCM) & " "
                         Else
                             vQuery &= "  select @CodFis = '' "
                         End If
                         vQuery &= "  INSERT INTO StCadPro " & gFunInsertUpdate2(vSQL, 0)
                         vQuery &= "  END "
                         If vCST = "00" Or vCST = "10" Or vCST = "20" Or vCST = "60" Or vCST = "101" Or vCST = "102" Or vCST = "201" Or vCST = "202" Or vCST = "500" Then
-                            vQuery &= "IF EXISTS (SELECT * FROM StCadPro WHERE CodInt = '" & vCodigoInterno & "' AND LTRIM(COALESCE(SitTrib,'')) = '' ) "
-                            vQuery &= "   UPDATE StCadPro SET SitTrib = '" & vOrigem & vCST & "' WHERE CodInt = '" & vCodigoInterno & "' "
+                            vQuery &= "IF EXISTS (SELECT * FROM StCadPro WHERE CodInt = " & mFunPar(lPar, vCodigoInterno) & " AND LTRIM(COALESCE(SitTrib,'')) = '' ) "
+                            vQuery &= "   UPDATE StCadPro SET SitTrib = " & mFunPar(lPar, vOrigem & vCST) & " WHERE CodInt = " & mFunPar(lPar, vCodigoInterno) & " "
                         End If
 
-                        If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
+                        If Not gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
                             vMSGErro = "Importa XML (StCadPro) " & vMSGErro
+                            vConex.Close()
                             Return False
                         End If
                         'FIM DA INCLUSÃO DE ITENS DA TABELA DE MATERIAIS
@@ -597,11 +611,12 @@ Module modImpXML
                             vQuery &= "UPDATE "
                             vQuery &= "  StMovNotaVda "
                             vQuery &= "SET "
-                            vQuery &= "   CfoOpr = '" & vCFOP & "' "
+                            vQuery &= "   CfoOpr = " & mFunPar(lPar, vCFOP) & " "
                             vQuery &= "WHERE "
                             vQuery &= "  SeqReg = " & Trim(SeqRegMov) & " "
-                            If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
+                            If Not gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
                                 vMSGErro = "Importa XML (StMovNotaVda3) " & vMSGErro
+                                vConex.Close()
                                 Return False
                             End If
                         End If
@@ -613,6 +628,7 @@ Module modImpXML
                         'Inclui itens do movimento 
                         '-----------------------------------
                         vSQL = ""
+                        lPar.Clear()
                         vSQL &= "TipMov = 'VEND' ;" & vbNullChar
                         vSQL &= "SeqEmp = " & Str(vIDNota) & " ;" & vbNullChar
                         vSQL &= "CodLoj = " & Str(vIDLoja) & " ;" & vbNullChar
@@ -629,13 +645,13 @@ Module modImpXML
                         vSQL &= "VlrSemDesc = " & Str(Val(gFunRetText(lNode, "vUnCom"))) & " ;" & vbNullChar
                         vSQL &= "VlrTabela = " & Str(Val(gFunRetText(lNode, "vUnCom"))) & " ;" & vbNullChar
                         vSQL &= "VlrTotal = " & Str(Val(gFunRetText(lNode, "vProd"))) & " ;" & vbNullChar
-                        vSQL &= "Descricao = '" & gFunRetText(lNode, "xProd") & "' ;" & vbNullChar
+                        vSQL &= "Descricao = " & mFunPar(lPar, gFunRetText(lNode, "xProd")) & " ;" & vbNullChar
                         vSQL &= "ClasFis = @ClaFis ;" & vbNullChar
                         vSQL &= "VlrDesconto = " & Str(Val(gFunRetText(lNode, "vDesc"))) & " ;" & vbNullChar
                         vSQL &= "VlrFrete = " & Str(Val(gFunRetText(lNode, "vFrete"))) & " ;" & vbNullChar
                         vSQL &= "VlrSeguro = " & Str(Val(gFunRetText(lNode, "vSeg"))) & " ;" & vbNullChar
                         vSQL &= "VlrOutro = " & Str(Val(gFunRetText(lNode, "vOutro"))) & " ;" & vbNullChar
-                        vSQL &= "CodCfo = '" & vCFOP & "' ;" & vbNullChar
+                        vSQL &= "CodCfo = " & mFunPar(lPar, vCFOP) & " ;" & vbNullChar
                         If gFunRetText(lNode, "indTot") <> "" Then
                             If Val(gFunRetText(lNode, "indTot")) = 1 Then
                                 vSQL &= "FlaNaoTot = 0 ;" & vbNullChar
@@ -661,30 +677,31 @@ Module modImpXML
                                 vQuery &= "UPDATE "
                                 vQuery &= "   StMovNotaVda "
                                 vQuery &= "SET "
-                                vQuery &= "  ImpNumDI = '" & gFunRetText(lNode, "nDI") & "' ,"
-                                vQuery &= "  ImpLocDes = '" & gFunRetText(lNode, "xLocDesemb") & "' ,"
-                                vQuery &= "  ImpUFDes = '" & gFunRetText(lNode, "UFDesemb") & "' ,"
+                                vQuery &= "  ImpNumDI = " & mFunPar(lPar, gFunRetText(lNode, "nDI")) & " ,"
+                                vQuery &= "  ImpLocDes = " & mFunPar(lPar, gFunRetText(lNode, "xLocDesemb")) & " ,"
+                                vQuery &= "  ImpUFDes = " & mFunPar(lPar, gFunRetText(lNode, "UFDesemb")) & " ,"
                                 If gFunRetText(lNode, "dDI") <> "" Then
                                     vQuery &= "  ImpDtaDI = '" & Format(DateValue(gFunRetText(lNode, "dDI")), "yyyyMMdd") & "' ,"
                                 End If
                                 If gFunRetText(lNode, "dDesemb") <> "" Then
                                     vQuery &= "  ImpDtaDes = '" & Format(DateValue(gFunRetText(lNode, "dDesemb")), "yyyyMMdd") & "' ,"
                                 End If
-                                vQuery &= "  ImpCodExp = '" & gFunRetText(lNode, "cExportador") & "' "
+                                vQuery &= "  ImpCodExp = " & mFunPar(lPar, gFunRetText(lNode, "cExportador")) & " "
                                 vQuery &= "WHERE "
                                 vQuery &= "  SeqReg = " & Trim(SeqRegMov) & " "
-                                If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
+                                If Not gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
                                     vMSGErro = "Importa XML (StMovNotaVda4) " & vMSGErro
+                                    vConex.Close()
                                     Return False
                                 End If
                             End If
 
 
                             lNode = gFunRetXML(lNode, "adi")
-                            vSQL &= "ImpNumAdi = '" & gFunRetText(lNode, "nAdicao") & "' ;" & vbNullChar
-                            vSQL &= "ImpNumSeq = '" & gFunRetText(lNode, "nSeqAdic") & "' ;" & vbNullChar
+                            vSQL &= "ImpNumAdi = " & mFunPar(lPar, gFunRetText(lNode, "nAdicao")) & " ;" & vbNullChar
+                            vSQL &= "ImpNumSeq = " & mFunPar(lPar, gFunRetText(lNode, "nSeqAdic")) & " ;" & vbNullChar
                             vSQL &= "ImpDesDI = " & Str(Val(gFunRetText(lNode, "vDescDI"))) & " ;" & vbNullChar
-                            vSQL &= "ImpCodFab = '" & gFunRetText(lNode, "cFabricante") & "' ;" & vbNullChar
+                            vSQL &= "ImpCodFab = " & mFunPar(lPar, gFunRetText(lNode, "cFabricante")) & " ;" & vbNullChar
 
                         End If
                         '----------------------------------------------------------------
@@ -695,9 +712,9 @@ Module modImpXML
                         lNode = lNode.ChildNodes(0)
 
                         If gFunRetText(lNode, "CST") <> "" Then
-                            vSQL &= "SitTrib = '" & gFunRetText(lNode, "orig") & gFunRetText(lNode, "CST") & "' ;" & vbNullChar
+                            vSQL &= "SitTrib = " & mFunPar(lPar, gFunRetText(lNode, "orig") & gFunRetText(lNode, "CST")) & " ;" & vbNullChar
                         ElseIf gFunRetText(lNode, "CSOSN") <> "" Then
-                            vSQL &= "SitTrib = '" & gFunRetText(lNode, "orig") & gFunRetText(lNode, "CSOSN") & "' ;" & vbNullChar
+                            vSQL &= "SitTrib = " & mFunPar(lPar, gFunRetText(lNode, "orig") & gFunRetText(lNode, "CSOSN")) & " ;" & vbNullChar
                         End If
 
                         If gFunRetText(lNode, "vBC") <> "" Then
@@ -780,9 +797,9 @@ Module modImpXML
                         vQuery &= "DECLARE @CodMat char(10) "
                         vQuery &= "DECLARE @ClaFis char(2) "
 
-                        vQuery &= "SELECT @CodMat = CodPrd FROM StCadPro WHERE CodInt = '" & vCodigoInterno & "'"
+                        vQuery &= "SELECT @CodMat = CodPrd FROM StCadPro WHERE CodInt = " & mFunPar(lPar, vCodigoInterno)
                         If vNCM <> "" Then
-                            vQuery &= "  select @ClaFis = CodClas from SysClasFiscal WHERE CodClasExt = '" & vNCM & "' "
+                            vQuery &= "  select @ClaFis = CodClas from SysClasFiscal WHERE CodClasExt = " & mFunPar(lPar, vNCM) & " "
                         Else
                             vQuery &= "  select @ClaFis = '' "
                         End If
@@ -802,12 +819,13 @@ Module modImpXML
                         vQuery &= "   INSERT INTO StMovItemVda " & gFunInsertUpdate2(vSQL, 0)
 
                         If vPerMVA <> 0 And vUFDest <> "" And vUFDest <> "EX" Then
-                            vQuery &= "IF NOT EXISTS (SELECT * FROM SysClasEst WHERE CodClas = @ClaFis AND UF = '" & vUFDest & "') AND COALESCE(@ClaFis, '') <> '' "
-                            vQuery &= "   INSERT INTO SysClasEst (CodClas, UF, VlrMVA) VALUES (@ClaFis, '" & vUFDest & "', " & Str(vPerMVA) & " )"
+                            vQuery &= "IF NOT EXISTS (SELECT * FROM SysClasEst WHERE CodClas = @ClaFis AND UF = " & mFunPar(lPar, vUFDest) & ") AND COALESCE(@ClaFis, '') <> '' "
+                            vQuery &= "   INSERT INTO SysClasEst (CodClas, UF, VlrMVA) VALUES (@ClaFis, " & mFunPar(lPar, vUFDest) & ", " & Str(vPerMVA) & " )"
                         End If
 
-                        If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
+                        If Not gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
                             vMSGErro = "Importa XML (SysClasEst) " & vMSGErro
+                            vConex.Close()
                             Return False
                         End If
 
@@ -834,6 +852,7 @@ Module modImpXML
                 vQuery &= "  SeqReg = " & Trim(SeqRegMov) & " "
                 If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
                     vMSGErro = "Importa XML (StMovNotaVda5) " & vMSGErro
+                    vConex.Close()
                     Return False
                 End If
             End If
@@ -841,6 +860,7 @@ Module modImpXML
         End If
 
         lXML = Nothing
+        vConex.Close()
         Return True
 
     End Function
@@ -856,6 +876,7 @@ Module modImpXML
         Dim vSQLComando As String = ""
         Dim vReader As SqlClient.SqlDataReader = Nothing
         Dim lNode As Xml.XmlNode
+        Dim lPar As New List(Of Object)
 
         'Verifica se a empresa é cadastrada por loja
         Dim vFlaTiara As String = gFunPegaParametro("gParFlaTiara", "0")
@@ -886,11 +907,13 @@ Module modImpXML
                 vIDLoja = gFunMostra(vReader, "SeqCtaPri", 0)
             Else
                 vMSGErro = "CNPJ [" & vCNPJ & "] Divergente do CNPJ do Destinatário"
+                vConex.Close()
                 Return False
             End If
             vReader.Close()
         Else
             vMSGErro = gsErro
+            vConex.Close()
             Return False
         End If
 
@@ -932,11 +955,12 @@ Module modImpXML
         vQuery &= "FROM "
         vQuery &= "   stMovNotaCpa "
         vQuery &= "WHERE  "
-        vQuery &= "   ChaveAcesso = '" & vResChaveNFE & "' "
-        If gSubOpenDynaset(vConex, vQuery, vReader) Then
+        vQuery &= "   ChaveAcesso = " & mFunPar(lPar, vResChaveNFE) & " "
+        If gSubOpenDynaset(vConex, vQuery, vReader, lPar) Then
             If vReader.Read Then
                 vReader.Close()
                 vMSGErro = "NFe de Compra já consta na Base de Dados"
+                vConex.Close()
                 Return True
             Else
                 vReader.Close()
@@ -944,19 +968,20 @@ Module modImpXML
         End If
 
         vSQLComando = ""
+        lPar.Clear()
         vSQLComando &= "DtaEnt = '" & Format(DateSerial(Mid(vResDhEmi, 1, 4), Mid(vResDhEmi, 6, 2), Mid(vResDhEmi, 9, 2)), "yyyyMMdd") & "' ;" & vbNullChar
         vSQLComando &= "SeqEmp = " & Str(vIDNota) & " ;" & vbNullChar
         vSQLComando &= "CodLoj = " & Str(vIDLoja) & " ;" & vbNullChar
         vSQLComando &= "SeqLojDest = " & Str(vIDLoja) & " ;" & vbNullChar
         vSQLComando &= "CodMov = dbo.gFunNotaCpaCodMov ( " & Trim(vIDNota) & ", " & Trim(vIDLoja) & ")  ;" & vbNullChar & "  "
         vSQLComando &= "SeqAlt = 0 ;" & vbNullChar
-        vSQLComando &= "ChaveAcesso = '" & vResChaveNFE & "' ;" & vbNullChar
+        vSQLComando &= "ChaveAcesso = " & mFunPar(lPar, vResChaveNFE) & " ;" & vbNullChar
         vSQLComando &= "CodSerie = '" & Trim(Val(vResNumNF)) & "' ;" & vbNullChar
         vSQLComando &= "CodNot = '" & Trim(Val(vResNumNFFiscal)) & "' ;" & vbNullChar
-        vSQLComando &= "CodCgcCpf = '" & vResCNPJEmissor & "' ;" & vbNullChar
-        vSQLComando &= "CodInscEst = '" & vResIEEmissor & "' ;" & vbNullChar
-        vSQLComando &= "NomFor = '" & Mid(vResNomeEmissor, 1, 60) & "' ;" & vbNullChar
-        vSQLComando &= "RazSoc = '" & Mid(vResNomeEmissor, 1, 80) & "' ;" & vbNullChar
+        vSQLComando &= "CodCgcCpf = " & mFunPar(lPar, vResCNPJEmissor) & " ;" & vbNullChar
+        vSQLComando &= "CodInscEst = " & mFunPar(lPar, vResIEEmissor) & " ;" & vbNullChar
+        vSQLComando &= "NomFor = " & mFunPar(lPar, Mid(vResNomeEmissor, 1, 60)) & " ;" & vbNullChar
+        vSQLComando &= "RazSoc = " & mFunPar(lPar, Mid(vResNomeEmissor, 1, 80)) & " ;" & vbNullChar
         vSQLComando &= "VlrTotal = " & Str(vResValorNFE) & " ;" & vbNullChar
         vSQLComando &= "VlrProduto = " & Str(vResValorNFE) & " ;" & vbNullChar
         vSQLComando &= "UserID = '" & gsUserId & "' ;" & vbNullChar
@@ -965,10 +990,12 @@ Module modImpXML
         vSQLComando &= "FlaExporta = 0 ;" & vbNullChar
         vSQLComando &= "FlaTemp = 2 ;" & vbNullChar
         vQuery = "INSERT INTO stMovNotaCpa " & gFunInsertUpdate2(vSQLComando, 0) & " "
-        If gFunExeSQL(vConex, vQuery, True, vMSGErroTmp) Then
+        If gFunExeSQL(vConex, vQuery, True, vMSGErroTmp, lPar) Then
+            vConex.Close()
             Return True
         Else
             vMSGErro = "Erro: " & vMSGErroTmp
+            vConex.Close()
             Return False
         End If
 
@@ -1004,6 +1031,7 @@ Module modImpXML
         Dim vFlaIntegraNFe As Boolean = False
 
         Dim vListaCFOP As String = ""
+        Dim lPar As New List(Of Object)
 
         vListaCFOP &= ".1201.1202.1203.1204.1208.1209.1410.1411.1503.1504.1505.6201"
         vListaCFOP &= ".1506.1553.1660.1661.1662.1918.1919.2201.2202.2203.2204.2208"
@@ -1039,6 +1067,7 @@ Module modImpXML
             vConex2.Open()
         Catch lExce As Exception
             vMSGErro = lExce.Message
+            vConex.Close()
             Return False
         End Try
 
@@ -1070,6 +1099,7 @@ Module modImpXML
                 If gFunMostra(lReader, "FlaTemp", 0) = 2 Then
                     lReader.Close()
                     vMSGErro = "NFe de Compra sem manifesto"
+                    vConex.Close() : vConex2.Close()
                     Return False
                 End If
 
@@ -1092,11 +1122,13 @@ Module modImpXML
 
             Else
                 vMSGErro = "NFe de Compra não encontrado"
+                vConex.Close() : vConex2.Close()
                 Return False
             End If
             lReader.Close()
         Else
             vMSGErro = "Erro consulta stMovNotaCpa"
+            vConex.Close() : vConex2.Close()
             Return False
         End If
 
@@ -1122,8 +1154,8 @@ Module modImpXML
         vQuery &= "FROM "
         vQuery &= "   StFornec A "
         vQuery &= "WHERE  "
-        vQuery &= "   A.CodCgcCpf = '" & vCodCgcCpf & "' "
-        If gSubOpenDynaset(vConex, vQuery, lReader) Then
+        vQuery &= "   A.CodCgcCpf = " & mFunPar(lPar, vCodCgcCpf) & " "
+        If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
             If lReader.Read Then
                 vFlaIntegraNFe = IIf(gFunMostra(lReader, "FlaIntegraNFe", 0) = 1, True, False)
                 vSeqFor = gFunMostra(lReader, "SeqReg", 0)
@@ -1141,15 +1173,16 @@ Module modImpXML
         If vSeqFor = 0 And vFlaImportaFornecedor = 1 Then
 
             vSQL = ""
-            vSQL &= "CodCgcCpf = '" & vCodCgcCpf & "';" & vbNullChar
+            lPar.Clear()
+            vSQL &= "CodCgcCpf = " & mFunPar(lPar, vCodCgcCpf) & ";" & vbNullChar
             vSQL &= "NomFor    = '" & gFunTrataAspa(Mid(vNomFor, 1, 60)) & "';" & vbNullChar
             vSQL &= "RazSoc    = '" & gFunTrataAspa(Mid(vRazSoc, 1, 80)) & "';" & vbNullChar
-            vSQL &= "CodInscEst = '" & vCodInscEst & "';" & vbNullChar
+            vSQL &= "CodInscEst = " & mFunPar(lPar, vCodInscEst) & ";" & vbNullChar
             vSQL &= "ENDNOM = '" & gFunTrataAspa(vEndNom) & "';" & vbNullChar
             vSQL &= "ENDBAI = '" & gFunTrataAspa(vEndBai) & "';" & vbNullChar
             vSQL &= "ENDCID = '" & gFunTrataAspa(vEndCid) & "';" & vbNullChar
-            vSQL &= "ENDUF  = '" & vEndUF & "';" & vbNullChar
-            vSQL &= "ENDCEP = '" & vEndCEP & "';" & vbNullChar
+            vSQL &= "ENDUF  = " & mFunPar(lPar, vEndUF) & ";" & vbNullChar
+            vSQL &= "ENDCEP = " & mFunPar(lPar, vEndCEP) & ";" & vbNullChar
             vSQL &= "NUMTEL = '" & gFunTrataAspa(vNumTel) & "';" & vbNullChar
 
             vSQL &= "ModuloAdd = '" & gFunTrataAspa("ModImpXML.mSubIntegraNFeCpa") & "' ;" & vbNullChar
@@ -1157,10 +1190,11 @@ Module modImpXML
             vSQL &= "DtaAdt = GETDATE() ;" & vbNullChar
 
             vQuery = ""
-            vQuery &= "IF NOT EXISTS (SELECT * FROM StFornec WHERE CodCgcCpf = '" & vCodCgcCpf & "') "
+            vQuery &= "IF NOT EXISTS (SELECT * FROM StFornec WHERE CodCgcCpf = " & mFunPar(lPar, vCodCgcCpf) & ") "
             vQuery &= "   INSERT INTO StFornec " & gFunInsertUpdate2(vSQL, 0)
-            If Not gFunExeSQL(vConex, vQuery, True, vMSGErroTmp) Then
+            If Not gFunExeSQL(vConex, vQuery, True, vMSGErroTmp, lPar) Then
                 vMSGErro = "StFornec: " & vMSGErroTmp
+                vConex.Close() : vConex2.Close()
                 Return False
             End If
             vQuery = ""
@@ -1169,8 +1203,8 @@ Module modImpXML
             vQuery &= "FROM "
             vQuery &= "   StFornec "
             vQuery &= "WHERE  "
-            vQuery &= "   CodCgcCpf = '" & vCodCgcCpf & "' "
-            If gSubOpenDynaset(vConex, vQuery, lReader) Then
+            vQuery &= "   CodCgcCpf = " & mFunPar(lPar, vCodCgcCpf) & " "
+            If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
                 If lReader.Read Then
                     vSeqFor = gFunMostra(lReader, "SeqReg", 0)
                 End If
@@ -1214,13 +1248,14 @@ Module modImpXML
                     vSQLComando &= "   @CodLoj    = " & Trim(vCodLoj) & ", "
                     vSQLComando &= "   @CodFor    = " & Trim(vSeqFor) & ", "
                     vSQLComando &= "   @TemPed    = " & Str(vTemPed) & " , "
-                    vSQLComando &= "   @CodPed    = '" & Trim(vNumSeqPed) & "' , "
+                    vSQLComando &= "   @CodPed    = @p0 , "
                     vSQLComando &= "   @CodRef    = '" & gFunTrataAspa(Trim(gFunMostra(lReaderItem, "CodRef", ""))) & "', "
                     vSQLComando &= "   @VlrUnit   = " & Str(gFunMostra(lReaderItem, "VlrUnit", 0)) & ", "
                     vSQLComando &= "   @Qtde      = " & Str(gFunMostra(lReaderItem, "Qtde", 0)) & ", "
                     vSQLComando &= "   @DtaIni    = '" & Format(DateAdd("m", -3, vDtaEnt), "yyyyMMdd") & " ', "
                     vSQLComando &= "   @DtaFim    = '" & Format(vDtaEnt, "yyyyMMdd") & "' " & vbCrLf
                     Dim vComando As New SqlClient.SqlCommand(vSQLComando, vConex2)
+                    vComando.Parameters.AddWithValue("@p0", Trim(vNumSeqPed))
                     Dim vReaderTmp As SqlClient.SqlDataReader = vComando.ExecuteReader
                     If vReaderTmp.Read Then
                         vSeqRegPed = gFunMostra(vReaderTmp, "SeqRegPed", 0)
@@ -1354,6 +1389,7 @@ Module modImpXML
             vQuery &= "DEALLOCATE Cur_AcePagtoPedCpa"
             If Not gFunExeSQL(vConex, vQuery, True, vMSGErroTmp) Then
                 vMSGErro = "AcertaPagtoPedCpa: " & vMSGErroTmp
+                vConex.Close() : vConex2.Close()
                 Return False
             End If
         End If
@@ -1366,9 +1402,11 @@ Module modImpXML
         vQuery &= "WHERE  "
         vQuery &= "   SeqReg = " & Trim(vSeqReg) & " "
         If gFunExeSQL(vConex, vQuery, True, vMSGErroTmp) Then
+            vConex.Close() : vConex2.Close()
             Return True
         Else
             vMSGErro = "Erro:" & vMSGErroTmp
+            vConex.Close() : vConex2.Close()
             Return False
         End If
 
@@ -1397,6 +1435,7 @@ Module modImpXML
         Dim vVersaoXML As String
         Dim vChaveAcesso As String = ""
         Dim vFlaComboPed As Boolean = False
+        Dim lPar As New List(Of Object)
 
         'Verifica se a empresa é cadastrada por loja
         Dim vFlaTiara As String = gFunPegaParametro("gParFlaTiara", "0")
@@ -1510,21 +1549,23 @@ Module modImpXML
         Dim vSeqRegSol As Integer = 0
 
         If vFlaTiara = 1 Then
-            vQuery = "SELECT 1 AS SeqReg, CodLoj AS SeqCtaPri FROM SysEmpresa_loja WHERE DocCGC = '" & vRecCNPJ & "' "
+            vQuery = "SELECT 1 AS SeqReg, CodLoj AS SeqCtaPri FROM SysEmpresa_loja WHERE DocCGC = " & mFunPar(lPar, vRecCNPJ) & " "
         Else
-            vQuery = "SELECT SeqReg, SeqCtaPri FROM SysEmpresa WHERE DocCGC = '" & vRecCNPJ & "' "
+            vQuery = "SELECT SeqReg, SeqCtaPri FROM SysEmpresa WHERE DocCGC = " & mFunPar(lPar, vRecCNPJ) & " "
         End If
-        If gSubOpenDynaset(vConex, vQuery, lReader) Then
+        If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
             If lReader.Read Then
                 vSeqEmp = gFunMostra(lReader, "SeqReg", 0)
                 vCodLoj = gFunMostra(lReader, "SeqCtaPri", 0)
             Else
                 vMSGErro = "CNPJ [" & vRecCNPJ & "] Divergente do CNPJ do Destinatário"
+                vConex.Close()
                 Return False
             End If
             lReader.Close()
         Else
             vMSGErro = gsErro
+            vConex.Close()
             Return False
         End If
 
@@ -1542,12 +1583,13 @@ Module modImpXML
         vQuery &= "FROM "
         vQuery &= "   stMovNotaCpa "
         vQuery &= "WHERE  "
-        vQuery &= "   ChaveAcesso = '" & vChaveAcesso & "' "
-        If gSubOpenDynaset(vConex, vQuery, lReader) Then
+        vQuery &= "   ChaveAcesso = " & mFunPar(lPar, vChaveAcesso) & " "
+        If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
             If lReader.Read Then
                 If gFunMostra(lReader, "FlaTemp", 0) < 2 Then
                     lReader.Close()
                     vMSGErro = "NFe de Compra já consta na Base de Dados"
+                    vConex.Close()
                     Return True
                 End If
                 vSeqReg = gFunMostra(lReader, "SeqReg", 0)
@@ -1584,9 +1626,9 @@ Module modImpXML
         vQuery &= "FROM "
         vQuery &= "   StFornec A "
         vQuery &= "WHERE  "
-        vQuery &= "   A.CodCgcCpf = '" & vEmiCNPJ & "' "
+        vQuery &= "   A.CodCgcCpf = " & mFunPar(lPar, vEmiCNPJ) & " "
 
-        If gSubOpenDynaset(vConex, vQuery, lReader) Then
+        If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
             If lReader.Read Then
                 vFlaIntegraNFe = IIf(gFunMostra(lReader, "FlaIntegraNFe", 0) = 1, True, False)
                 vCodFornec = gFunMostra(lReader, "SeqReg", 0)
@@ -1609,15 +1651,16 @@ Module modImpXML
         If vCodFornec = 0 And vFlaImportaFornecedor = 1 Then
 
             vSQL = ""
-            vSQL &= "CodCgcCpf = '" & vEmiCNPJ & "';" & vbNullChar
+            lPar.Clear()
+            vSQL &= "CodCgcCpf = " & mFunPar(lPar, vEmiCNPJ) & ";" & vbNullChar
             vSQL &= "NomFor    = '" & gFunTrataAspa(Mid(vEmiFantasia, 1, 60)) & "';" & vbNullChar
             vSQL &= "RazSoc    = '" & gFunTrataAspa(Mid(vEmiNome, 1, 80)) & "';" & vbNullChar
-            vSQL &= "CodInscEst = '" & vEmiIE & "';" & vbNullChar
+            vSQL &= "CodInscEst = " & mFunPar(lPar, vEmiIE) & ";" & vbNullChar
             vSQL &= "ENDNOM = '" & gFunTrataAspa(vEndTmp) & "';" & vbNullChar
             vSQL &= "ENDBAI = '" & gFunTrataAspa(vEmiBairr) & "';" & vbNullChar
             vSQL &= "ENDCID = '" & gFunTrataAspa(vEmiMunic) & "';" & vbNullChar
-            vSQL &= "ENDUF  = '" & vEmiUF & "';" & vbNullChar
-            vSQL &= "ENDCEP = '" & vEmiCEP & "';" & vbNullChar
+            vSQL &= "ENDUF  = " & mFunPar(lPar, vEmiUF) & ";" & vbNullChar
+            vSQL &= "ENDCEP = " & mFunPar(lPar, vEmiCEP) & ";" & vbNullChar
             If gFunRetText(vNodeenderDest, "cPais") <> "1058" Then
                 vSQL &= "EndPai = '" & gFunTrataAspa(vEmiPais) & "';" & vbNullChar
                 vSQL &= "CodPais = '" & gFunTrataAspa(vEmiCodPais) & "';" & vbNullChar
@@ -1629,10 +1672,11 @@ Module modImpXML
             vSQL &= "DtaAdt = GETDATE() ;" & vbNullChar
 
             vQuery = ""
-            vQuery &= "IF NOT EXISTS (SELECT * FROM StFornec WHERE CodCgcCpf = '" & vEmiCNPJ & "') "
+            vQuery &= "IF NOT EXISTS (SELECT * FROM StFornec WHERE CodCgcCpf = " & mFunPar(lPar, vEmiCNPJ) & ") "
             vQuery &= "   INSERT INTO StFornec " & gFunInsertUpdate2(vSQL, 0)
-            If Not gFunExeSQL(vConex, vQuery, True, vMSGErroTmp) Then
+            If Not gFunExeSQL(vConex, vQuery, True, vMSGErroTmp, lPar) Then
                 vMSGErro = "StFornec: " & vMSGErroTmp
+                vConex.Close()
                 Return False
             End If
             vQuery = ""
@@ -1641,8 +1685,8 @@ Module modImpXML
             vQuery &= "FROM "
             vQuery &= "   StFornec "
             vQuery &= "WHERE  "
-            vQuery &= "   CodCgcCpf = '" & vEmiCNPJ & "' "
-            If gSubOpenDynaset(vConex, vQuery, lReader) Then
+            vQuery &= "   CodCgcCpf = " & mFunPar(lPar, vEmiCNPJ) & " "
+            If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
                 If lReader.Read Then
                     vCodFornec = gFunMostra(lReader, "SeqReg", 0)
                 End If
@@ -1714,6 +1758,7 @@ Module modImpXML
             End If
 
             vSQL = ""
+            lPar.Clear()
             vSQL &= "DtaEdt      = getdate() ;" & vbNullChar
             vSQL &= "UserID      = '" & gsUserId & "' ;" & vbNullChar
             vSQL &= "FlaExporta  = 0 ;" & vbNullChar
@@ -1725,10 +1770,10 @@ Module modImpXML
             vSQL &= "DtaEnt      = '" & Format(DateSerial(Mid(vDtaEmissao, 1, 4), Mid(vDtaEmissao, 6, 2), Mid(vDtaEmissao, 9, 2)), "yyyyMMdd") & "' ;" & vbNullChar
             vSQL &= "DtaSai      = '" & Format(DateSerial(Mid(vDtaSaida, 1, 4), Mid(vDtaSaida, 6, 2), Mid(vDtaSaida, 9, 2)), "yyyyMMdd") & "' ;" & vbNullChar
             vSQL &= "CodNot      = '" & gFunRetornaNumero(vCodigoNF) & "' ;" & vbNullChar
-            vSQL &= "CodSerie    = '" & vCodSerieNF & "' ;" & vbNullChar
+            vSQL &= "CodSerie    = " & mFunPar(lPar, vCodSerieNF) & " ;" & vbNullChar
             vSQL &= "NatOperacao = '" & gFunTrataAspa(Mid(vNatOpe, 1, 256)) & "' ;" & vbNullChar
             vSQL &= "SeqFor     = " & Str(vCodFornec) & " ;" & vbNullChar
-            vSQL &= "CodCgcCpf  = '" & vEmiCNPJ & "' ;" & vbNullChar
+            vSQL &= "CodCgcCpf  = " & mFunPar(lPar, vEmiCNPJ) & " ;" & vbNullChar
             If Trim(vEmiFantasia) = "" Then
                 vSQL &= "NomFor     = '" & gFunTrataAspa(Mid(vEmiNome, 1, 60)) & "' ;" & vbNullChar
             Else
@@ -1761,8 +1806,8 @@ Module modImpXML
             vSQL &= "CodMov     = dbo.gFunNotaCpaCodMov ( " & Trim(vSeqEmp) & ", " & Trim(vCodLoj) & ")  ;" & vbNullChar & "  "
             vSQL &= "SeqAlt     = 0 ;" & vbNullChar
             vSQL &= "DtaAdi     = getdate() ;" & vbNullChar
-            vSQL &= "ChaveAcesso = '" & vChaveAcesso & "' ;" & vbNullChar
-            vSQL &= "vnProt     = '" & gFunRetText(vNodeprotNFe, "nProt") & "' ;" & vbNullChar
+            vSQL &= "ChaveAcesso = " & mFunPar(lPar, vChaveAcesso) & " ;" & vbNullChar
+            vSQL &= "vnProt     = " & mFunPar(lPar, gFunRetText(vNodeprotNFe, "nProt")) & " ;" & vbNullChar
             vQuery = ""
             vQuery = vQuery & "Declare " & vbCrLf
             vQuery = vQuery & "    @CodDoc         Integer, " & vbCrLf
@@ -1921,13 +1966,14 @@ Module modImpXML
                         vSQLComando &= "   @CodLoj    = " & Trim(vCodLoj) & ", "
                         vSQLComando &= "   @CodFor    = " & Trim(vCodFornec) & ", "
                         vSQLComando &= "   @TemPed    = " & Str(vTemPed) & " , "
-                        vSQLComando &= "   @CodPed    = '" & Trim(vRetCodPrd) & "' , "
+                        vSQLComando &= "   @CodPed    = @p0 , "
                         vSQLComando &= "   @CodRef    = '" & gFunTrataAspa(vCodigoInterno) & "', "
                         vSQLComando &= "   @VlrUnit   = " & Str(vValUnCom) & ", "
                         vSQLComando &= "   @Qtde      = " & Str(qCom) & ", "
                         vSQLComando &= "   @DtaIni    = '" & Format(DateAdd("m", -3, vDtaEmis), "yyyyMMdd") & "', "
                         vSQLComando &= "   @DtaFim    = '" & Format(vDtaEmis, "yyyyMMdd") & "' " & vbCrLf
                         vComando = New SqlClient.SqlCommand(vSQLComando, vConex)
+                        vComando.Parameters.AddWithValue("@p0", Trim(vRetCodPrd))
                         vReaderTmp = vComando.ExecuteReader
                         If vReaderTmp.Read Then
                             vSeqRegPed = gFunMostra(vReaderTmp, "SeqRegPed", 0)
@@ -2133,7 +2179,7 @@ Module modImpXML
             vQuery = vQuery & "EXEC GravaControle @Identidade = @SeqReg "
             vQuery = vQuery & "FIM:  "
 
-            If gFunExeSQL(vConex, vQuery, True, vMSGErroTmp) Then
+            If gFunExeSQL(vConex, vQuery, True, vMSGErroTmp, lPar) Then
 
                 vSeqReg = 0
                 vQuery = ""
@@ -2154,6 +2200,7 @@ Module modImpXML
 
             Else
                 vMSGErro = "Erro: " & vMSGErroTmp
+                vConex.Close()
                 Return False
             End If
 
@@ -2191,6 +2238,7 @@ Module modImpXML
                             Dim vDtaVenc As String = gFunRetText(vNodeTmp2, "dVenc")
 
                             vSQL = ""
+                            lPar.Clear()
                             vSQL &= "    TipMov      = 'NFCP' ;" & vbNullChar
                             vSQL &= "    SeqDoc      = " & Str(vSeqReg) & " ;" & vbNullChar
 
@@ -2202,7 +2250,7 @@ Module modImpXML
                                 vCodDocCtr = Mid(vCodDocCtr, Len(vCodDocCtr) - 10 + 1, 10)
                             End If
 
-                            vSQL &= "CodDoc = '" & vCodDocCtr & "' ;" & vbNullChar
+                            vSQL &= "CodDoc = " & mFunPar(lPar, vCodDocCtr) & " ;" & vbNullChar
                             If vDtaVenc <> "" Then
                                 vSQL &= "DtaVenc = '" & Format(DateSerial(Mid(vDtaVenc, 1, 4), Mid(vDtaVenc, 6, 2), Mid(vDtaVenc, 9, 2)), "yyyyMMdd") & "' ;" & vbNullChar
                             Else
@@ -2259,8 +2307,9 @@ Module modImpXML
                                     vQuery = "INSERT INTO FinMovPagamento_temp " & gFunInsertUpdate2(vSQL, 0) & " "
                                 End If
                             End If
-                            If Not gFunExeSQL(vConex, vQuery, True, vMSGErroTmp) Then
+                            If Not gFunExeSQL(vConex, vQuery, True, vMSGErroTmp, lPar) Then
                                 vMSGErro = "FinMovPagamento: " & vMSGErroTmp
+                                vConex.Close()
                                 Return False
                             End If
 
@@ -2275,6 +2324,7 @@ Module modImpXML
                         vQuery = "EXEC AcertaPagtoPedCpa @SeqRegNFe = " & Str(vSeqReg) & " "
                         If Not gFunExeSQL(vConex, vQuery, True, vMSGErroTmp) Then
                             vMSGErro = "AcertaPagtoPedCpa: " & vMSGErroTmp
+                            vConex.Close()
                             Return False
                         End If
                     Else
@@ -2300,6 +2350,7 @@ Module modImpXML
                             vQuery &= "DEALLOCATE Cur_AcePagtoPedCpa"
                             If Not gFunExeSQL(vConex, vQuery, True, vMSGErroTmp) Then
                                 vMSGErro = "AcertaPagtoPedCpa: " & vMSGErroTmp
+                                vConex.Close()
                                 Return False
                             End If
                         End If
@@ -2323,6 +2374,7 @@ Module modImpXML
 
                 If Not gFunExeSQL(vConex, vQuery, True, vMSGErroTmp) Then
                     vMSGErro = "stMovNotaCpa: " & vMSGErroTmp
+                    vConex.Close()
                     Return False
                 End If
 
@@ -2333,6 +2385,7 @@ Module modImpXML
             lXML = Nothing
         End If
 
+        vConex.Close()
         Return True
 
     End Function
@@ -2353,6 +2406,7 @@ Module modImpXML
         End Try
 
         Dim lReader As SqlClient.SqlDataReader = Nothing
+        Dim lPar As New List(Of Object)
 
         Dim vChaveAcessoID As String
         Dim vQuery As String
@@ -2408,14 +2462,14 @@ Module modImpXML
                 vQuery &= "SET "
                 vQuery &= "   FlaCanc = 1 "
                 vQuery &= "WHERE "
-                vQuery &= "   ChaveAcesso = '" & vChaveAcessoID & "' "
-                If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
+                vQuery &= "   ChaveAcesso = " & mFunPar(lPar, vChaveAcessoID) & " "
+                If Not gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
                     vMSGErro = "Importa XML (StMovNotaVda6)" & vMSGErro
                 End If
             End If
 
-            vQuery = "SELECT SeqReg FROM StMovNotaVda WHERE ChaveAcesso = '" & vChaveAcessoID & "' "
-            If gSubOpenDynaset(vConex, vQuery, lReader) Then
+            vQuery = "SELECT SeqReg FROM StMovNotaVda WHERE ChaveAcesso = " & mFunPar(lPar, vChaveAcessoID) & " "
+            If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
                 If lReader.Read Then
                     vSeqRegNota = gFunMostra(lReader, "SeqReg", 0)
                 End If
@@ -2425,7 +2479,8 @@ Module modImpXML
             If vSeqRegNota <> 0 Then
 
                 vQuery = ""
-                vQuery = vQuery & "IF NOT EXISTS (SELECT * FROM StMovNotaVdaEvento WHERE SeqRegNFe = " & Trim(vSeqRegNota) & " AND tpEvento= '" & vTpEvento & "' AND  nSeqEvento = " & Trim(vNSeqEvento) & " ) "
+                lPar.Clear()
+                vQuery = vQuery & "IF NOT EXISTS (SELECT * FROM StMovNotaVdaEvento WHERE SeqRegNFe = " & Trim(vSeqRegNota) & " AND tpEvento= " & mFunPar(lPar, vTpEvento) & " AND  nSeqEvento = " & Trim(vNSeqEvento) & " ) "
                 vQuery &= "   INSERT INTO StMovNotaVdaEvento "
                 vQuery &= "       (SeqRegNFe, "
                 vQuery &= "        nSeqEvento, "
@@ -2444,20 +2499,20 @@ Module modImpXML
                 vQuery &= "        '" & Format(DateTime.Parse(vDtaEvento), "yyyyMMdd HH:mm") & "', "
                 vQuery &= "        '" & gFunTrataAspa(vXCorrecao) & "', "
                 vQuery &= "        '" & gFunTrataAspa(vDescEvento) & "', "
-                vQuery &= "        '" & vTpEvento & "', "
-                vQuery &= "        '" & vCStat & "', "
-                vQuery &= "        '" & vXMotivo & "', "
-                vQuery &= "        '" & vNProt & "', "
+                vQuery &= "        " & mFunPar(lPar, vTpEvento) & ", "
+                vQuery &= "        " & mFunPar(lPar, vCStat) & ", "
+                vQuery &= "        " & mFunPar(lPar, vXMotivo) & ", "
+                vQuery &= "        " & mFunPar(lPar, vNProt) & ", "
                 vQuery &= "        '" & Format(DateTime.Parse(vDhRegEvento), "yyyyMMdd HH:mm") & "', "
                 vQuery &= "        1)"
 
-                gFunExeSQL(vConex, vQuery, True, vMSGErro)
+                gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar)
 
                 Dim vSeqRegEvento As Integer = 0
 
-                vQuery = "SELECT SeqReg FROM StMovNotaVdaEvento WHERE SeqRegNFe = " & Trim(vSeqRegNota) & " AND tpEvento= '" & vTpEvento & "' AND  nSeqEvento = " & Trim(vNSeqEvento) & " "
+                vQuery = "SELECT SeqReg FROM StMovNotaVdaEvento WHERE SeqRegNFe = " & Trim(vSeqRegNota) & " AND tpEvento= " & mFunPar(lPar, vTpEvento) & " AND  nSeqEvento = " & Trim(vNSeqEvento) & " "
 
-                If gSubOpenDynaset(vConex, vQuery, lReader) Then
+                If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
                     If lReader.Read Then
                         vSeqRegEvento = gFunMostra(lReader, "SeqReg", 0)
                     End If
@@ -2474,6 +2529,7 @@ Module modImpXML
 
         End If
 
+        vConex.Close()
         Return True
 
     End Function
@@ -2493,6 +2549,7 @@ Module modImpXML
         End Try
 
         Dim lReader As SqlClient.SqlDataReader = Nothing
+        Dim lPar As New List(Of Object)
         Dim vChaveAcessoID As String
         Dim vQuery As String
 
@@ -2513,6 +2570,7 @@ Module modImpXML
                 vReprovado = False
             Catch ex As Exception
                 vMSGErro = ex.Message
+                vConex.Close()
                 Return False
             End Try
         End If
@@ -2568,15 +2626,16 @@ Module modImpXML
                 vQuery = vQuery & "SET "
                 vQuery = vQuery & "   FlaCanc = 1 "
                 vQuery = vQuery & "WHERE "
-                vQuery = vQuery & "   ChaveAcesso = '" & vChaveAcessoID & "' "
-                If Not gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
+                vQuery = vQuery & "   ChaveAcesso = " & mFunPar(lPar, vChaveAcessoID) & " "
+                If Not gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
                     vMSGErro = "Importa XML (StMovNotaVda6)" & vMSGErro
+                    vConex.Close()
                     Return False
                 End If
 
                 vQuery = ""
-                vQuery = vQuery & "SELECT SeqReg FROM stMovNotaCpa WHERE ChaveAcesso = '" & vChaveAcessoID & "' "
-                If gSubOpenDynaset(vConex, vQuery, lReader) Then
+                vQuery = vQuery & "SELECT SeqReg FROM stMovNotaCpa WHERE ChaveAcesso = " & mFunPar(lPar, vChaveAcessoID) & " "
+                If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
                     If lReader.Read Then
                         vSeqRegNF = gFunMostra(lReader, "SeqReg", 0)
                     End If
@@ -2609,7 +2668,8 @@ Module modImpXML
             End If
 
             vQuery = ""
-            vQuery = vQuery & "IF NOT EXISTS (SELECT * FROM StMovNotaCpaEvento WHERE ChaveAcesso = '" & Trim(vChaveAcessoID) & "' AND tpEvento= '" & vTpEvento & "' AND  nSeqEvento = " & Trim(vNSeqEvento) & " ) "
+            lPar.Clear()
+            vQuery = vQuery & "IF NOT EXISTS (SELECT * FROM StMovNotaCpaEvento WHERE ChaveAcesso = " & mFunPar(lPar, Trim(vChaveAcessoID)) & " AND tpEvento= " & mFunPar(lPar, vTpEvento) & " AND  nSeqEvento = " & Trim(vNSeqEvento) & " ) "
             vQuery &= "   INSERT INTO StMovNotaCpaEvento "
             vQuery &= "       (ChaveAcesso, "
             vQuery &= "        nSeqEvento, "
@@ -2625,28 +2685,28 @@ Module modImpXML
             End If
             vQuery &= "        FlaOK) "
             vQuery &= "   VALUES "
-            vQuery &= "       ('" & Trim(vChaveAcessoID) & "', "
+            vQuery &= "       (" & mFunPar(lPar, Trim(vChaveAcessoID)) & ", "
             vQuery &= "        " & Trim(vNSeqEvento) & ", "
             vQuery &= "        '" & Format(DateTime.Parse(vDtaEvento), "yyyyMMdd HH:mm") & "', "
 
             vQuery = vQuery & "        '" & gFunTrataAspa(vINFCpl) & "', "
             vQuery = vQuery & "        '" & gFunTrataAspa(vDescEvento) & "', "
-            vQuery = vQuery & "        '" & vTpEvento & "', "
-            vQuery = vQuery & "        '" & vCStat & "', "
-            vQuery = vQuery & "        '" & vXMotivo & "', "
-            vQuery = vQuery & "        '" & vNProt & "', "
+            vQuery = vQuery & "        " & mFunPar(lPar, vTpEvento) & ", "
+            vQuery = vQuery & "        " & mFunPar(lPar, vCStat) & ", "
+            vQuery = vQuery & "        " & mFunPar(lPar, vXMotivo) & ", "
+            vQuery = vQuery & "        " & mFunPar(lPar, vNProt) & ", "
             If vDhRegEvento <> "" Then
                 vQuery = vQuery & "        '" & Format(DateTime.Parse(vDhRegEvento), "yyyyMMdd HH:mm") & "', "
             End If
             vQuery &= "        1)"
 
-            If gFunExeSQL(vConex, vQuery, True, vMSGErro) Then
+            If gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
 
                 Dim vSeqRegEvento As Integer = 0
 
-                vQuery = "SELECT SeqReg FROM StMovNotaCpaEvento WHERE ChaveAcesso = '" & Trim(vChaveAcessoID) & "' AND tpEvento= '" & vTpEvento & "' AND  nSeqEvento = " & Trim(vNSeqEvento) & " "
+                vQuery = "SELECT SeqReg FROM StMovNotaCpaEvento WHERE ChaveAcesso = " & mFunPar(lPar, Trim(vChaveAcessoID)) & " AND tpEvento= " & mFunPar(lPar, vTpEvento) & " AND  nSeqEvento = " & Trim(vNSeqEvento) & " "
 
-                If gSubOpenDynaset(vConex, vQuery, lReader) Then
+                If gSubOpenDynaset(vConex, vQuery, lReader, lPar) Then
                     If lReader.Read Then
                         vSeqRegEvento = gFunMostra(lReader, "SeqReg", 0)
                     End If
@@ -2661,12 +2721,14 @@ Module modImpXML
 
             Else
                 vMSGErro = "Erro StMovNotaCpaEvento " & vMSGErro
+                vConex.Close()
                 Return False
             End If
 
 
         End If
 
+        vConex.Close()
         Return True
 
     End Function
@@ -2684,6 +2746,15 @@ Module modImpXML
 
     End Function
 
+    ''' <summary>
+    ''' Adds vValor to vPar and returns its name in the SQL text (@p0 for the first, @p1, ...), as
+    ''' gFunExeSQL and gSubOpenDynaset bind the list: text of the file reaches the SQL as a value.
+    ''' </summary>
+    Private Function mFunPar(ByVal vPar As List(Of Object), ByVal vValor As String) As String
+        vPar.Add(If(vValor, ""))
+        Return "@p" & (vPar.Count - 1)
+    End Function
+
     Function mFunProcuraCFOP(vCodCFOP As String, vCodCST As String) As String
         'Função utilizada para procurar o CFOP no cadastro de natureza de operação e caso não ache 
         'busca com um diferente
@@ -2691,6 +2762,7 @@ Module modImpXML
         Dim vErro As String = ""
         Dim vReaderTmp As SqlClient.SqlDataReader = Nothing
         Dim vQuery As String = ""
+        Dim lPar As New List(Of Object)
         Dim vConex2 As New SqlClient.SqlConnection
         Try
             vConex2 = New SqlClient.SqlConnection(gConnectSys)
@@ -2706,11 +2778,11 @@ Module modImpXML
         vQuery &= "FROM "
         vQuery &= "   SysNatOperacao "
         vQuery &= "WHERE "
-        vQuery &= "   CodCfo like '" & vCodCFOP & "%' AND "
-        vQuery &= "   CST = '" & vCodCST & "' AND "
+        vQuery &= "   CodCfo like " & mFunPar(lPar, vCodCFOP & "%") & " AND "
+        vQuery &= "   CST = " & mFunPar(lPar, vCodCST) & " AND "
         vQuery &= "   FlaPadrao = 1 "
         'Buscando CFOP (Cod. Fiscal Oper) com Flag Padrao
-        If gSubOpenDynaset(vConex2, vQuery, vReaderTmp) Then
+        If gSubOpenDynaset(vConex2, vQuery, vReaderTmp, lPar) Then
             If vReaderTmp.Read Then
                 vRetorno = gFunMostra(vReaderTmp, "CodCfo", "")
                 vReaderTmp.Close()
@@ -2725,9 +2797,9 @@ Module modImpXML
                 vQuery &= "FROM "
                 vQuery &= "   SysNatOperacao "
                 vQuery &= "WHERE "
-                vQuery &= "   CodCfo like '" & vCodCFOP & "%' AND "
-                vQuery &= "   CST = '" & vCodCST & "' "
-                If gSubOpenDynaset(vConex2, vQuery, vReaderTmp) Then
+                vQuery &= "   CodCfo like " & mFunPar(lPar, vCodCFOP & "%") & " AND "
+                vQuery &= "   CST = " & mFunPar(lPar, vCodCST) & " "
+                If gSubOpenDynaset(vConex2, vQuery, vReaderTmp, lPar) Then
                     If vReaderTmp.Read Then
                         vRetorno = gFunMostra(vReaderTmp, "CodCfo", "")
                         vReaderTmp.Close()
@@ -2742,10 +2814,10 @@ Module modImpXML
                         vQuery &= "FROM "
                         vQuery &= "   SysNatOperacao "
                         vQuery &= "WHERE "
-                        vQuery &= "   CodCfo like '" & vCodCFOP & "%' "
+                        vQuery &= "   CodCfo like " & mFunPar(lPar, vCodCFOP & "%") & " "
 
 
-                        If gSubOpenDynaset(vConex2, vQuery, vReaderTmp) Then
+                        If gSubOpenDynaset(vConex2, vQuery, vReaderTmp, lPar) Then
                             If vReaderTmp.Read Then
                                 vRetorno = gFunMostra(vReaderTmp, "CodCfo", "")
                                 vReaderTmp.Close()
@@ -2753,8 +2825,8 @@ Module modImpXML
 
                                 vReaderTmp.Close()
 
-                                vQuery = "INSERT INTO SysNatOperacao (CodCfo, NomCfo) VALUES ('" & vCodCFOP & "01', '(A DEFINIR)' ) "
-                                If Not gFunExeSQL(vConex2, vQuery, True, vErro) Then
+                                vQuery = "INSERT INTO SysNatOperacao (CodCfo, NomCfo) VALUES (" & mFunPar(lPar, vCodCFOP & "01") & ", '(A DEFINIR)' ) "
+                                If Not gFunExeSQL(vConex2, vQuery, True, vErro, lPar) Then
                                     MsgBox("Erro na gravação")
                                 End If
                                 vRetorno = vCodCFOP & "01"
@@ -2769,6 +2841,7 @@ Module modImpXML
 TProcuraCFOP:
         'FIM PROCURA CFOP
 
+        vConex2.Close()
         mFunProcuraCFOP = vRetorno
     End Function
 End Module
