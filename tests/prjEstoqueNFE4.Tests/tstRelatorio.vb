@@ -228,6 +228,64 @@ Public Class tstRelatorio
     End Sub
 
     ''' <summary>
+    ''' The import screen opened with a folder holding a 3.10 NF-e (the 3.10 schema the screen names:
+    ''' the plain 4.00 one) for a customer whose name has an apostrophe, with a delivery place, an
+    ''' afternoon authorisation, a carrier and two items, the first with IPI, MVA, discount and
+    ''' freight, the second with none: each stored as the file has it.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportaNFe_Layout310ClienteComAspa_GravaEntregaEValoresDeCadaItem()
+        Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-xml310")
+        Dim lcSchema As String = IO.Path.Combine(prjEstoqueNFE4.My.Application.Info.DirectoryPath, "schemas", "v3.10")
+        Dim lcChave As String = mFunChave("11222333000181", "000000324")
+        Dim lcItem2 As String = "<det nItem=""2""><prod><cProd>P10</cProd><cEAN>SEM GTIN</cEAN><xProd>Porca sextavada</xProd><NCM>73181600</NCM><CFOP>5102</CFOP><uCom>UN</uCom><qCom>10.0000</qCom><vUnCom>1.00</vUnCom><vProd>10.00</vProd><cEANTrib>SEM GTIN</cEANTrib><uTrib>UN</uTrib><qTrib>10.0000</qTrib><vUnTrib>1.00</vUnTrib><indTot>1</indTot></prod>" &
+            "<imposto><ICMS><ICMS00><orig>0</orig><CST>00</CST><modBC>3</modBC><vBC>10.00</vBC><pICMS>18.00</pICMS><vICMS>1.80</vICMS></ICMS00></ICMS></imposto></det>"
+        IO.Directory.CreateDirectory(lcPasta)
+        IO.Directory.CreateDirectory(lcSchema)
+        IO.File.Copy(IO.Path.Combine(lcSchema, "..", "v4.00", "procNFe_v4.00.xsd"), IO.Path.Combine(lcSchema, "procNFe_v3.10.xsd"), True)
+        IO.File.WriteAllText(IO.Path.Combine(lcPasta, lcChave & "-procNFe.xml"), mFunNFe("11222333000181", lcChave).Replace("versao=""4.00""", "versao=""3.10""").Replace("<nNF>321</nNF>", "<nNF>324</nNF>").Replace("55666777000188</CNPJ><xNome>Cliente Importado S/A", "44555666000177</CNPJ><xNome>Padaria D'Oeste").Replace("T10:05:00", "T15:45:00") _
+            .Replace("<modFrete>9</modFrete>", "<modFrete>9</modFrete><transporta><xNome>Transportes Sul</xNome><IE>110042490114</IE></transporta>") _
+            .Replace("</dest>", "</dest><entrega><CNPJ>55666777000188</CNPJ><xLgr>Rua do Porto</xLgr><nro>12</nro><xBairro>Cais</xBairro><cMun>3548500</cMun><xMun>Santos</xMun><UF>SP</UF></entrega>") _
+            .Replace("<indTot>", "<vFrete>7.00</vFrete><vDesc>5.00</vDesc><indTot>").Replace("<ICMS00><orig>0</orig><CST>00</CST><modBC>3</modBC><vBC>250.00</vBC><pICMS>18.00</pICMS><vICMS>45.00</vICMS></ICMS00>", "<ICMS10><orig>0</orig><CST>10</CST><modBC>3</modBC><vBC>250.00</vBC><pICMS>18.00</pICMS><vICMS>45.00</vICMS><modBCST>4</modBCST><pMVAST>40.00</pMVAST><vBCST>350.00</vBCST><pICMSST>18.00</pICMSST><vICMSST>18.00</vICMSST></ICMS10>") _
+            .Replace("</ICMS></imposto></det>", "</ICMS><IPI><cEnq>999</cEnq><IPITrib><CST>50</CST><vBC>250.00</vBC><pIPI>10.00</pIPI><vIPI>25.00</vIPI></IPITrib></IPI></imposto></det>" & lcItem2))
+        mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', EndUFE = 'SP'")
+        mBase.mMensagens.Clear()
+
+        Try
+            Dim lcTela As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() Call New NorreRen.modEnvia().mSubImportaNFe("127.0.0.1," & mBase.mPorta, mBase.mDatabase, "sa", mBase.mSenhaSa, lcPasta)))
+            Dim lcForm As NorreRen.frmImportaXML = Nothing
+            Assert.True(mBase.gFunEspera(Function()
+                                             lcForm = Application.OpenForms.OfType(Of NorreRen.frmImportaXML).FirstOrDefault(Function(f) f.Visible)
+                                             Return lcForm IsNot Nothing
+                                         End Function))
+            mBase.gSubExecuta(Sub()
+                                  mBase.mMensagens.Clear()
+                                  mFunCtl(Of Button)(lcForm, "cmdImpBase").PerformClick()
+                              End Sub)
+            Assert.Equal({"Importação efetuada com sucesso"}, mBase.mMensagens)
+            mBase.gSubExecuta(Sub() Assert.Equal("Incluido (OK)", mFunCtl(Of ListView)(lcForm, "lstArquivos").Items(0).SubItems(1).Text))
+            Assert.Equal("Padaria D'Oeste|20240310|" & Format(DateTime.Parse("2024-03-10T15:45:00-03:00"), "HH:mm:ss") & "|Rua do Porto 12 Santos|110042490114",
+                         mBase.gFunLeValor("SELECT C.RazSoc + '|' + CONVERT(varchar, N.DtaEnt, 112) + '|' + CONVERT(varchar, N.dhRecbto, 108) + '|' + N.EndNomPEnt + ' ' + N.EndNumPEnt + ' ' + N.EndCidPEnt + '|' + N.FreIE FROM StMovNotaVda N JOIN StCliente C ON C.SeqReg = N.SeqCli WHERE N.ChaveAcesso = '" & lcChave & "'"))
+            For Each lcEsperado As String In {"Arruela lisa|10.00|5.00|7.00", "Porca sextavada|0.00|0.00|0.00"}
+                Assert.Equal(lcEsperado, mBase.gFunLeValor("SELECT I.Descricao + '|' + CONVERT(varchar, COALESCE(I.PerIPI, 0)) + '|' + CONVERT(varchar, I.VlrDesconto) + '|' + CONVERT(varchar, I.VlrFrete) FROM StMovItemVda I JOIN StMovNotaVda N ON N.SeqEmp = I.SeqEmp AND N.CodLoj = I.CodLoj AND N.CodMov = I.CodMov WHERE N.ChaveAcesso = '" & lcChave & "' AND I.Descricao = '" & lcEsperado.Split("|"c)(0) & "'"))
+            Next
+            ' The MVA of the first item's class only.
+            Assert.Equal("1|40.00", mBase.gFunLeValor("SELECT CONVERT(varchar, COUNT(*)) + '|' + CONVERT(varchar, MAX(E.VlrMVA)) FROM SysClasEst E JOIN SysClasFiscal F ON F.CodClas = E.CodClas WHERE F.CodClasExt LIKE '7318.%'"))
+            mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "Button1").PerformClick())
+            Assert.True(lcTela.Wait(10000))
+            mBase.gSubExecuta(Sub() lcForm.Dispose())
+        Finally
+            IO.Directory.Delete(lcPasta, True)
+            IO.Directory.Delete(lcSchema, True)
+        End Try
+        ' The class's other tests read every invoice: the imported one goes.
+        mBase.gSubGrava("DELETE FROM stMovItemVda WHERE EXISTS (SELECT * FROM stMovNotaVda N WHERE N.SeqEmp = stMovItemVda.SeqEmp AND N.CodLoj = stMovItemVda.CodLoj AND N.CodMov = stMovItemVda.CodMov AND N.ChaveAcesso = @p0) " &
+                        "DELETE FROM StMovNotaVdaNFe WHERE SeqReg IN (SELECT SeqReg FROM stMovNotaVda WHERE ChaveAcesso = @p0) " &
+                        "DELETE FROM stMovNotaVda WHERE ChaveAcesso = @p0", lcChave)
+    End Sub
+
+    ''' <summary>
     ''' Gera arquivo Contador behind the menu's licence check (the screen the menu opens), a period
     ''' and a ZIP name: mSubGeraLoteNFe asks the licence service, which refuses; no ZIP, the
     ''' screen stays.
