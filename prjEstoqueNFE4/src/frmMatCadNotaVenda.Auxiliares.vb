@@ -594,7 +594,7 @@ Partial Public Class frmMatCadNotaVenda
         Dim vCabec() As Decimal = {txtVlrFrete.Value, txtVlrSeguro.Value, txtVlrOutros.Value, txtVlrDesc.Value}
         Dim vCalcula As Boolean = Not (mnFlaNaoCalcula Or mnNotFlaCpl Or mnNotFlaAju)
 
-        mnVlrTotal = 0 : mnVlrTotalNFe = 0 : mnVlrProduto = 0 : mnVlrServico = 0
+        mnVlrTotal = 0 : mnVlrTotalNFe = 0 : mnVlrProduto = 0 : mnVlrServico = 0 : mnVlrDescServ = 0
         mnVlrBaseICM = 0 : mnVlrICMS = 0 : mnVlrBaseICMSSub = 0 : mnVlrICMSSub = 0
         mnVlrICMSDeson = 0 : mnVlrIcmsCreSN = 0 : mnVlrII = 0 : mnVlrFCP = 0 : mnVlrFCPST = 0
         mnFCPUFDest = 0 : mnICMSUFDest = 0 : mnICMSUFRemet = 0
@@ -720,6 +720,7 @@ Partial Public Class frmMatCadNotaVenda
                 mnVlrTotal = mnVlrTotal + vProd
                 If .FlaServ <> 0 Then
                     mnVlrServico = mnVlrServico + vProd
+                    mnVlrDescServ = mnVlrDescServ + .VlrDesconto
                 Else
                     mnVlrProduto = mnVlrProduto + vProd
                 End If

@@ -88,6 +88,7 @@ Partial Public Class frmMatCadNotaVenda
         mnVlrICMSSubCpa = 0
 
         mnVlrServico = 0
+        mnVlrDescServ = 0
         mnVlrFatura = 0
         mnVlrIPIItem = 0
         mnVlrII = 0

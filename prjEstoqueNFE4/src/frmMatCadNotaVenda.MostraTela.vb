@@ -1051,6 +1051,7 @@ Partial Public Class frmMatCadNotaVenda
         mnVlrBaseICMSSubCpa = 0
         mnVlrICMSSubCpa = 0
         mnVlrServico = 0
+        mnVlrDescServ = 0
         'dFac7 - inicio
         mnVlrIPIItem = 0
         'dFac7 - fim
@@ -1361,6 +1362,7 @@ Partial Public Class frmMatCadNotaVenda
                     mNotaItem(ca).VlrBaseSub = 0
                     mNotaItem(ca).VlrMVA = -1
                     mnVlrServico = mnVlrServico + gFunMostraTbl(vTabela.Rows(x).Item("VlrTotal"), 0)
+                    mnVlrDescServ = mnVlrDescServ + mNotaItem(ca).VlrDesconto
                 End If
             End If
             If gFunMostraTbl(vTabela.Rows(x).Item("QtdExp"), 0) > 0 Then

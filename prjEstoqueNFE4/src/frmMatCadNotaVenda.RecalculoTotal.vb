@@ -20,9 +20,10 @@ Partial Public Class frmMatCadNotaVenda
             txtVlrII.Value = mnVlrII
             txtTotTrib.Value = mnTotTrib + mnTotTrib_EST
             If mnAliISS > 0 Then
-                ' ISS is charged on services less the whole discount: 1000.00 in services with a
-                ' 100.00 discount at 5 percent gives 45.00.
-                txtVlrISS.Value = CDec((mnVlrServico - Val(txtVlrDesc.Value)) * mnAliISS / 100)
+                ' ISS is charged on services less their share of the discount (mSubRecalculo
+                ' spreads it over the items): 1000.00 in services with a 100.00 discount at
+                ' 5 percent gives 45.00.
+                txtVlrISS.Value = CDec((mnVlrServico - mnVlrDescServ) * mnAliISS / 100)
             Else
                 txtVlrISS.Value = 0
             End If

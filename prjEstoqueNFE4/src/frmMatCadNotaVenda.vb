@@ -212,6 +212,7 @@ Partial Public Class frmMatCadNotaVenda
     Private mnVlrTotalNFe As Decimal 'representa o VlrTot descontado NF-e referenciado
     Private mnVlrProduto As Decimal
     Private mnVlrServico As Decimal
+    Private mnVlrDescServ As Decimal
     Private mnVlrBaseICMSSub As Decimal
     Private mnVlrICMSSub As Decimal
     Private mnVlrBaseICMSSubCpa As Decimal
