@@ -245,6 +245,7 @@ Partial Public Class frmMatCadNotaVenda
         sSql = sSql & "   StMovNotaCST.CodCFOP     as CodCfoCST, "
         sSql = sSql & "   stMovNotaVda.CfoOpr      as CodCfoNFE, "
         sSql = sSql & "   StMovItemVda.Qtde        as Qtde, "
+        sSql = sSql & "   StMovItemVda.FlaServ, "
 
         sSql = sSql & "   StMovItemVda.ImpNumAdi, "
         sSql = sSql & "   StMovItemVda.ImpNumSeq, "
@@ -357,6 +358,7 @@ Partial Public Class frmMatCadNotaVenda
         sSql = sSql & "   StMovNotaCST.CodCFOP     as CodCfoCST, "
         sSql = sSql & "   stMovNotaVda.CfoOpr      as CodCfoNFE, "
         sSql = sSql & "   StMovItemVda.Qtde        as Qtde, "
+        sSql = sSql & "   StMovItemVda.FlaServ, "
         sSql = sSql & "   StMovItemVda.ImpNumAdi, "
         sSql = sSql & "   StMovItemVda.ImpNumSeq, "
         sSql = sSql & "   StMovItemVda.ImpDesDI, "
@@ -473,7 +475,7 @@ Partial Public Class frmMatCadNotaVenda
                     End If
                 End If
                 sprItens(4, lin).Value = vCodCfo
-
+                mNotaItem(lin).FlaServ = gFunMostra(AdoStf, "FlaServ", 0)
 
                 ' Servicos
                 If mNotaItem(lin).FlaServ = 0 Then
