@@ -349,6 +349,7 @@ Partial Public Class frmMatCadNotaVenda
     vSQL = vSQL & "   StMovNotaCST.CodCFOP     as CodCfoCST, "
     vSQL = vSQL & "   stMovNotaVda.CfoOpr      as CodCfoNFE, "
     vSQL = vSQL & "   StMovItemVda.Qtde        as Qtde, "
+    vSQL = vSQL & "   StMovItemVda.FlaServ, "
     vSQL = vSQL & "   StMovItemVda.VlrFrete    as VlrFrete, "
     vSQL = vSQL & "   StMovItemVda.VlrSeguro   as VlrSeguro, "
     vSQL = vSQL & "   StMovItemVda.VlrOutro    as VlrOutro, "
@@ -473,6 +474,7 @@ Partial Public Class frmMatCadNotaVenda
     vSQL = vSQL & "   StMovNotaCST.CodCFOP     as CodCfoCST, "
     vSQL = vSQL & "   stMovNotaVda.CfoOpr      as CodCfoNFE, "
     vSQL = vSQL & "   StMovItemVda.Qtde        as Qtde, "
+    vSQL = vSQL & "   StMovItemVda.FlaServ, "
     vSQL = vSQL & "   StMovItemVda.VlrFrete    as VlrFrete, "
     vSQL = vSQL & "   StMovItemVda.VlrSeguro   as VlrSeguro, "
     vSQL = vSQL & "   StMovItemVda.VlrOutro    as VlrOutro, "
@@ -626,6 +628,7 @@ Partial Public Class frmMatCadNotaVenda
         End If
 
         sprItens(4, lRow).Value = vCodCfo
+        mNotaItem(lRow).FlaServ = gFunMostra(wTabNota, "FlaServ", 0)
 
         If mNotaItem(lRow).FlaServ = 0 Then
           sprItens.Rows(lRow).DefaultCellStyle.ForeColor = Color.Black
