@@ -563,4 +563,79 @@ Public Class tstNotaVenda
         Assert.Equal("6|3", CDec(mBase.gFunLeValor(lcSQL & "'000001'")).ToString("0.##") & "|" & CDec(mBase.gFunLeValor(lcSQL & "'000002'")).ToString("0.##"))
     End Sub
 
+    ''' <summary>
+    ''' A complementary invoice of one with a service (code 9999S): the service row stays a service
+    ''' (navy, no ICMS columns) and is stored so; an adjustment invoice shows it so too.
+    ''' </summary>
+    <Fact>
+    Public Sub NotaComplementar_ItemDeServico_FicaServico()
+        Dim f As frmMatCadNotaVenda = mFunAbreTela()
+        mBase.gSubExecuta(Sub()
+                              f.cmdAdiciona.PerformClick()
+                              mSubDigita(f.txtCodCli, "11444777000161")
+                              mSubItem(f, "000001", 1, 100, 0)
+                              mSubItem(f, "9999S", 1, 200, 0)
+                              f.cmdOk.PerformClick()
+                          End Sub)
+        Assert.Empty(mBase.mMensagens)
+        Dim lcNota As String = Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = (SELECT MAX(SeqReg) FROM stMovNotaVda)"))
+
+        mBase.gSubExecuta(Sub()
+                              f.cmdAdiciona.PerformClick()
+                              f.cboTipoEmissao.SelectedIndex = 1
+                              f.cboTipoEmissao.GetType.GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.cboTipoEmissao, {EventArgs.Empty})
+                              mSubDigita(f.txtCodPedCli, lcNota)
+                              Assert.Equal("Navy", f.sprItens.Rows(1).DefaultCellStyle.ForeColor.Name)
+                              mSubDigita(f.txtVlrICMS, 7D)
+                              f.cmdOk.PerformClick()
+                          End Sub)
+        Dim lcSQL As String = "SELECT CAST(COALESCE(I.FlaServ, 0) AS int) FROM stMovItemVda I JOIN stMovNotaVda N ON N.SeqEmp = I.SeqEmp AND N.CodLoj = I.CodLoj AND N.CodMov = I.CodMov " &
+                              "WHERE N.SeqReg = (SELECT MAX(SeqReg) FROM stMovNotaVda) AND I.CodMat = "
+        Assert.Equal("0|1", mBase.gFunLeValor(lcSQL & "'000001'") & "|" & mBase.gFunLeValor(lcSQL & "'9999'"))
+
+        ' The same for an adjustment invoice (Tipo de emissão Ajuste), on the screen opened again.
+        f = mFunAbreTela()
+        mBase.gSubExecuta(Sub()
+                              f.cmdAdiciona.PerformClick()
+                              f.cboTipoEmissao.SelectedIndex = 2
+                              f.cboTipoEmissao.GetType.GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.cboTipoEmissao, {EventArgs.Empty})
+                              mSubDigita(f.txtCodPedCli, lcNota)
+                              Assert.Equal("Navy", f.sprItens.Rows(1).DefaultCellStyle.ForeColor.Name)
+                              f.cmdCancela.PerformClick()
+                          End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A service operation of a company with ISS at 5 percent (several companies, numbers typed):
+    ''' 100.00 in goods, 100.00 in services and a 20.00 discount, saved without a number, shown
+    ''' again and saved. The services carry half of the discount, so the ISS is 5 percent of 90.00.
+    ''' </summary>
+    <Fact>
+    Public Sub Servico_ComDesconto_ISSSobreSuaParteDoDesconto()
+        Dim f As frmMatCadNotaVenda = mFunAbreTela()
+        Dim lcUltNot As String = mBase.gFunLeValor("SELECT CodUltNot FROM SysEmpresa")
+        mBase.gSubGrava("UPDATE SysEmpresa SET AliISS = 5 UPDATE SysNatOperacao SET FlaServ = 1 WHERE CodCfo = '510201' " &
+                        "UPDATE SysParametro SET Valor = '1' WHERE Parametro = 'gParMulEmpresaNFe' UPDATE SysParametro SET Valor = '0' WHERE Parametro = 'gParGeraNF'")
+        Try
+            f = mFunAbreTela()
+            mBase.gSubExecuta(Sub()
+                                  f.cmdAdiciona.PerformClick()
+                                  mSubDigita(f.txtCodCli, "11444777000161")
+                                  mSubItem(f, "000001", 1, 100, 0)
+                                  mSubItem(f, "9999S", 1, 100, 0)
+                                  mSubDigita(f.txtVlrDesc, 20D)
+                                  f.cmdOk.PerformClick()
+                                  f.cmdAltera.PerformClick()
+                                  f.cmdCancela.PerformClick()
+                                  f.cmdAltera.PerformClick()
+                                  f.cmdOk.PerformClick()
+                              End Sub)
+            Assert.Empty(mBase.mMensagens)
+            Assert.Equal(4.5D, CDec(mBase.gFunLeValor("SELECT VlrISS FROM stMovNotaVda WHERE SeqReg = (SELECT MAX(SeqReg) FROM stMovNotaVda)")))
+        Finally
+            mBase.gSubGrava("UPDATE SysEmpresa SET AliISS = NULL, CodUltNot = @p0 UPDATE SysNatOperacao SET FlaServ = 0 WHERE CodCfo = '510201' " &
+                            "UPDATE SysParametro SET Valor = '0' WHERE Parametro = 'gParMulEmpresaNFe' UPDATE SysParametro SET Valor = '1' WHERE Parametro = 'gParGeraNF'", lcUltNot)
+        End Try
+    End Sub
+
 End Class
