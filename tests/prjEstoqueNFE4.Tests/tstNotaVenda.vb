@@ -230,10 +230,7 @@ Public Class tstNotaVenda
         Dim lcNota As String = Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = " & lnSeq))
 
         mBase.gSubExecuta(Sub()
-                              f.cmdAdiciona.PerformClick()
-                              f.cboTipoEmissao.SelectedIndex = 1
-                              f.cboTipoEmissao.GetType.GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.cboTipoEmissao, {EventArgs.Empty})
-                              mSubDigita(f.txtCodPedCli, lcNota)
+                              mSubAdicionaReferida(f, 1, lcNota)
                               mSubDigita(f.txtVlrICMS, 7D)
                               f.cmdOk.PerformClick()
                           End Sub)
@@ -402,6 +399,14 @@ Public Class tstNotaVenda
         GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.sprItens, {New DataGridViewCellEventArgs(vCol, vRow)})
     End Sub
 
+    ''' <summary>Adiciona, the emission type vTipo chosen (1 complementar, 2 ajuste) and the invoice vNota referred to.</summary>
+    Private Sub mSubAdicionaReferida(ByVal f As frmMatCadNotaVenda, ByVal vTipo As Integer, ByVal vNota As String)
+        f.cmdAdiciona.PerformClick()
+        f.cboTipoEmissao.SelectedIndex = vTipo
+        f.cboTipoEmissao.GetType.GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.cboTipoEmissao, {EventArgs.Empty})
+        mSubDigita(f.txtCodPedCli, vNota)
+    End Sub
+
     Private Sub mSubEvento(ByVal vCtl As Control, ByVal vMetodo As String, ByVal vArgs As EventArgs)
         GetType(Control).GetMethod(vMetodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(vCtl, {vArgs})
     End Sub
@@ -550,10 +555,7 @@ Public Class tstNotaVenda
         Dim lcNota As String = Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = (SELECT MAX(SeqReg) FROM stMovNotaVda)"))
 
         mBase.gSubExecuta(Sub()
-                              f.cmdAdiciona.PerformClick()
-                              f.cboTipoEmissao.SelectedIndex = 1
-                              f.cboTipoEmissao.GetType.GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.cboTipoEmissao, {EventArgs.Empty})
-                              mSubDigita(f.txtCodPedCli, lcNota)
+                              mSubAdicionaReferida(f, 1, lcNota)
                               mSubDigita(f.txtVlrIPI, 9D)
                               f.cmdOk.PerformClick()
                           End Sub)
@@ -581,10 +583,7 @@ Public Class tstNotaVenda
         Dim lcNota As String = Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = (SELECT MAX(SeqReg) FROM stMovNotaVda)"))
 
         mBase.gSubExecuta(Sub()
-                              f.cmdAdiciona.PerformClick()
-                              f.cboTipoEmissao.SelectedIndex = 1
-                              f.cboTipoEmissao.GetType.GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.cboTipoEmissao, {EventArgs.Empty})
-                              mSubDigita(f.txtCodPedCli, lcNota)
+                              mSubAdicionaReferida(f, 1, lcNota)
                               Assert.Equal("Navy", f.sprItens.Rows(1).DefaultCellStyle.ForeColor.Name)
                               mSubDigita(f.txtVlrICMS, 7D)
                               f.cmdOk.PerformClick()
@@ -596,10 +595,7 @@ Public Class tstNotaVenda
         ' The same for an adjustment invoice (Tipo de emissão Ajuste), on the screen opened again.
         f = mFunAbreTela()
         mBase.gSubExecuta(Sub()
-                              f.cmdAdiciona.PerformClick()
-                              f.cboTipoEmissao.SelectedIndex = 2
-                              f.cboTipoEmissao.GetType.GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.cboTipoEmissao, {EventArgs.Empty})
-                              mSubDigita(f.txtCodPedCli, lcNota)
+                              mSubAdicionaReferida(f, 2, lcNota)
                               Assert.Equal("Navy", f.sprItens.Rows(1).DefaultCellStyle.ForeColor.Name)
                               f.cmdCancela.PerformClick()
                           End Sub)
