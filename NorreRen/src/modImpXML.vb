@@ -147,7 +147,7 @@ Module modImpXML
 
             lNode = gFunRetXML(lNode, "ide")
 
-            vDtaEmissao = gFunRetText(lNode, "dhEmi")
+            vDtaEmissao = gFunRetText(lNode, IIf(vVersaoXML >= "3.10", "dhEmi", "dEmi"))
 
             vSQL = ""
             lPar.Clear()
