@@ -228,6 +228,45 @@ Public Class tstRelatorio
     End Sub
 
     ''' <summary>
+    ''' An NF-e of layout 2.00 (dEmi) with a bill (fat and a dup without dVenc) imported as the
+    ''' import screen does it (mSubImportaNFeVenda, NorreRen's connection globals set as
+    ''' mSubImportaNFe sets them): True, the note's DtaEnt and each bill row dated on the emission.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportaNFe_Layout200ComFatura_GravaCobrancaNaDataDeEmissao()
+        Dim lcArquivo As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-200-procNFe.xml")
+        Dim lcChave As String = mFunChave("11222333000181", "000000325")
+        IO.File.WriteAllText(lcArquivo, mFunNFe("11222333000181", lcChave).Replace("versao=""4.00""", "versao=""2.00""").Replace("<nNF>321</nNF>", "<nNF>325</nNF>") _
+            .Replace("<dhEmi>2024-03-10T10:00:00-03:00</dhEmi><dhSaiEnt>2024-03-10T10:00:00-03:00</dhSaiEnt>", "<dEmi>2024-03-10</dEmi><dSaiEnt>2024-03-10</dSaiEnt>") _
+            .Replace("<pag><detPag><tPag>01</tPag><vPag>250.00</vPag></detPag></pag>", "<cobr><fat><nFat>325</nFat><vOrig>250.00</vOrig><vLiq>250.00</vLiq></fat><dup><nDup>325/1</nDup><vDup>250.00</vDup></dup></cobr>"))
+        mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', EndUFE = 'SP'")
+
+        Try
+            Dim lcArgs As Object() = {lcArquivo, ""}
+            Assert.True(mBase.gFunExecuta(Function()
+                                              NorreRen.modDB.gsUserId = "sa" : NorreRen.modDB.gServerName = "127.0.0.1," & mBase.mPorta
+                                              NorreRen.modDB.gsSenhaUsuario = mBase.mSenhaSa : NorreRen.modDB.gDtabaseName = mBase.mDatabase
+                                              NorreRen.modDB.gSubAbreDatabase()
+                                              Return CBool(GetType(NorreRen.modEnvia).Assembly.GetType("NorreRen.modImpXML").GetMethod("mSubImportaNFeVenda").Invoke(Nothing, lcArgs))
+                                          End Function), CStr(lcArgs(1)))
+            Assert.Equal("20240310", mBase.gFunLeValor("SELECT CONVERT(varchar, DtaEnt, 112) FROM StMovNotaVda WHERE ChaveAcesso = '" & lcChave & "'"))
+            For Each lcEsperado As String In {"0|325|20240310|250.00", "1|325/1|20240310|250.00"}
+                Assert.Equal(lcEsperado, mBase.gFunLeValor("SELECT CONVERT(varchar, C.CodSeq) + '|' + C.SeuNum + '|' + CONVERT(varchar, C.Data, 112) + '|' + CONVERT(varchar, C.Valor) FROM FinOprRecCobr C JOIN StMovNotaVda N ON C.CodRec = 'NF' + RIGHT('0000000' + CONVERT(varchar, N.SeqReg), 8) WHERE N.ChaveAcesso = '" & lcChave & "' AND C.CodSeq = " & lcEsperado.Split("|"c)(0)))
+            Next
+        Finally
+            IO.File.Delete(lcArquivo)
+            ' The class's other tests read every invoice: the imported one and its bill go (the bill a row at a time, as its trigger wants).
+            For Each lnSeq As Integer In {0, 1}
+                mBase.gSubGrava("DELETE FROM FinOprRecCobr WHERE CodSeq = @p1 AND CodRec IN (SELECT 'NF' + RIGHT('0000000' + CONVERT(varchar, SeqReg), 8) FROM stMovNotaVda WHERE ChaveAcesso = @p0)", lcChave, lnSeq)
+            Next
+            mBase.gSubGrava("DELETE FROM stMovItemVda WHERE EXISTS (SELECT * FROM stMovNotaVda N WHERE N.SeqEmp = stMovItemVda.SeqEmp AND N.CodLoj = stMovItemVda.CodLoj AND N.CodMov = stMovItemVda.CodMov AND N.ChaveAcesso = @p0) " &
+                            "DELETE FROM StMovNotaVdaNFe WHERE SeqReg IN (SELECT SeqReg FROM stMovNotaVda WHERE ChaveAcesso = @p0) " &
+                            "DELETE FROM stMovNotaVda WHERE ChaveAcesso = @p0", lcChave)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The import screen opened with a folder holding a 3.10 NF-e (the 3.10 schema the screen names:
     ''' the plain 4.00 one) for a customer whose name has an apostrophe, with a delivery place, an
     ''' afternoon authorisation, a carrier and two items, the first with IPI, MVA, discount and
