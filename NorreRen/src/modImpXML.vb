@@ -2443,7 +2443,7 @@ Module modImpXML
             lNode = gFunRetXML(lNode, "detEvento")
 
             vDescEvento = gFunRetText(lNode, "descEvento")        'Detalhamento do Evento
-            vXCorrecao = gFunRetText(lNode, "xJust")       'Justificativa do Evento
+            vXCorrecao = gFunRetText(lNode, IIf(UCase(vDescEvento) = UCase("Cancelamento"), "xJust", "xCorrecao"))       'Justificativa do Cancelamento ou texto da Carta de Correção
 
 
             lNode = lXML.GetElementsByTagName("procEventoNFe").Item(0)
@@ -2506,7 +2506,11 @@ Module modImpXML
                 vQuery &= "        '" & Format(DateTime.Parse(vDhRegEvento), "yyyyMMdd HH:mm") & "', "
                 vQuery &= "        1)"
 
-                gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar)
+                If Not gFunExeSQL(vConex, vQuery, True, vMSGErro, lPar) Then
+                    vMSGErro = "Importa XML (StMovNotaVdaEvento) " & vMSGErro
+                    vConex.Close()
+                    Return False
+                End If
 
                 Dim vSeqRegEvento As Integer = 0
 
