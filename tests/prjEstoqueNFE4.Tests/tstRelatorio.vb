@@ -185,6 +185,43 @@ Public Class tstRelatorio
     End Sub
 
     ''' <summary>
+    ''' The sale event import (mSubEventoNFeVenda, the library pointed at the database as
+    ''' mSubImportaNFe's screen does it) for a saved note: its CC-e (procEventoNFe, nSeqEvento 1) is
+    ''' stored with the correction's text; its cancellation, also nSeqEvento 1, which the table's key
+    ''' refuses, is reported as failed.
+    ''' </summary>
+    <Fact>
+    Public Sub EventoNFeVenda_CartaDeCorrecaoECancelamento_GravaOTextoEAvisaARecusa()
+        Dim lcArq As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-procEventoNFe.xml")
+        Dim lcChave As String = mFunChave("11222333000181", "000000325")
+        Dim lcMetodo As Reflection.MethodInfo = GetType(NorreRen.modEnvia).Assembly.GetType("NorreRen.modImpXML").GetMethod("mSubEventoNFeVenda")
+        Dim lcEvento As Func(Of String, String, String, Object()) = Function(vTp, vDesc, vDet)
+                                                                         IO.File.WriteAllText(lcArq, "<procEventoNFe versao=""1.00"" xmlns=""http://www.portalfiscal.inf.br/nfe""><evento versao=""1.00""><infEvento Id=""ID" & vTp & lcChave & "01""><cOrgao>35</cOrgao><tpAmb>1</tpAmb><CNPJ>11222333000181</CNPJ>" &
+                                                                             "<chNFe>" & lcChave & "</chNFe><dhEvento>2024-03-11T09:00:00-03:00</dhEvento><tpEvento>" & vTp & "</tpEvento><nSeqEvento>1</nSeqEvento><verEvento>1.00</verEvento><detEvento versao=""1.00""><descEvento>" & vDesc & "</descEvento>" & vDet & "</detEvento></infEvento></evento>" &
+                                                                             "<retEvento versao=""1.00""><infEvento><tpAmb>1</tpAmb><verAplic>SP_EVENTOS_PL_100</verAplic><cOrgao>35</cOrgao><cStat>135</cStat><xMotivo>Evento registrado e vinculado a NF-e</xMotivo><chNFe>" & lcChave & "</chNFe>" &
+                                                                             "<tpEvento>" & vTp & "</tpEvento><nSeqEvento>1</nSeqEvento><dhRegEvento>2024-03-11T09:00:05-03:00</dhRegEvento><nProt>135240000000002</nProt></infEvento></retEvento></procEventoNFe>")
+                                                                         Dim lcArgs() As Object = {lcArq, ""}
+                                                                         Return {mBase.gFunExecuta(Function() lcMetodo.Invoke(Nothing, lcArgs)), lcArgs(1)}
+                                                                     End Function
+        mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubGrava("INSERT INTO stMovNotaVda (SeqEmp, CodLoj, CodMov, CodNot, DtaEnt, ChaveAcesso) VALUES (1, 1, 9325, '000325', getdate(), @p0)", lcChave)
+        NorreRen.modDB.gServerName = "127.0.0.1," & mBase.mPorta : NorreRen.modDB.gDtabaseName = mBase.mDatabase
+        NorreRen.modDB.gsUserId = "sa" : NorreRen.modDB.gsSenhaUsuario = mBase.mSenhaSa
+        mBase.gSubExecuta(Sub() NorreRen.modDB.gSubAbreDatabase())
+
+        Dim lcRet() As Object = lcEvento("110110", "Carta de Correcao", "<xCorrecao>Peso bruto 12 kg</xCorrecao><xCondUso>A Carta de Correcao e disciplinada pelo Art. 7o do Convenio S/N</xCondUso>")
+        Assert.True(CBool(lcRet(0)), CStr(lcRet(1)))
+        Assert.Equal("Peso bruto 12 kg", mBase.gFunLeValor("SELECT E.xCorrecao FROM StMovNotaVdaEvento E JOIN stMovNotaVda N ON N.SeqReg = E.SeqRegNFe WHERE N.ChaveAcesso = '" & lcChave & "' AND E.tpEvento = '110110'"))
+        lcRet = lcEvento("110111", "Cancelamento", "<nProt>135240000000001</nProt><xJust>Pedido cancelado pelo cliente</xJust>")
+        Assert.False(CBool(lcRet(0)))
+        Assert.StartsWith("Importa XML (StMovNotaVdaEvento) ", CStr(lcRet(1)))
+        IO.File.Delete(lcArq)
+        ' The class's other tests read every invoice: the note and its event go.
+        mBase.gSubGrava("DELETE FROM StMovNotaVdaEvento WHERE SeqRegNFe IN (SELECT SeqReg FROM stMovNotaVda WHERE ChaveAcesso = @p0) " &
+                        "DELETE FROM stMovNotaVda WHERE ChaveAcesso = @p0", lcChave)
+    End Sub
+
+    ''' <summary>
     ''' The import screen as a caller opens it with a folder (mSubImportaNFe), two NF-e imported in
     ''' one go: no error box, and the one of 123.456,78 is listed and stored to the cent, the
     ''' product total as well as the invoice total.
