@@ -264,7 +264,7 @@ Module modImpXML
 
             lNode = gFunRetXML(lNode, "transporta")
             If Not lNode Is Nothing Then
-                vSQL &= "FreCGCCPF = " & mFunPar(lPar, gFunRetText(lNode, "CNPJ")) & " ;" & vbNullChar
+                vSQL &= "FreCGCCPF = " & mFunPar(lPar, gFunRetText(lNode, "CNPJ") & gFunRetText(lNode, "CPF")) & " ;" & vbNullChar
                 vSQL &= "FreNom = " & mFunPar(lPar, Mid(gFunRetText(lNode, "xNome"), 1, 50)) & " ;" & vbNullChar
                 vSQL &= "FreIE = " & mFunPar(lPar, gFunRetText(lNode, "IE")) & " ;" & vbNullChar
                 vSQL &= "FreRazSoc = " & mFunPar(lPar, gFunRetText(lNode, "xNome")) & " ;" & vbNullChar
@@ -443,10 +443,10 @@ Module modImpXML
                 Dim vOrigem As String = ""
 
                 Dim vTotProduto As Double = 0
-                Dim vBaseSubCpa As Single = 0
-                Dim vIcmsSubCpa As Single = 0
+                Dim vBaseSubCpa As Double = 0
+                Dim vIcmsSubCpa As Double = 0
                 Dim vAliICMSSN As Single = 0
-                Dim vICMSSN As Single = 0
+                Dim vICMSSN As Double = 0
                 Dim vPerIPI As Single = 0
 
                 Dim vFlaNotaComplementar As Boolean = True
@@ -740,13 +740,13 @@ Module modImpXML
 
 
                         If gFunRetText(lNode, "CST") = "60" Then
-                            If gFunRetText(lNode, "vBCST") <> "" Then
-                                vSQL &= "VlrBaseSubCpa = " & Str(Val(gFunRetText(lNode, "vBCST"))) & " ;" & vbNullChar
-                                vBaseSubCpa += Val(gFunRetText(lNode, "vBCST"))
+                            If gFunRetText(lNode, "vBCSTRet") <> "" Then
+                                vSQL &= "VlrBaseSubCpa = " & Str(Val(gFunRetText(lNode, "vBCSTRet"))) & " ;" & vbNullChar
+                                vBaseSubCpa += Val(gFunRetText(lNode, "vBCSTRet"))
                             End If
-                            If gFunRetText(lNode, "vICMSST") <> "" Then
-                                vSQL &= "vlrICMSSubCpa = " & Str(Val(gFunRetText(lNode, "vICMSST"))) & " ;" & vbNullChar
-                                vIcmsSubCpa += Val(gFunRetText(lNode, "vICMSST"))
+                            If gFunRetText(lNode, "vICMSSTRet") <> "" Then
+                                vSQL &= "vlrICMSSubCpa = " & Str(Val(gFunRetText(lNode, "vICMSSTRet"))) & " ;" & vbNullChar
+                                vIcmsSubCpa += Val(gFunRetText(lNode, "vICMSSTRet"))
                             End If
                         Else
                             If gFunRetText(lNode, "vBCST") <> "" Then
@@ -773,7 +773,7 @@ Module modImpXML
 
                         If gFunRetText(lNode, "pCredSN") <> "" Then
                             vSQL &= "AliICMSCreSN = " & Str(Val(gFunRetText(lNode, "pCredSN"))) & " ;" & vbNullChar
-                            vAliICMSSN = gFunRetText(lNode, "pCredSN")
+                            vAliICMSSN = Val(gFunRetText(lNode, "pCredSN"))
                         End If
                         If gFunRetText(lNode, "vCredICMSSN") <> "" Then
                             vSQL &= "VlrIcmsCreSN = " & Str(Val(gFunRetText(lNode, "vCredICMSSN"))) & " ;" & vbNullChar
