@@ -362,6 +362,57 @@ Public Class tstRelatorio
     End Sub
 
     ''' <summary>
+    ''' The import screen opened with a folder on a pt-BR machine, a 4.00 NF-e with a Simples
+    ''' Nacional item (CSOSN 101, credit 2,56%), a CST 60 item with the ST retained before (base
+    ''' 123.456,78) and a carrier who is a person (CPF): the note's credit rate, its retained ST
+    ''' base and value to the cent, the item's retained base and the carrier's CPF stored.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportaNFe_MaquinaPtBRCreditoSNSTRetidoETransportadorCPF_GravaComoNoArquivo()
+        Dim lcPasta As String = IO.Path.Combine(IO.Path.GetTempPath(), mBase.mDatabase & "-xmlret")
+        Dim lcChave As String = mFunChave("11222333000181", "000000325")
+        Dim lcItem2 As String = "<det nItem=""2""><prod><cProd>P11</cProd><cEAN>SEM GTIN</cEAN><xProd>Parafuso zincado</xProd><NCM>73181500</NCM><CFOP>5405</CFOP><uCom>UN</uCom><qCom>10.0000</qCom><vUnCom>1.00</vUnCom><vProd>10.00</vProd><cEANTrib>SEM GTIN</cEANTrib><uTrib>UN</uTrib><qTrib>10.0000</qTrib><vUnTrib>1.00</vUnTrib><indTot>1</indTot></prod>" &
+            "<imposto><ICMS><ICMS60><orig>0</orig><CST>60</CST><vBCSTRet>123456.78</vBCSTRet><pST>18.00</pST><vICMSSTRet>22222.22</vICMSSTRet></ICMS60></ICMS></imposto></det>"
+        IO.Directory.CreateDirectory(lcPasta)
+        IO.File.WriteAllText(IO.Path.Combine(lcPasta, lcChave & "-procNFe.xml"), mFunNFe("11222333000181", lcChave).Replace("<nNF>321</nNF>", "<nNF>325</nNF>") _
+            .Replace("<ICMS00><orig>0</orig><CST>00</CST><modBC>3</modBC><vBC>250.00</vBC><pICMS>18.00</pICMS><vICMS>45.00</vICMS></ICMS00>", "<ICMSSN101><orig>0</orig><CSOSN>101</CSOSN><pCredSN>2.5600</pCredSN><vCredICMSSN>6.40</vCredICMSSN></ICMSSN101>") _
+            .Replace("</ICMS></imposto></det>", "</ICMS></imposto></det>" & lcItem2) _
+            .Replace("<modFrete>9</modFrete>", "<modFrete>9</modFrete><transporta><CPF>12345678909</CPF><xNome>Joao Carreteiro</xNome><xEnder>Rua A 1</xEnder><xMun>Campinas</xMun><UF>SP</UF></transporta>"))
+        mBase.gFunAbreJanelaPrincipal("sa", mBase.mSenhaSa)
+        mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', EndUFE = 'SP'")
+        mBase.mMensagens.Clear()
+
+        Dim lcTela As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() Call New NorreRen.modEnvia().mSubImportaNFe("127.0.0.1," & mBase.mPorta, mBase.mDatabase, "sa", mBase.mSenhaSa, lcPasta)))
+        Dim lcForm As NorreRen.frmImportaXML = Nothing
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcForm = Application.OpenForms.OfType(Of NorreRen.frmImportaXML).FirstOrDefault(Function(f) f.Visible)
+                                         Return lcForm IsNot Nothing
+                                     End Function))
+        ' Importa para base as on the business's machines: pt-BR on the program's thread.
+        mBase.gSubExecuta(Sub()
+                              Dim lcCultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                              Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
+                              Try
+                                  mBase.mMensagens.Clear()
+                                  mFunCtl(Of Button)(lcForm, "cmdImpBase").PerformClick()
+                              Finally
+                                  Threading.Thread.CurrentThread.CurrentCulture = lcCultura
+                              End Try
+                          End Sub)
+        Assert.Equal({"Importação efetuada com sucesso"}, mBase.mMensagens)
+        Assert.Equal("2.56|123456.78|22222.22|12345678909", mBase.gFunLeValor("SELECT CONVERT(varchar, CONVERT(decimal(12,2), AliICMSCreSN)) + '|' + CONVERT(varchar, VlrBaseSubCpa) + '|' + CONVERT(varchar, VlrIcmsSubCpa) + '|' + FreCGCCPF FROM StMovNotaVda WHERE ChaveAcesso = '" & lcChave & "'"))
+        Assert.Equal("123456.78", mBase.gFunLeValor("SELECT CONVERT(varchar, I.VlrBaseSubCpa) FROM StMovItemVda I JOIN StMovNotaVda N ON N.SeqEmp = I.SeqEmp AND N.CodLoj = I.CodLoj AND N.CodMov = I.CodMov WHERE N.ChaveAcesso = '" & lcChave & "' AND I.Descricao = 'Parafuso zincado'"))
+        mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "Button1").PerformClick())
+        Assert.True(lcTela.Wait(10000))
+        mBase.gSubExecuta(Sub() lcForm.Dispose())
+        IO.Directory.Delete(lcPasta, True)
+        ' The class's other tests read every invoice: the imported one goes.
+        mBase.gSubGrava("DELETE FROM stMovItemVda WHERE EXISTS (SELECT * FROM stMovNotaVda N WHERE N.SeqEmp = stMovItemVda.SeqEmp AND N.CodLoj = stMovItemVda.CodLoj AND N.CodMov = stMovItemVda.CodMov AND N.ChaveAcesso = @p0) " &
+                        "DELETE FROM StMovNotaVdaNFe WHERE SeqReg IN (SELECT SeqReg FROM stMovNotaVda WHERE ChaveAcesso = @p0) " &
+                        "DELETE FROM stMovNotaVda WHERE ChaveAcesso = @p0", lcChave)
+    End Sub
+
+    ''' <summary>
     ''' Gera arquivo Contador behind the menu's licence check (the screen the menu opens), a period
     ''' and a ZIP name: mSubGeraLoteNFe asks the licence service, which refuses; no ZIP, the
     ''' screen stays.
