@@ -936,7 +936,7 @@ Module modImpXML
         Dim vResNumNFFiscal As String
 
         vResChaveNFE = gFunRetText(lNode, "chNFe")
-        vResCNPJEmissor = gFunRetText(lNode, "CNPJ")
+        vResCNPJEmissor = gFunRetText(lNode, "CNPJ") & gFunRetText(lNode, "CPF")
         vResNomeEmissor = gFunRetText(lNode, "xNome")
         vResIEEmissor = gFunRetText(lNode, "IE")
         vResDhEmi = gFunRetText(lNode, "dhEmi")
@@ -980,7 +980,7 @@ Module modImpXML
         vSQLComando &= "CodNot = '" & Trim(Val(vResNumNFFiscal)) & "' ;" & vbNullChar
         vSQLComando &= "CodCgcCpf = " & mFunPar(lPar, vResCNPJEmissor) & " ;" & vbNullChar
         vSQLComando &= "CodInscEst = " & mFunPar(lPar, vResIEEmissor) & " ;" & vbNullChar
-        vSQLComando &= "NomFor = " & mFunPar(lPar, Mid(vResNomeEmissor, 1, 60)) & " ;" & vbNullChar
+        vSQLComando &= "NomFor = " & mFunPar(lPar, Mid(vResNomeEmissor, 1, 30)) & " ;" & vbNullChar
         vSQLComando &= "RazSoc = " & mFunPar(lPar, Mid(vResNomeEmissor, 1, 80)) & " ;" & vbNullChar
         vSQLComando &= "VlrTotal = " & Str(vResValorNFE) & " ;" & vbNullChar
         vSQLComando &= "VlrProduto = " & Str(vResValorNFE) & " ;" & vbNullChar
@@ -1527,7 +1527,7 @@ Module modImpXML
         Dim vEmiCodPais As String
 
         vRecCNPJ = gFunRetText(vNodedest, "CNPJ")
-        vEmiCNPJ = gFunRetText(vNodeemit, "CNPJ")
+        vEmiCNPJ = gFunRetText(vNodeemit, "CNPJ") & gFunRetText(vNodeemit, "CPF")
         vEmiFantasia = gFunRetText(vNodeemit, "xFant")
         vEmiNome = gFunRetText(vNodeemit, "xNome")
         vEmiEnd = gFunRetText(vNodeenderEmit, "xLgr")
@@ -1656,7 +1656,7 @@ Module modImpXML
             vSQL &= "NomFor    = '" & gFunTrataAspa(Mid(vEmiFantasia, 1, 60)) & "';" & vbNullChar
             vSQL &= "RazSoc    = '" & gFunTrataAspa(Mid(vEmiNome, 1, 80)) & "';" & vbNullChar
             vSQL &= "CodInscEst = " & mFunPar(lPar, vEmiIE) & ";" & vbNullChar
-            vSQL &= "ENDNOM = '" & gFunTrataAspa(vEndTmp) & "';" & vbNullChar
+            vSQL &= "ENDNOM = '" & gFunTrataAspa(Mid(vEndTmp, 1, 60)) & "';" & vbNullChar
             vSQL &= "ENDBAI = '" & gFunTrataAspa(vEmiBairr) & "';" & vbNullChar
             vSQL &= "ENDCID = '" & gFunTrataAspa(vEmiMunic) & "';" & vbNullChar
             vSQL &= "ENDUF  = " & mFunPar(lPar, vEmiUF) & ";" & vbNullChar
@@ -1775,14 +1775,14 @@ Module modImpXML
             vSQL &= "SeqFor     = " & Str(vCodFornec) & " ;" & vbNullChar
             vSQL &= "CodCgcCpf  = " & mFunPar(lPar, vEmiCNPJ) & " ;" & vbNullChar
             If Trim(vEmiFantasia) = "" Then
-                vSQL &= "NomFor     = '" & gFunTrataAspa(Mid(vEmiNome, 1, 60)) & "' ;" & vbNullChar
+                vSQL &= "NomFor     = '" & gFunTrataAspa(Mid(vEmiNome, 1, 30)) & "' ;" & vbNullChar
             Else
-                vSQL &= "NomFor     = '" & gFunTrataAspa(Mid(vEmiFantasia, 1, 60)) & "' ;" & vbNullChar
+                vSQL &= "NomFor     = '" & gFunTrataAspa(Mid(vEmiFantasia, 1, 30)) & "' ;" & vbNullChar
             End If
-            vSQL &= "EndNom     = '" & gFunTrataAspa(Mid(vEndTmp, 1, 120)) & "' ;" & vbNullChar
+            vSQL &= "EndNom     = '" & gFunTrataAspa(Mid(vEndTmp, 1, 40)) & "' ;" & vbNullChar
             vSQL &= "RazSoc     = '" & gFunTrataAspa(Mid(vEmiNome, 1, 80)) & "' ;" & vbNullChar
-            vSQL &= "EndBai     = '" & gFunTrataAspa(Mid(vEmiBairr, 1, 80)) & "' ;" & vbNullChar
-            vSQL &= "EndCid     = '" & gFunTrataAspa(Mid(vEmiMunic, 1, 80)) & "' ;" & vbNullChar
+            vSQL &= "EndBai     = '" & gFunTrataAspa(Mid(vEmiBairr, 1, 30)) & "' ;" & vbNullChar
+            vSQL &= "EndCid     = '" & gFunTrataAspa(Mid(vEmiMunic, 1, 30)) & "' ;" & vbNullChar
             vSQL &= "EndUF      = '" & gFunTrataAspa(Mid(vEmiUF, 1, 2)) & "' ;" & vbNullChar
             vSQL &= "EndCEP     = '" & gFunTrataAspa(Mid(vEmiCEP, 1, 8)) & "' ;" & vbNullChar
             vSQL &= "NumTel     = '" & gFunTrataAspa(Mid(vEmiFone, 1, 50)) & "' ;" & vbNullChar
@@ -1906,7 +1906,7 @@ Module modImpXML
 
                         vEnqIPI = gFunRetText(vNodeTmp, "cEnq")
 
-                        vNodeTmp = vNodeTmp.ChildNodes(1)
+                        vNodeTmp = vNodeTmp.LastChild
 
                         vCSTIPI = gFunRetText(vNodeTmp, "CST")
                         vAliIPI = Val(gFunRetText(vNodeTmp, "pIPI"))
