@@ -304,6 +304,46 @@ Public Class tstNorreRen
     End Sub
 
     ''' <summary>
+    ''' DF-e distribution of a whole note (put at the stand-in) from a rural producer under a CPF, with a fantasy name
+    ''' over 30 characters, an address over 60 and an item whose IPI carries a seal (cSelo, qSelo before cEnq), with
+    ''' suppliers imported: the note with its item, the new supplier under the CPF and the item's IPI CST and rate.
+    ''' </summary>
+    <Fact>
+    Public Sub DistribuicaoDFe_NotaDeProdutorCPF_NomeEnderecoLongosEIPIComSelo()
+        mBase.gSubGrava("IF NOT EXISTS (SELECT * FROM SysEmpresa WHERE DocCGC = '66777888000130') INSERT INTO SysEmpresa (CodEmp, SeqGrp, NomEmp, RazSoc, DocCGC, EndUFE) VALUES ('0003', 1, 'Loja Compras', 'Loja Compras Ltda', '66777888000130', 'SP') " &
+                        "DELETE SysParametro WHERE Parametro = 'gParNFeCpaImpForn' INSERT INTO SysParametro (Parametro, Valor, Descricao) VALUES ('gParNFeCpaImpForn', '1', '')")
+        Dim lnSeqDest As Integer = CInt(mBase.gFunLeValor("SELECT SeqReg FROM SysEmpresa WHERE DocCGC = '66777888000130'"))
+        mFunRegistroNFe(lnSeqDest)
+        Dim lcMsg As String = ""
+        Dim lcChave As String = "35" & Format(Now, "yyMM") & "00012345678909" & "55001000000421" & "112345678"
+        lcChave &= New NorreRen.modEnvia().mFunDigVerMod11(lcChave)
+        Dim lcXml As String = "<nfeProc xmlns='http://www.portalfiscal.inf.br/nfe' versao='4.00'><NFe><infNFe Id='NFe" & lcChave & "' versao='4.00'>" &
+            "<ide><cUF>35</cUF><natOp>Venda de producao do estabelecimento</natOp><mod>55</mod><serie>1</serie><nNF>421</nNF><dhEmi>" & Format(Now, "yyyy-MM-ddTHH:mm:ss") & "-03:00</dhEmi><tpNF>1</tpNF></ide>" &
+            "<emit><CPF>12345678909</CPF><xNome>Jose Aparecido da Silva</xNome><xFant>Sitio Boa Esperanca do Ribeirao Claro</xFant><enderEmit><xLgr>Estrada Municipal Vicinal Joaquim Ferreira de Souza</xLgr>" &
+            "<nro>Km 12</nro><xCpl>Lote 4 Gleba Santa Maria</xCpl><xBairro>Zona Rural</xBairro><xMun>Campinas</xMun><UF>SP</UF><CEP>13100000</CEP><cPais>1058</cPais><fone>19999990000</fone></enderEmit><IE>123456789110</IE><CRT>3</CRT></emit>" &
+            "<dest><CNPJ>66777888000130</CNPJ><xNome>Loja Compras Ltda</xNome><enderDest><UF>SP</UF><cPais>1058</cPais></enderDest></dest>" &
+            "<det nItem='1'><prod><cProd>AG700</cProd><xProd>Aguardente de cana 700 ml</xProd><NCM>22084000</NCM><CFOP>5101</CFOP><uCom>CX</uCom><qCom>2.0000</qCom><vUnCom>50.00</vUnCom><vProd>100.00</vProd><uTrib>CX</uTrib><qTrib>2.0000</qTrib><vUnTrib>50.00</vUnTrib></prod>" &
+            "<imposto><ICMS><ICMS00><orig>0</orig><CST>00</CST><vBC>100.00</vBC><pICMS>18.00</pICMS><vICMS>18.00</vICMS></ICMS00></ICMS>" &
+            "<IPI><cSelo>9710-01</cSelo><qSelo>24</qSelo><cEnq>999</cEnq><IPITrib><CST>50</CST><vBC>100.00</vBC><pIPI>10.00</pIPI><vIPI>10.00</vIPI></IPITrib></IPI>" &
+            "<PIS><PISNT><CST>07</CST></PISNT></PIS><COFINS><COFINSNT><CST>07</CST></COFINSNT></COFINS></imposto></det>" &
+            "<total><ICMSTot><vBC>100.00</vBC><vICMS>18.00</vICMS><vProd>100.00</vProd><vIPI>10.00</vIPI><vNF>110.00</vNF></ICMSTot></total></infNFe></NFe>" &
+            "<protNFe versao='4.00'><infProt><chNFe>" & lcChave & "</chNFe><nProt>135000000000421</nProt><cStat>100</cStat></infProt></protNFe></nfeProc>"
+        ' The note held for the company's DF-e distribution, put in the stand-in's state (read again at its next request).
+        Dim lcEstado As String = IO.Path.Combine(Environment.GetEnvironmentVariable("SEFAZ_DATA"), "sefaz.json")
+        Dim lcDoc As String = "{""NSU"": 900000000000001, ""CNPJ"": ""66777888000130"", ""Schema"": ""procNFe_v4.00.xsd"", ""Xml"": """ & lcXml & """}"
+        IO.File.WriteAllText(lcEstado, If(IO.File.Exists(lcEstado), Text.RegularExpressions.Regex.Replace(IO.File.ReadAllText(lcEstado), """Documentos"":\s*\[(\s*\])?", Function(m) """Documentos"": [" & lcDoc & If(m.Groups(1).Success, "]", ",")), "{""Documentos"": [" & lcDoc & "]}"))
+
+        Assert.True(mBase.gFunExecuta(Function() New NorreRen.modEnvia().gFunDistribuicaoNFe(mServidor, mBase.mDatabase, "sa", mBase.mSenhaSa, "4.00", lcMsg, lnSeqDest)), lcMsg)
+        mBase.gSubGrava("UPDATE SysParametro SET Valor = '0' WHERE Parametro = 'gParNFeCpaImpForn'")
+
+        Dim lcNota As String = "FROM stMovNotaCpa N JOIN stMovItemVda I ON I.TipMov = 'COMP' AND I.SeqEmp = N.SeqEmp AND I.CodLoj = N.CodLoj AND I.CodMov = N.CodMov JOIN StFornec F ON F.SeqReg = N.SeqFor WHERE N.ChaveAcesso = '" & lcChave & "'"
+        Assert.Equal("12345678909|12345678909|Sitio Boa Esperanca do Ribeira", mBase.gFunLeValor("SELECT RTRIM(N.CodCgcCpf) + '|' + F.CodCgcCpf + '|' + RTRIM(N.NomFor) " & lcNota))
+        Assert.Equal(1, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM stMovItemVda WHERE CodRef = 'AG700'")))
+        Assert.Equal("50", mBase.gFunLeValor("SELECT I.CstIPI " & lcNota))
+        Assert.Equal(10D, CDec(mBase.gFunLeValor("SELECT I.PerIPI " & lcNota)))
+    End Sub
+
+    ''' <summary>
     ''' The CC-e e-mail: for a note's correction (its StMovNotaVdaEvento row and the procCCeNFe file the
     ''' CC-e left under Autorizados, as test input) the message with that file reaches the e-mail server.
     ''' </summary>
