@@ -346,12 +346,13 @@ Public Class tstNotaVenda
                                  End Function)
     End Function
 
-    ''' <summary>A saved invoice of one item (000001, 1 x 100), shown on the screen; its SeqReg.</summary>
-    Private Function mFunNotaGravada(ByVal f As frmMatCadNotaVenda) As Integer
+    ''' <summary>A saved invoice of one item (000001, 1 x 100) and, when vCod2 is given, a second (vCod2, 1 x vPreco2), shown on the screen; its SeqReg.</summary>
+    Private Function mFunNotaGravada(ByVal f As frmMatCadNotaVenda, Optional ByVal vCod2 As String = "", Optional ByVal vPreco2 As Decimal = 0) As Integer
         mBase.gSubExecuta(Sub()
                               f.cmdAdiciona.PerformClick()
                               mSubDigita(f.txtCodCli, "11444777000161")
                               mSubItem(f, "000001", 1, 100, 0)
+                              If vCod2 <> "" Then mSubItem(f, vCod2, 1, vPreco2, 0)
                               f.cmdOk.PerformClick()
                           End Sub)
         Assert.Empty(mBase.mMensagens)
@@ -544,15 +545,7 @@ Public Class tstNotaVenda
     <Fact>
     Public Sub NotaComplementar_IPI_RateadoPelosTotaisDosItens()
         Dim f As frmMatCadNotaVenda = mFunAbreTela()
-        mBase.gSubExecuta(Sub()
-                              f.cmdAdiciona.PerformClick()
-                              mSubDigita(f.txtCodCli, "11444777000161")
-                              mSubItem(f, "000001", 1, 100, 0)
-                              mSubItem(f, "000002", 1, 50, 0)
-                              f.cmdOk.PerformClick()
-                          End Sub)
-        Assert.Empty(mBase.mMensagens)
-        Dim lcNota As String = Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = (SELECT MAX(SeqReg) FROM stMovNotaVda)"))
+        Dim lcNota As String = Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = " & mFunNotaGravada(f, "000002", 50)))
 
         mBase.gSubExecuta(Sub()
                               mSubAdicionaReferida(f, 1, lcNota)
@@ -572,15 +565,7 @@ Public Class tstNotaVenda
     <Fact>
     Public Sub NotaComplementar_ItemDeServico_FicaServico()
         Dim f As frmMatCadNotaVenda = mFunAbreTela()
-        mBase.gSubExecuta(Sub()
-                              f.cmdAdiciona.PerformClick()
-                              mSubDigita(f.txtCodCli, "11444777000161")
-                              mSubItem(f, "000001", 1, 100, 0)
-                              mSubItem(f, "9999S", 1, 200, 0)
-                              f.cmdOk.PerformClick()
-                          End Sub)
-        Assert.Empty(mBase.mMensagens)
-        Dim lcNota As String = Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = (SELECT MAX(SeqReg) FROM stMovNotaVda)"))
+        Dim lcNota As String = Trim(mBase.gFunLeValor("SELECT CodNot FROM stMovNotaVda WHERE SeqReg = " & mFunNotaGravada(f, "9999S", 200)))
 
         mBase.gSubExecuta(Sub()
                               mSubAdicionaReferida(f, 1, lcNota)

@@ -178,9 +178,7 @@ Public Class tstRelatorio
         Assert.Contains(lcChave, CStr(mBase.gFunLeValor("SELECT ArqNFeAut FROM StMovNotaVdaNFe A JOIN StMovNotaVda N ON N.SeqReg = A.SeqReg WHERE N.ChaveAcesso = '" & lcChave & "'")))
         Assert.Equal(0, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StMovNotaVda WHERE ChaveAcesso LIKE '%99888777000166%'")))
         Assert.Empty(mBase.gFunErrosSQL().Skip(lnErros))
-        mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "Button1").PerformClick())
-        Assert.True(lcTela.Wait(10000))
-        mBase.gSubExecuta(Sub() lcForm.Dispose())
+        mSubFechaImportacao(lcForm, lcTela)
         IO.Directory.Delete(lcPasta, True)
     End Sub
 
@@ -239,12 +237,8 @@ Public Class tstRelatorio
         mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', EndUFE = 'SP' DELETE FROM SysParametro WHERE Parametro = 'gParFlaTiara'")
         mBase.mMensagens.Clear()
 
-        Dim lcTela As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() Call New NorreRen.modEnvia().mSubImportaNFe("127.0.0.1," & mBase.mPorta, mBase.mDatabase, "sa", mBase.mSenhaSa, lcPasta)))
-        Dim lcForm As NorreRen.frmImportaXML = Nothing
-        Assert.True(mBase.gFunEspera(Function()
-                                         lcForm = Application.OpenForms.OfType(Of NorreRen.frmImportaXML).FirstOrDefault(Function(f) f.Visible)
-                                         Return lcForm IsNot Nothing
-                                     End Function))
+        Dim lcTela As Task = Nothing
+        Dim lcForm As NorreRen.frmImportaXML = mFunAbreImportacao(lcPasta, lcTela)
         mBase.gSubExecuta(Sub()
                               Dim lcItem As ListViewItem = mFunCtl(Of ListView)(lcForm, "lstArquivos").Items.Cast(Of ListViewItem).Single(Function(i) i.Text.StartsWith(lcChave))
                               Assert.Equal(Format(123456.78, "#,##0.00") & "|" & Format(123456.78, "#,##0.00"), lcItem.SubItems(6).Text & "|" & lcItem.SubItems(7).Text)
@@ -254,14 +248,10 @@ Public Class tstRelatorio
         Assert.Equal({"Importação efetuada com sucesso"}, mBase.mMensagens)
         Assert.Equal(2, CInt(mBase.gFunLeValor("SELECT COUNT(*) FROM StMovNotaVda WHERE ChaveAcesso IN ('" & lcChave & "', '" & lcChave2 & "')")))
         Assert.Equal("123456.78|123456.78", mBase.gFunLeValor("SELECT CONVERT(varchar, VlrProduto) + '|' + CONVERT(varchar, VlrTotal) FROM StMovNotaVda WHERE ChaveAcesso = '" & lcChave & "'"))
-        mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "Button1").PerformClick())
-        Assert.True(lcTela.Wait(10000))
-        mBase.gSubExecuta(Sub() lcForm.Dispose())
+        mSubFechaImportacao(lcForm, lcTela)
         IO.Directory.Delete(lcPasta, True)
-        ' The class's other tests read every invoice: the two imported ones go.
-        mBase.gSubGrava("DELETE FROM stMovItemVda WHERE EXISTS (SELECT * FROM stMovNotaVda N WHERE N.SeqEmp = stMovItemVda.SeqEmp AND N.CodLoj = stMovItemVda.CodLoj AND N.CodMov = stMovItemVda.CodMov AND N.ChaveAcesso IN (@p0, @p1)) " &
-                        "DELETE FROM StMovNotaVdaNFe WHERE SeqReg IN (SELECT SeqReg FROM stMovNotaVda WHERE ChaveAcesso IN (@p0, @p1)) " &
-                        "DELETE FROM stMovNotaVda WHERE ChaveAcesso IN (@p0, @p1)", lcChave, lcChave2)
+        mSubApagaImportada(lcChave)
+        mSubApagaImportada(lcChave2)
     End Sub
 
     ''' <summary>
@@ -293,13 +283,11 @@ Public Class tstRelatorio
             Next
         Finally
             IO.File.Delete(lcArquivo)
-            ' The class's other tests read every invoice: the imported one and its bill go (the bill a row at a time, as its trigger wants).
+            ' The imported bill goes a row at a time, as its trigger wants.
             For Each lnSeq As Integer In {0, 1}
                 mBase.gSubGrava("DELETE FROM FinOprRecCobr WHERE CodSeq = @p1 AND CodRec IN (SELECT 'NF' + RIGHT('0000000' + CONVERT(varchar, SeqReg), 8) FROM stMovNotaVda WHERE ChaveAcesso = @p0)", lcChave, lnSeq)
             Next
-            mBase.gSubGrava("DELETE FROM stMovItemVda WHERE EXISTS (SELECT * FROM stMovNotaVda N WHERE N.SeqEmp = stMovItemVda.SeqEmp AND N.CodLoj = stMovItemVda.CodLoj AND N.CodMov = stMovItemVda.CodMov AND N.ChaveAcesso = @p0) " &
-                            "DELETE FROM StMovNotaVdaNFe WHERE SeqReg IN (SELECT SeqReg FROM stMovNotaVda WHERE ChaveAcesso = @p0) " &
-                            "DELETE FROM stMovNotaVda WHERE ChaveAcesso = @p0", lcChave)
+            mSubApagaImportada(lcChave)
         End Try
     End Sub
 
@@ -329,12 +317,8 @@ Public Class tstRelatorio
         mBase.mMensagens.Clear()
 
         Try
-            Dim lcTela As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() Call New NorreRen.modEnvia().mSubImportaNFe("127.0.0.1," & mBase.mPorta, mBase.mDatabase, "sa", mBase.mSenhaSa, lcPasta)))
-            Dim lcForm As NorreRen.frmImportaXML = Nothing
-            Assert.True(mBase.gFunEspera(Function()
-                                             lcForm = Application.OpenForms.OfType(Of NorreRen.frmImportaXML).FirstOrDefault(Function(f) f.Visible)
-                                             Return lcForm IsNot Nothing
-                                         End Function))
+            Dim lcTela As Task = Nothing
+            Dim lcForm As NorreRen.frmImportaXML = mFunAbreImportacao(lcPasta, lcTela)
             mBase.gSubExecuta(Sub()
                                   mBase.mMensagens.Clear()
                                   mFunCtl(Of Button)(lcForm, "cmdImpBase").PerformClick()
@@ -348,17 +332,12 @@ Public Class tstRelatorio
             Next
             ' The MVA of the first item's class only.
             Assert.Equal("1|40.00", mBase.gFunLeValor("SELECT CONVERT(varchar, COUNT(*)) + '|' + CONVERT(varchar, MAX(E.VlrMVA)) FROM SysClasEst E JOIN SysClasFiscal F ON F.CodClas = E.CodClas WHERE F.CodClasExt LIKE '7318.%'"))
-            mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "Button1").PerformClick())
-            Assert.True(lcTela.Wait(10000))
-            mBase.gSubExecuta(Sub() lcForm.Dispose())
+            mSubFechaImportacao(lcForm, lcTela)
         Finally
             IO.Directory.Delete(lcPasta, True)
             IO.Directory.Delete(lcSchema, True)
         End Try
-        ' The class's other tests read every invoice: the imported one goes.
-        mBase.gSubGrava("DELETE FROM stMovItemVda WHERE EXISTS (SELECT * FROM stMovNotaVda N WHERE N.SeqEmp = stMovItemVda.SeqEmp AND N.CodLoj = stMovItemVda.CodLoj AND N.CodMov = stMovItemVda.CodMov AND N.ChaveAcesso = @p0) " &
-                        "DELETE FROM StMovNotaVdaNFe WHERE SeqReg IN (SELECT SeqReg FROM stMovNotaVda WHERE ChaveAcesso = @p0) " &
-                        "DELETE FROM stMovNotaVda WHERE ChaveAcesso = @p0", lcChave)
+        mSubApagaImportada(lcChave)
     End Sub
 
     ''' <summary>
@@ -382,12 +361,8 @@ Public Class tstRelatorio
         mBase.gSubGrava("UPDATE SysEmpresa SET DocCGC = '11222333000181', EndUFE = 'SP'")
         mBase.mMensagens.Clear()
 
-        Dim lcTela As Task = Task.Run(Sub() mBase.gSubExecuta(Sub() Call New NorreRen.modEnvia().mSubImportaNFe("127.0.0.1," & mBase.mPorta, mBase.mDatabase, "sa", mBase.mSenhaSa, lcPasta)))
-        Dim lcForm As NorreRen.frmImportaXML = Nothing
-        Assert.True(mBase.gFunEspera(Function()
-                                         lcForm = Application.OpenForms.OfType(Of NorreRen.frmImportaXML).FirstOrDefault(Function(f) f.Visible)
-                                         Return lcForm IsNot Nothing
-                                     End Function))
+        Dim lcTela As Task = Nothing
+        Dim lcForm As NorreRen.frmImportaXML = mFunAbreImportacao(lcPasta, lcTela)
         ' Importa para base as on the business's machines: pt-BR on the program's thread.
         mBase.gSubExecuta(Sub()
                               Dim lcCultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
@@ -402,14 +377,9 @@ Public Class tstRelatorio
         Assert.Equal({"Importação efetuada com sucesso"}, mBase.mMensagens)
         Assert.Equal("2.56|123456.78|22222.22|12345678909", mBase.gFunLeValor("SELECT CONVERT(varchar, CONVERT(decimal(12,2), AliICMSCreSN)) + '|' + CONVERT(varchar, VlrBaseSubCpa) + '|' + CONVERT(varchar, VlrIcmsSubCpa) + '|' + FreCGCCPF FROM StMovNotaVda WHERE ChaveAcesso = '" & lcChave & "'"))
         Assert.Equal("123456.78", mBase.gFunLeValor("SELECT CONVERT(varchar, I.VlrBaseSubCpa) FROM StMovItemVda I JOIN StMovNotaVda N ON N.SeqEmp = I.SeqEmp AND N.CodLoj = I.CodLoj AND N.CodMov = I.CodMov WHERE N.ChaveAcesso = '" & lcChave & "' AND I.Descricao = 'Parafuso zincado'"))
-        mBase.gSubExecuta(Sub() mFunCtl(Of Button)(lcForm, "Button1").PerformClick())
-        Assert.True(lcTela.Wait(10000))
-        mBase.gSubExecuta(Sub() lcForm.Dispose())
+        mSubFechaImportacao(lcForm, lcTela)
         IO.Directory.Delete(lcPasta, True)
-        ' The class's other tests read every invoice: the imported one goes.
-        mBase.gSubGrava("DELETE FROM stMovItemVda WHERE EXISTS (SELECT * FROM stMovNotaVda N WHERE N.SeqEmp = stMovItemVda.SeqEmp AND N.CodLoj = stMovItemVda.CodLoj AND N.CodMov = stMovItemVda.CodMov AND N.ChaveAcesso = @p0) " &
-                        "DELETE FROM StMovNotaVdaNFe WHERE SeqReg IN (SELECT SeqReg FROM stMovNotaVda WHERE ChaveAcesso = @p0) " &
-                        "DELETE FROM stMovNotaVda WHERE ChaveAcesso = @p0", lcChave)
+        mSubApagaImportada(lcChave)
     End Sub
 
     ''' <summary>
@@ -542,6 +512,31 @@ Public Class tstRelatorio
             "<Signature xmlns=""http://www.w3.org/2000/09/xmldsig#""><SignedInfo><Reference URI=""#NFe" & vChave & """><DigestValue>AAAA</DigestValue></Reference></SignedInfo><SignatureValue>AAAA</SignatureValue></Signature></NFe>" &
             "<protNFe versao=""4.00""><infProt><tpAmb>1</tpAmb><verAplic>SP_NFE_PL009_V4</verAplic><chNFe>" & vChave & "</chNFe><dhRecbto>2024-03-10T10:05:00-03:00</dhRecbto><nProt>135240000000001</nProt><digVal>AAAA</digVal><cStat>100</cStat><xMotivo>Autorizado o uso da NF-e</xMotivo></infProt></protNFe></nfeProc>"
     End Function
+
+    ''' <summary>The import screen as a caller opens it with a folder (mSubImportaNFe), once shown; vTela ends when it closes.</summary>
+    Private Function mFunAbreImportacao(ByVal vPasta As String, ByRef vTela As Task) As NorreRen.frmImportaXML
+        Dim lcForm As NorreRen.frmImportaXML = Nothing
+        vTela = Task.Run(Sub() mBase.gSubExecuta(Sub() Call New NorreRen.modEnvia().mSubImportaNFe("127.0.0.1," & mBase.mPorta, mBase.mDatabase, "sa", mBase.mSenhaSa, vPasta)))
+        Assert.True(mBase.gFunEspera(Function()
+                                         lcForm = Application.OpenForms.OfType(Of NorreRen.frmImportaXML).FirstOrDefault(Function(f) f.Visible)
+                                         Return lcForm IsNot Nothing
+                                     End Function))
+        Return lcForm
+    End Function
+
+    ''' <summary>Sair on the import screen, and the screen closed.</summary>
+    Private Sub mSubFechaImportacao(ByVal vForm As Form, ByVal vTela As Task)
+        mBase.gSubExecuta(Sub() mFunCtl(Of Button)(vForm, "Button1").PerformClick())
+        Assert.True(vTela.Wait(10000))
+        mBase.gSubExecuta(Sub() vForm.Dispose())
+    End Sub
+
+    ''' <summary>The class's other tests read every invoice: the imported one of key vChave goes, with its items and XML.</summary>
+    Private Sub mSubApagaImportada(ByVal vChave As String)
+        mBase.gSubGrava("DELETE FROM stMovItemVda WHERE EXISTS (SELECT * FROM stMovNotaVda N WHERE N.SeqEmp = stMovItemVda.SeqEmp AND N.CodLoj = stMovItemVda.CodLoj AND N.CodMov = stMovItemVda.CodMov AND N.ChaveAcesso = @p0) " &
+                        "DELETE FROM StMovNotaVdaNFe WHERE SeqReg IN (SELECT SeqReg FROM stMovNotaVda WHERE ChaveAcesso = @p0) " &
+                        "DELETE FROM stMovNotaVda WHERE ChaveAcesso = @p0", vChave)
+    End Sub
 
     Private Function mFunCtl(Of T As Control)(ByVal vForm As Form, ByVal vNome As String) As T
         Return DirectCast(vForm.Controls.Find(vNome, True)(0), T)
